@@ -1,0 +1,42 @@
+using System;
+
+namespace CloudAdminAPI.Security {
+	/// <summary>
+	/// Console account. Equality compares Username, Domain and Sid only and ignores Id and
+	/// UserType.
+	/// </summary>
+	[Serializable]
+	public class ConsoleUser
+	{
+		 public Guid Id;
+		 public SecurityUserTypes UserType;
+		 public string Username = String.Empty;
+		 public string Domain = String.Empty;
+		 public string Sid = string.Empty;
+
+		public override bool Equals(object obj)
+		{
+			if (obj is ConsoleUser == false)
+			{
+				return false;
+			}
+
+			ConsoleUser x = (ConsoleUser)obj;
+
+			if (x.Username == Username && x.Domain == Domain && x.Sid == Sid)
+			{
+				return true;
+			}
+
+			return false;
+		}
+
+		/// <summary>
+		/// Reference hash, so equal users can differ in hash.
+		/// </summary>
+		public override int GetHashCode()
+		{
+			return base.GetHashCode();
+		}
+	}
+}

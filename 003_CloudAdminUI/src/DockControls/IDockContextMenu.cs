@@ -1,0 +1,19 @@
+#region Usings
+
+using System.Windows.Forms;
+
+#endregion
+
+namespace CloudAdminUI.DockControls
+{
+    /// <summary>
+    /// Interface for DockControls with extra ContextMenuStrip
+    /// </summary>
+    public interface IDockContextMenu
+    {
+        /// <summary>
+        /// ContextMenuStrip
+        /// </summary>
+        ContextMenuStrip ContextMenuStrip { get;}
+    }
+}

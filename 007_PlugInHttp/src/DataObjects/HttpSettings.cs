@@ -1,0 +1,36 @@
+using System;
+
+namespace PlugInHttp.DataObjects
+{
+    /// <summary>
+    /// Serialized to XML by HttpConfigDataAccessor, so field names form the stored settings format.
+    /// </summary>
+    [Serializable]
+    public class HttpSettings
+    {
+        public BrowserTypes StandardBrowser;
+
+        public override bool Equals(object obj)
+        {
+            if (!(obj is HttpSettings))
+                return false;
+            HttpSettings HttpSettings = (HttpSettings)obj;
+            return StandardBrowser.Equals(HttpSettings.StandardBrowser);
+        }
+
+        /// <summary>
+        /// Hash is reference-based while Equals compares values, so two equal settings can hash
+        /// differently.
+        /// </summary>
+        public override int GetHashCode()
+        {
+            return base.GetHashCode();
+        }
+
+        public object Clone()
+        {
+            return MemberwiseClone();
+
+        }
+    }
+}

@@ -1,0 +1,13 @@
+namespace prileno.CommonLib.Provider.Directory
+{
+    /// <summary>
+    /// An unassigned field of this type defaults to Base, the zero value.
+    /// </summary>
+    public enum DirSearchType : int
+    {
+        Base = 0,
+        OneLevel = 1,
+        SubTree = 2
+    }
+    ;
+}
