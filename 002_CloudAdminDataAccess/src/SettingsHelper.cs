@@ -4,15 +4,10 @@ using System.IO;
 using System.Windows.Forms;
 
 using CloudAdminAPI;
-using CloudAdminAPI.Enumerations;
 using CloudAdminAPI.Access;
-using CloudAdminAPI.Constants;
 using CloudAdminAPI.Interfaces;
 
 using CommonHelper.Helper;
-using CloudAdminAPI.Service;
-using CloudAdminDataAccess.SQL;
-using CloudAdminDataAccess.Main;
 
 namespace CloudAdminDataAccess
 {

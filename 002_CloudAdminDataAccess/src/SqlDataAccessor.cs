@@ -147,7 +147,7 @@ namespace CloudAdminDataAccess
 		/// </summary>
 		private void ReportSqlError(Exception ex, SqlCommand command)
 		{
-			CloudAdminAPI.Access.MessagesAccessor.Messages.AddMessage(null, CloudAdminAPI.Access.MessageTypes.ERROR, CloudAdminDataAccess.Properties.Resources.ErrorOnSqlCommand, command != null ? command.CommandText : string.Empty, ex);
+			CloudAdminAPI.Access.MessagesAccessor.Messages.AddMessage(null, CloudAdminAPI.Access.MessageTypes.Error, CloudAdminDataAccess.Properties.Resources.ErrorOnSqlCommand, command != null ? command.CommandText : string.Empty, ex);
 		}
 
 		/// <summary>

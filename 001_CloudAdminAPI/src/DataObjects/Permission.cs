@@ -1,5 +1,4 @@
 using CloudAdminAPI.Access;
-using CloudAdminAPI.Helper;
 using CloudAdminAPI.Interfaces;
 using CloudAdminAPI.Security;
 

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Resources;
 using System.Windows.Forms;
 
-using CloudAdminAPI.Helper;
 using CloudAdminAPI.DataObjects;
 using CloudAdminAPI.Security;
 using DevComponents.AdvTree;

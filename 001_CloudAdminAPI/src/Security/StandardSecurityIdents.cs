@@ -1,4 +1,3 @@
-using CloudAdminAPI.Helper;
 
 namespace CloudAdminAPI.Security
 {

@@ -204,9 +204,9 @@ namespace CommonUIHelper.KeyValue
             m_Value = val;
         }
     }
-    public class KeyValueComboHelper
+    public static class KeyValueComboHelper
     {
-        public static void SetComboIndexKeyString(ComboBoxEx combo, int key)
+        public static void SetComboIndexKeyString(this ComboBoxEx combo, int key)
         {
             for (int i = 0; i < combo.Items.Count; i++)
             {

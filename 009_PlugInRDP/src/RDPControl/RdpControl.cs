@@ -2155,7 +2155,7 @@ namespace PlugInRDP.RDPControl {
 			set {
 				if (value) {
 					//get 64 bit plugins
-					if (CommonHelper.Helper.OSHelper.GetPlatform() == CommonHelper.Helper.OSHelper.Platform.x64) {
+					if (CommonHelper.Helper.OSHelper.GetPlatform() == CommonHelper.Helper.OSHelper.Platform.X64) {
 						try {
 							// Despite the variable name, this opens HKEY_CURRENT_USER in its
 							// 64-bit view, so a 32-bit process still sees the 64-bit add-in keys.

@@ -116,6 +116,18 @@ namespace CommonHelper.License
             }
         }
 
+        // Users and maintenance dates of the cloud components, as the licence file names them.
+        public int CloudShaperUsers { get; set; }
+        public DateTime CloudShaperMaintenanceStart { get; set; }
+        public DateTime CloudShaperMaintenanceEnd { get; set; }
+        public int CloudRobotUsers { get; set; }
+        public DateTime CloudRobotMaintenanceStart { get; set; }
+        public DateTime CloudRobotMaintenanceEnd { get; set; }
+        public int CloudCockpitUsers { get; set; }
+        public DateTime CloudCockpitMaintenanceStart { get; set; }
+        public DateTime CloudCockpitMaintenanceEnd { get; set; }
+        public int CloudAdminUsers { get; set; }
+
         public bool IsValidRemoteDesktop
         {
             set { m_IsValidRemoteDesktop = value; }

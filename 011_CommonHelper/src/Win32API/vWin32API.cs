@@ -71,7 +71,7 @@ namespace CommonHelper.Win32API
                         // long.
                         if ( OSHelper.RunAs64Bit)
                         {
-                            iterator = (IntPtr)( ( (long)iterator) + (Convert.ToUInt64((Marshal.SizeOf(typeof(DS_DOMAIN_TRUSTS))))));
+                            iterator = (IntPtr)( ( (long)iterator) + (Convert.ToInt64((Marshal.SizeOf(typeof(DS_DOMAIN_TRUSTS))))));
                         }
                         else
                         {
@@ -142,7 +142,7 @@ namespace CommonHelper.Win32API
                         groupInfo[i] = new LocalGroupInfo(lGroupInfo.GroupName, GetSidForAccount(lGroupInfo.GroupName), lGroupInfo.Comment);
                         if (OSHelper.RunAs64Bit)
                         {
-                            ptr = (IntPtr)((long)ptr + (Convert.ToUInt64((Marshal.SizeOf(typeof(GROUP_INFO_1))))));
+                            ptr = (IntPtr)((long)ptr + (Convert.ToInt64((Marshal.SizeOf(typeof(GROUP_INFO_1))))));
                         }
                         else
                         {
@@ -191,7 +191,7 @@ namespace CommonHelper.Win32API
                         userInfo[i] = new LocalUserInfo(lUserInfo.Username, GetSidForAccount(lUserInfo.Username), lUserInfo.Comment, lUserInfo.FullName);
                         if (OSHelper.RunAs64Bit)
                         {
-                            ptr = (IntPtr)((long)ptr + (Convert.ToUInt64((Marshal.SizeOf(typeof(USER_INFO_10))))));
+                            ptr = (IntPtr)((long)ptr + (Convert.ToInt64((Marshal.SizeOf(typeof(USER_INFO_10))))));
                         }
                         else
                         {

@@ -9,7 +9,7 @@ using System.Text;
 using System.Xml;
 using prileno.CommonLib.Helper;
 
-namespace prileno.CommonLib.License
+namespace CommonHelper.License
 {
 	/// <summary>
 	/// Summary description for LicenseHandler.
@@ -76,15 +76,6 @@ namespace prileno.CommonLib.License
 					sb.Append("<CreatedBy>" + license.CreatedBy + "</CreatedBy>");
 				}
 				sb.Append("<ProductType>" + license.ProdLicType.ToString() + "</ProductType>");
-				if (license.AllowedHosts.Length > 0)
-				{
-					sb.Append("<AllowedHosts>");
-					foreach (string computerAndDomain in license.AllowedHosts)
-					{
-						sb.Append("<ComputerName>" + computerAndDomain + "</ComputerName>");
-					}
-					sb.Append("</AllowedHosts>");
-				}
 				// int.MaxValue and DateTime.MaxValue mean "no limit". Such values are left out of
 				// the file, and readLicense maps a missing element back to the same sentinel, so
 				// the round trip keeps them.
@@ -99,10 +90,6 @@ namespace prileno.CommonLib.License
 				if (license.EvalLicense)
 				{
 					sb.Append("<EvalLicense>true</EvalLicense>");
-				}
-				if (license.MaxCPUs != int.MaxValue)
-				{
-					sb.Append("<MaxCPUs>" + license.MaxCPUs + "</MaxCPUs>");
 				}
 				// Maintenance dates for a cloud component are written only when it has at least
 				// one user. A date equal to MinValue or MaxValue counts as unset and is left out.
@@ -263,7 +250,7 @@ namespace prileno.CommonLib.License
 		/// </summary>
 		/// <param name="xmlFile">File containing a valid VADS License Xml-Document</param>
 		/// <returns>A <see cref="LicenseClass"/> object with the license information.</returns>
-		public static prileno.CommonLib.License.LicenseClass readLicense(Stream xmlFile)
+		public static LicenseClass readLicense(Stream xmlFile)
 		{
 			StreamReader sr = new StreamReader(xmlFile);
 			try
@@ -352,7 +339,6 @@ namespace prileno.CommonLib.License
 				// LicenseFile".
 				version = n.SelectSingleNode("Version").InnerXml;
 
-				List<LicenseModule> modules = new List<LicenseModule>();
 
 				LicenseClass license = new LicenseClass(
 					XmlHelper.ReplaceSpecialCharsBack(n.SelectSingleNode("Company").InnerXml),
@@ -366,11 +352,7 @@ namespace prileno.CommonLib.License
 													 n.SelectSingleNode("ExpireDays") == null ? int.MaxValue : Convert.ToInt32(n.SelectSingleNode("ExpireDays").InnerXml),
 													 n.SelectSingleNode("ExpireDate") == null ? DateTime.MaxValue : ConvertStringDate(n.SelectSingleNode("ExpireDate").InnerXml),
 													 n.SelectSingleNode("EvalLicense") != null && Convert.ToBoolean(n.SelectSingleNode("EvalLicense").InnerXml),
-													 n.SelectSingleNode("MaxCPUs") == null ? int.MaxValue : Convert.ToInt32(n.SelectSingleNode("MaxCPUs").InnerXml),
-													 n.SelectSingleNode("MaxServers") == null ? int.MaxValue : Convert.ToInt32(n.SelectSingleNode("MaxServers").InnerXml),
-													 n.SelectSingleNode("MaxClients") == null ? int.MaxValue : Convert.ToInt32(n.SelectSingleNode("MaxClients").InnerXml),
-													 n.SelectSingleNode("MaxObjects") == null ? int.MaxValue : Convert.ToInt32(n.SelectSingleNode("MaxObjects").InnerXml),
-													 modules);
+													 ComponentStructure.StandardPlugInDlls);
 
 				// v License IDs
 				if (n.SelectSingleNode("vCustomerId") != null)
@@ -426,25 +408,6 @@ namespace prileno.CommonLib.License
 					license.CloudAdminUsers = Convert.ToInt32(n.SelectSingleNode("CloudAdminUsers").InnerXml);
 				}
 
-				// The module list is filled after the license object is built. The constructor
-				// received this same list instance, so the modules added here end up in the
-				// license.
-				modules.AddRange(ComponentStructure.CloudConsole);
-				if (license.CloudShaperUsers > 0 || license.MaxServers > 0)
-				{
-					modules.AddRange(ComponentStructure.CloudShaper);
-				}
-				if (license.CloudCockpitUsers > 0)
-				{
-					modules.AddRange(ComponentStructure.CloudCockpit);
-					// The cockpit infrastructure base is added only when no Shaper users are
-					// licensed. This avoids duplicating modules that the Shaper set is expected to
-					// supply.
-					if (license.CloudShaperUsers < 1)
-					{
-						modules.AddRange(ComponentStructure.CloudCockpitInfrastructureBase);
-					}
-				}
 
 
 				return license;

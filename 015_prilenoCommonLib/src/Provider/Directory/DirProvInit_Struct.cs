@@ -2,7 +2,7 @@ using System.Collections.Specialized;
 using System.Security;
 using System.Xml;
 
-namespace prileno.CommonLib.Provider.Directory
+namespace CommonHelper.Directory
 {
     /// <summary>
     /// As a struct, copies share the collections, SecureString and XmlNode they reference.

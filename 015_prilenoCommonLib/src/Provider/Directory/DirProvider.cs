@@ -8,9 +8,8 @@ using System.Security;
 using System.Text;
 
 using prileno.CommonLib.ExceptionHandler;
-using prileno.CommonLib.DbAccess;
 
-namespace prileno.CommonLib.Provider.Directory
+namespace CommonHelper.Directory
 {
     /// <summary>
     /// Base for a directory provider. Callers first run a search or bind an object, then read from
@@ -179,7 +178,7 @@ namespace prileno.CommonLib.Provider.Directory
         /// Return the current search result from the search results
         /// </summary>
         /// <returns>The current search result</returns>
-        public abstract SearchResult GetCurrentResultForSearchObject();
+        public virtual SearchResult GetCurrentResultForSearchObject() { throw new NotSupportedException(); }
 
         /// <summary>
         /// Raw bytes of a property of the current search result, such as a binary identifier or
@@ -456,7 +455,7 @@ namespace prileno.CommonLib.Provider.Directory
         /// <param name="cannotChangePwd">User cannot change password</param>
         /// <param name="badPwdCount">Currenct badPwdCount</param>
         /// <param name="cannotChangePwdCheck">Flag if user cannot change password is to be checked</param>
-        public abstract void GetUserAccountInfo(string userDirPath,
+        public virtual void GetUserAccountInfo(string userDirPath,
                                         out int maxPwdAge,
                                         out Int64 pwdLastSet,
                                         out int badPwdCount,
@@ -467,7 +466,7 @@ namespace prileno.CommonLib.Provider.Directory
                                         out bool accountExpired,
                                         out DateTime accountExpiresUTC,
                                         out bool cannotChangePwd,
-                                        bool cannotChangePwdCheck);
+                                        bool cannotChangePwdCheck) { throw new NotSupportedException(); }
 
         /// <summary>
         /// <para>Gets the Account information for the current user based on the binded directory object. For Non AD servers, max- and max- info's are 0</para>
@@ -575,7 +574,7 @@ namespace prileno.CommonLib.Provider.Directory
         /// <param name="cannotChangePwd">User cannot change password</param>
         /// <param name="badPwdCount">Currenct badPwdCount</param>
         /// <param name="cannotChangePwdCheck">Flag if user cannot change password is to be checked</param>
-        public abstract void GetObjectUserAccountInfo(
+        public virtual void GetObjectUserAccountInfo(
                                         out int maxPwdAge,
                                         out Int64 pwdLastSet,
                                         out int badPwdCount,
@@ -586,7 +585,7 @@ namespace prileno.CommonLib.Provider.Directory
                                         out bool accountExpired,
                                         out DateTime accountExpiresUTC,
                                         out bool cannotChangePwd,
-                                        bool cannotChangePwdCheck);
+                                        bool cannotChangePwdCheck) { throw new NotSupportedException(); }
 
         /// <summary>
         /// Forces the current user to change their password
@@ -626,7 +625,7 @@ namespace prileno.CommonLib.Provider.Directory
         /// Checks the given credentials against the given user object. This is a separate member
         /// from LogonTestForUser.
         /// </summary>
-        public abstract bool ValidateCredentialsForUser(string userDirPath, string username, SecureString password);
+        public virtual bool ValidateCredentialsForUser(string userDirPath, string username, SecureString password) { throw new NotSupportedException(); }
 
        
         /// <summary>
@@ -646,7 +645,7 @@ namespace prileno.CommonLib.Provider.Directory
         /// <summary>
         /// Returns the DirectoryEntry of the bound object.
         /// </summary>
-        public abstract DirectoryEntry GetDirEntryForOject();
+        public virtual DirectoryEntry GetDirEntryForOject() { throw new NotSupportedException(); }
 
         /// <summary>
         /// Releases any other resources and memory still in use by the underlying provider class

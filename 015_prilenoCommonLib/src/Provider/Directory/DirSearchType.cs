@@ -1,4 +1,4 @@
-namespace prileno.CommonLib.Provider.Directory
+namespace CommonHelper.Directory
 {
     /// <summary>
     /// An unassigned field of this type defaults to Base, the zero value.
@@ -7,7 +7,8 @@ namespace prileno.CommonLib.Provider.Directory
     {
         Base = 0,
         OneLevel = 1,
-        SubTree = 2
+        SubTree = 2,
+        OnlyOneOrgLevel = 3
     }
     ;
 }

@@ -1,6 +1,6 @@
 using System;
 
-namespace prileno.CommonLib.Provider.Directory
+namespace CommonHelper.Directory
 {
 	/// <summary>
 	/// This class fetches all important properties from a user-DirectoryEntry

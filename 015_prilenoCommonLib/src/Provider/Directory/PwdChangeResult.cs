@@ -1,4 +1,4 @@
-namespace prileno.CommonLib.Provider.Directory
+namespace CommonHelper.Directory
 {
     /// <summary>
     /// Enumaration PwdChangeResult

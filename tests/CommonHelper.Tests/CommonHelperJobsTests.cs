@@ -1,0 +1,90 @@
+using System;
+using System.Collections.Generic;
+using CommonHelper.Helper;
+using CommonHelper.License;
+using Xunit;
+
+namespace CommonHelper.Tests
+{
+    public class PropertyBlob
+    {
+        public string Destination { get; set; }
+        public int Port { get; set; }
+    }
+
+    public class CommonHelperJobsTests
+    {
+        private const string LicenseXml =
+            "<License><LicenseInfo><Company>A &amp; B</Company><Version>4.0</Version><CreateDate>01.02.2020</CreateDate>" +
+            "<CreatedBy>sales</CreatedBy><ProductType>Freeware</ProductType><ExpireDays>30</ExpireDays>" +
+            "<vMaintenanceEnd>31.12.2030</vMaintenanceEnd></LicenseInfo><LicenseHash>" + "QUJD" + "</LicenseHash></License>";
+
+        [Fact]
+        public void PropertyObjectSerialisesAndReadsBack()
+        {
+            string xmlData = SerializerFunctions.GetXmlStringForObject(typeof(PropertyBlob), new PropertyBlob { Destination = "srv01", Port = 3390 });
+            PropertyBlob back = (PropertyBlob)SerializerFunctions.GetObjectFromXmlString(typeof(PropertyBlob), xmlData);
+            Assert.Equal("srv01", back.Destination);
+            Assert.Equal(3390, back.Port);
+        }
+
+        [Fact]
+        public void SettingsDataDecryptsOnlyWithTheRightPassword()
+        {
+            List<string> data = new List<string> { "folder", "connection" };
+            string encrypted = CryptoHelper.EncryptWithPassword(null, data, data.GetType(), "s3cret");
+
+            Exception ex = null;
+            List<string> back = (List<string>)CryptoHelper.DecryptWithPassword(null, encrypted, data.GetType(), ref ex, "s3cret");
+            Assert.Null(ex);
+            Assert.Equal(data, back);
+
+            Assert.Null(CryptoHelper.DecryptWithPassword(null, encrypted, data.GetType(), ref ex, "wrong"));
+            Assert.NotNull(ex);
+        }
+
+        [Fact]
+        public void ConnectionStringPasswordIsHiddenAndRestored()
+        {
+            const string plain = "Data Source=db01;Initial Catalog=env;User ID=sa;Password=p@ss;";
+            string stored = ConnectionHelper.EncryptConnectionString(plain);
+            Assert.DoesNotContain("p@ss", stored);
+            Assert.StartsWith("Data Source=db01;Initial Catalog=env;User ID=sa;Password=", stored);
+            Assert.Equal(plain, ConnectionHelper.DecryptConnectionString(stored));
+            Assert.Equal("Data Source=db01;Initial Catalog=env;User ID=sa;;", ConnectionHelper.ConnectionStringWithoutPwd(plain));
+        }
+
+        [Fact]
+        public void LicenceAndItsTimeBombAreRead()
+        {
+            LicenseClass license = LicenseHandler.readLicense(LicenseXml);
+            Assert.Equal("A & B", license.Company);
+            Assert.Equal(ProductType.Freeware, license.ProdLicType);
+            Assert.True(license.IsTimeBombed);
+            Assert.Equal(2030, license.MaintenanceEnd.Year);
+            Assert.Contains("PlugInRDP.dll", license.PlugInDlls);
+
+            Assert.Null(LicenseHandler.GetTimeBombInfoFromLicense(LicenseXml));
+            DateTime install = new DateTime(2024, 5, 1, 0, 0, 0, DateTimeKind.Utc);
+            string withBomb = LicenseHandler.SetTimeBombInfoToLicense(LicenseXml, new TimeBomb(install.Ticks, install.AddDays(3).Ticks));
+            TimeBomb bomb = LicenseHandler.GetTimeBombInfoFromLicense(withBomb);
+            Assert.Equal(install, bomb.InstallDate);
+            Assert.Equal(3, bomb.LastLogonDate.Subtract(bomb.InstallDate).Days);
+        }
+
+        [Fact]
+        public void LicenceWithoutValidSignatureIsRefused()
+        {
+            bool accepted;
+            try
+            {
+                accepted = LicenseHandler.verifyLicense(LicenseXml);
+            }
+            catch (Exception)
+            {
+                accepted = false;
+            }
+            Assert.False(accepted);
+        }
+    }
+}
