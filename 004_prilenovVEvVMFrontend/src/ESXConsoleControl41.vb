@@ -302,16 +302,16 @@ Partial Public Class ESXConsoleControl41
         Select Case e.grabState
 
             Case VMwareRemoteConsoleTypeLib.GrabState.GRAB
-                newstate = ESXConsoleGrabState.Grab
+                newstate = ESXConsoleGrabState.Grabbed
             Case VMwareRemoteConsoleTypeLib.GrabState.RELEASE
-                newstate = ESXConsoleGrabState.Release
+                newstate = ESXConsoleGrabState.UngrabbedSoft
             Case VMwareRemoteConsoleTypeLib.GrabState.GRAB_VM
-                newstate = ESXConsoleGrabState.GrabVm
+                newstate = ESXConsoleGrabState.Grabbed
             Case VMwareRemoteConsoleTypeLib.GrabState.RESTORE_FOCUS
-                newstate = ESXConsoleGrabState.RestoreFocus
+                newstate = ESXConsoleGrabState.UngrabbedHard
             ' A grab state without a mapping is reported as Release.
             Case Else
-                newstate = ESXConsoleGrabState.Release
+                newstate = ESXConsoleGrabState.UngrabbedSoft
         End Select
 
         Dim args As New GrabStateChangedEventArgs(newstate)
@@ -332,14 +332,14 @@ Partial Public Class ESXConsoleControl41
             Case VMwareRemoteConsoleTypeLib.WindowState.FULLSCREEN
                 newstate = ESXConsoleWindowState.FullScreen
             Case VMwareRemoteConsoleTypeLib.WindowState.MAXIMIZED
-                newstate = ESXConsoleWindowState.Maximized
+                newstate = ESXConsoleWindowState.Windowed
             Case VMwareRemoteConsoleTypeLib.WindowState.MINIMIZED
-                newstate = ESXConsoleWindowState.Minimized
+                newstate = ESXConsoleWindowState.Windowed
             Case VMwareRemoteConsoleTypeLib.WindowState.RESTORED
-                newstate = ESXConsoleWindowState.Restored
+                newstate = ESXConsoleWindowState.Windowed
             ' A window state without a mapping is reported as Minimized.
             Case Else
-                newstate = ESXConsoleWindowState.Minimized
+                newstate = ESXConsoleWindowState.Windowed
         End Select
 
         Dim args As New WindowStateChangedEventArgs(newstate)
@@ -352,17 +352,17 @@ Partial Public Class ESXConsoleControl41
         Dim newtype As ESXConsoleMessageType
         Select Case e.msgType
             Case VMwareRemoteConsoleTypeLib.MessageType.BLOCKING_ERROR
-                newtype = ESXConsoleMessageType.BlockingErr
+                newtype = ESXConsoleMessageType.MT_ERROR
             Case VMwareRemoteConsoleTypeLib.MessageType.NONBLOCKING_ERROR
-                newtype = ESXConsoleMessageType.NonBlockingErr
+                newtype = ESXConsoleMessageType.MT_ERROR
             Case VMwareRemoteConsoleTypeLib.MessageType.INFO
-                newtype = ESXConsoleMessageType.Info
+                newtype = ESXConsoleMessageType.MT_INFO
             Case VMwareRemoteConsoleTypeLib.MessageType.WARNING
-                newtype = ESXConsoleMessageType.Warning
+                newtype = ESXConsoleMessageType.MT_WARN
             ' A message type without a mapping is reported as Info, and the message text is passed
             ' on unchanged.
             Case Else
-                newtype = ESXConsoleMessageType.Info
+                newtype = ESXConsoleMessageType.MT_INFO
         End Select
 
 

@@ -41,7 +41,7 @@ namespace PlugInHttp
                 NodeTypeId = BaseIds.NodeTypeIds.Settings,
                 RolePropertiesId = BaseIds.NodeRolePropertyIds.UserSettings_Http,
                 PropertyControlFullname = "PlugInHttp.Settings.HttpSettingsControl",
-                AllowedUsageType = PropertiesAllowedUsageTypes.OnlyLocal | PropertiesAllowedUsageTypes.LocalAndTerminalServer,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 Text = Properties.Resources.NodeRole_HTTP_Text,
                 PropertyDataObject = new DataObjects.HttpSettings(),
                 NodeRoleId = BaseIds.NodeRoleIds.UserSettings,
@@ -126,7 +126,7 @@ namespace PlugInHttp
                     if (modeNumber == GetIeStandardsModeNumber(GetIeVersion()))
                     {
                         //check for right value set as registry
-                        checkData.Result = ComponentCheckResult.Success;
+                        checkData.Result = ComponentCheckResult.Successful;
                         checkData.Text = string.Format(Properties.Resources.VersionCorrect_Info, version);
                         checkData.FixButtonText = Properties.Resources.CompatibilityMode_TurnOn;
                     }

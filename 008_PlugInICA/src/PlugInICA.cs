@@ -50,7 +50,7 @@ namespace PlugInICA
                 NodeRoleId = NodeRoleIds.RemoteAccessICA,
                 PropertyControlFullname = "PlugInICA.Controls.ConnectionPropertiesControl",
                 PropertyDataObject = new ICAConnectionProperties(),
-                AllowedUsageType = PropertiesAllowedUsageTypes.Node,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 HelpTopicId = 2301
             };
 
@@ -64,7 +64,7 @@ namespace PlugInICA
                 NodeRoleId = NodeRoleIds.RemoteAccessICA,
                 PropertyControlFullname = "PlugInICA.Controls.ResourcesPropertiesControl",
                 PropertyDataObject = new ICAResourcesProperties(),
-                AllowedUsageType = PropertiesAllowedUsageTypes.Node,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 HelpTopicId = 2302
             };
 
@@ -172,13 +172,13 @@ namespace PlugInICA
                     }
                     else
                     {
-                        data.Result = ComponentCheckResult.Okay;
+                        data.Result = ComponentCheckResult.Successful;
                         data.Text = string.Format(Resources.VersionCorrect_Info, ica);
                     }
                 }
                 else
                 {
-                    data.Result = ComponentCheckResult.Okay;
+                    data.Result = ComponentCheckResult.Successful;
                     data.Text = string.Format(Resources.VersionCorrect_Info, ica);
                 }
             }

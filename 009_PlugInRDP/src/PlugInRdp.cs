@@ -38,7 +38,7 @@ namespace PlugInRdp
                 NodeRoleId = NodeRoleIds.RemoteAccessRDP,
                 PropertyControlFullname = "PlugInRDP.Controls.ConnectionPropertiesControl",
                 PropertyDataObject = new RDPConnectionProperties(),
-                AllowedUsageType = PropertiesAllowedUsageTypes.ServerSide_And_ClientSide,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 HelpTopicId = 2001
             });
             // Verwendung
@@ -50,7 +50,7 @@ namespace PlugInRdp
                 NodeRoleId = NodeRoleIds.RemoteAccessRDP,
                 PropertyControlFullname = "PlugInRDP.Controls.ExperiencePropertiesControl",
                 PropertyDataObject = new RDPExperienceProperties(),
-                AllowedUsageType = PropertiesAllowedUsageTypes.ServerSide_And_ClientSide,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 HelpTopicId = 2002
 
             });
@@ -63,7 +63,7 @@ namespace PlugInRdp
                 NodeRoleId = NodeRoleIds.RemoteAccessRDP,
                 PropertyControlFullname = "PlugInRDP.Controls.LocalResourcesPropertiesControl",
                 PropertyDataObject = new RDPLocalResourcesProperties(),
-                AllowedUsageType = PropertiesAllowedUsageTypes.ServerSide_And_ClientSide,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 HelpTopicId = 2003
 
             });
@@ -76,7 +76,7 @@ namespace PlugInRdp
                 NodeRoleId = NodeRoleIds.RemoteAccessRDP,
                 PropertyControlFullname = "PlugInRDP.Controls.RemoteProgramPropertiesControl",
                 PropertyDataObject = new RDPStartProgramProperties(),
-                AllowedUsageType = PropertiesAllowedUsageTypes.ServerSide_And_ClientSide,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 HelpTopicId = 2004
 
             });
@@ -89,7 +89,7 @@ namespace PlugInRdp
                 NodeRoleId = NodeRoleIds.RemoteAccessRDP,
                 PropertyControlFullname = "PlugInRDP.Controls.RDGatewayPropertiesControl",
                 PropertyDataObject = new RDPGatewayProperties(),
-                AllowedUsageType = PropertiesAllowedUsageTypes.ServerSide_And_ClientSide,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 HelpTopicId = 2005
             });
             return props;
@@ -153,7 +153,7 @@ namespace PlugInRdp
                     // "5.2.3790" only gives a warning that still shows the version.
                     if (vers.Major >= 6)
                     {
-                        checkData.Result = ComponentCheckResult.Found;
+                        checkData.Result = ComponentCheckResult.Successful;
                         // Both Found results differ only in the text, which says whether NLA is
                         // supported.
                         if (PlugInRDP.Controls.RdpClientControl.SupportsNLA)

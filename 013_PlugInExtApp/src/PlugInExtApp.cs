@@ -1,14 +1,15 @@
+using System;
+using System.Collections.Generic;
+using CloudAdminAPI.Interfaces;
+using CloudAdminAPI.BaseIds;
+using CloudAdminAPI.DataObjects;
+using CloudAdminCommon.DataObjects;
+using CloudAdminCommon.Interfaces;
+using System.Windows.Forms;
+using PlugInExtApp.Controls;
+
 namespace PlugInExtApp
 {
-    using System;
-    using System.Collections.Generic;
-    using CloudAdminAPI.Interfaces;
-    using CloudAdminAPI.BaseIds;
-    using CloudAdminAPI.DataObjects;
-    using CloudAdminCommon.DataObjects;
-    using CloudAdminCommon.Interfaces;
-    using System.Windows.Forms;
-    using PlugInExtApp.Controls;
 
     /// <summary>
     /// Adds the external application connection role, its settings page and its client control to
@@ -42,7 +43,7 @@ namespace PlugInExtApp
                 PropertyControlFullname = "PlugInExtApp.Controls.ConnectionPropertiesControl",
                 PropertyDataObject = new ConnectionExtAppProperties(),
                 NodeRoleId = NodeRoleIds.RemoteAccessExtApp,
-                AllowedUsageType = PropertiesAllowedUsageTypes.ForConnection,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 HelpTopicId = 2601
             });
 

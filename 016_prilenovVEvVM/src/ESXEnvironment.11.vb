@@ -22,7 +22,7 @@ Partial Public Class ESXEnvironment
 
 
     ''' <summary>
-    ''' Create a <see cref="prileno.vVE.vVM.VirtualMachine"/> object, 
+    ''' Create a <see cref="VirtualMachine"/> object, 
     ''' populating the structure with the values in the given <see cref="Vim25Api.DynamicProperty "/> array.
     ''' Exceptions of the type <see cref="ESXManagedObjectLoadFailedException"/> are raised if 
     ''' creation of the object is unsuccessful.
@@ -37,7 +37,7 @@ Partial Public Class ESXEnvironment
     ''' <param name="throwOnError">Specifies whether to throw Exceptions when retrieving ManagedObject properties fails. 
     ''' If false, those Exceptions will not be thrown, but the error message is stored in place of the property value.</param>
     ''' <returns>
-    '''  <see cref="vVE.vVM.VirtualMachine"/> object, with issues such as e.g. io timeout while attempting load of properties, reported via the name properties of the referenced objects 
+    '''  <see cref="VirtualMachine"/> object, with issues such as e.g. io timeout while attempting load of properties, reported via the name properties of the referenced objects 
     ''' without throwing an exception - in case the caller wants to use the best possible object given the messy circumstances even though some property values could not be obtained. 
     ''' If null is returned, no properties were given, the VM does not match <paramref name="ChildType"/> or it has no name.</returns>
     ''' <exception cref="ESXManagedObjectLoadFailedException">if loading the properties fails</exception>
@@ -48,10 +48,10 @@ Partial Public Class ESXEnvironment
                                          ByVal ChildType As ObjectTypes, _
                                          ByVal managedObjectCache As EsxManagedObjectPropertyCache, _
                                          ByVal throwOnError As Boolean) _
-                                         As vVM.VirtualMachine
+                                         As VirtualMachine
 
         ' Declared outside the Try so the Catch can read a name that was already set.
-        Dim myVM As New prileno.vVE.vVM.VirtualMachine
+        Dim myVM As New VirtualMachine
         Dim guestNics As Vim25Api.GuestNicInfo() = Nothing
         Dim guestIpStack As Vim25Api.GuestStackInfo() = Nothing
         Dim newNic As VENetworkAdapter
@@ -87,8 +87,8 @@ Partial Public Class ESXEnvironment
                         End If
                     Case "config.template"
                         myVM.IsTemplate = Convert.ToBoolean(aDynProp.val)
-                        If (ChildType = ObjectTypes.VirtualMachine AndAlso myVM.IsTemplate = True) OrElse _
-                        (ChildType = ObjectTypes.Template AndAlso myVM.IsTemplate = False) Then
+                        If (ChildType = ObjectTypes.VirtualMachines AndAlso myVM.IsTemplate = True) OrElse _
+                        (ChildType = ObjectTypes.Templates AndAlso myVM.IsTemplate = False) Then
                             ' Returning here discards everything already read from earlier
                             ' properties. A mismatch between ChildType and config.template yields
                             ' Nothing, not an exception. ChildType values other than
@@ -160,14 +160,14 @@ Partial Public Class ESXEnvironment
                                     ElseIf TypeOf virtNic Is Vim25Api.VirtualE1000e Then
                                         newNic.NetWorkControllerType = NetworkControllerTypes.e1000e
                                     Else 'VirtualPCNet32 
-                                        newNic.NetWorkControllerType = NetworkControllerTypes.vlance
+                                        newNic.NetWorkControllerType = NetworkControllerTypes.Flexible
                                     End If
                                     If TypeOf virtNic.backing Is Vim25Api.VirtualEthernetCardNetworkBackingInfo Then
                                         Dim coreBacking As Vim25Api.VirtualEthernetCardNetworkBackingInfo = CType(virtNic.backing, Vim25Api.VirtualEthernetCardNetworkBackingInfo)
 
                                         newNic.NetworkName = coreBacking.deviceName
                                         newNic.NetworkId = coreBacking.network.Value
-                                        newNic.NetworkType = VEStructureTypes.PortGroupStandard
+                                        newNic.NetworkType = VEStructureTypes.Network
                                     ElseIf TypeOf virtNic.backing Is Vim25Api.VirtualEthernetCardDistributedVirtualPortBackingInfo Then
                                         Dim dvpgBacking As Vim25Api.VirtualEthernetCardDistributedVirtualPortBackingInfo = CType(virtNic.backing, Vim25Api.VirtualEthernetCardDistributedVirtualPortBackingInfo)
                                         ' Without a port or a portgroup key, the adapter keeps no
@@ -176,7 +176,7 @@ Partial Public Class ESXEnvironment
                                             Not dvpgBacking.port.portgroupKey Is Nothing Then
 
                                             newNic.NetworkId = dvpgBacking.port.portgroupKey
-                                            newNic.NetworkType = VEStructureTypes.PortGroupDistributed
+                                            newNic.NetworkType = VEStructureTypes.DistributedVirtualPortgroup
 
                                             ' The reference is built from the portgroup key alone,
                                             ' so it relies on the key being the managed object
@@ -339,7 +339,7 @@ Partial Public Class ESXEnvironment
                                         If Not filebacking.datastore Is Nothing Then
                                             If Not String.IsNullOrEmpty(filebacking.datastore.Value) Then
                                                 Dim FatstoreMor As Vim25Api.ManagedObjectReference = filebacking.datastore
-                                                Dim datastoreStruc As New prileno.vVE.vVM.VEStructureItem
+                                                Dim datastoreStruc As New VEStructureItem
                                                 datastoreStruc.Identifier = FatstoreMor.Value
                                                 Dim summary As Vim25Api.DatastoreSummary = Nothing
                                                 ' The same caching rule applies as for portgroups. A
@@ -474,7 +474,7 @@ Partial Public Class ESXEnvironment
                             ' Parents of other structure types, and empty references, leave all
                             ' three resource pool fields unset.
                             If rpType = VEStructureTypes.ResourcePool OrElse _
-                                rpType = VEStructureTypes.VAppCluster Then
+                                rpType = VEStructureTypes.VirtualApp Then
 
                                 If Not String.IsNullOrEmpty(rpMor.Value) Then
                                     If managedObjectCache IsNot Nothing AndAlso managedObjectCache.ResourcePoolNames.ContainsKey(rpMor.Value) Then
@@ -512,18 +512,18 @@ Partial Public Class ESXEnvironment
                         ' States other than these three leave PowerStatus unchanged.
                         Select Case CType(aDynProp.val, Vim25Api.VirtualMachinePowerState)
                             Case Vim25Api.VirtualMachinePowerState.poweredOn
-                                myVM.PowerStatus = PowerState.VMPowerOn
+                                myVM.PowerStatus = PowerState.PowerOn
                             Case Vim25Api.VirtualMachinePowerState.poweredOff
-                                myVM.PowerStatus = PowerState.VMPowerOff
+                                myVM.PowerStatus = PowerState.PowerOff
                             Case Vim25Api.VirtualMachinePowerState.suspended
-                                myVM.PowerStatus = PowerState.VMSuspended
+                                myVM.PowerStatus = PowerState.Suspended
                             Case Else
                                 'Fehler 4180 Es gibt keinen Status "Unknown" im Enum PowerState
                         End Select
                     Case "runtime.host"
                         If Not aDynProp.val Is Nothing AndAlso TypeOf aDynProp.val Is Vim25Api.ManagedObjectReference Then
                             Dim hostMOR As Vim25Api.ManagedObjectReference = DirectCast(aDynProp.val, Vim25Api.ManagedObjectReference)
-                            If GetVEStructureType(hostMOR) = VEStructureTypes.Host AndAlso Not String.IsNullOrEmpty(hostMOR.Value) Then
+                            If GetVEStructureType(hostMOR) = VEStructureTypes.HostSystem AndAlso Not String.IsNullOrEmpty(hostMOR.Value) Then
                                 Dim hostSummary As Vim25Api.HostListSummary = Nothing
                                 If managedObjectCache IsNot Nothing AndAlso managedObjectCache.HostProperties.ContainsKey(hostMOR.Value) Then
                                     hostSummary = managedObjectCache.HostProperties(hostMOR.Value)
@@ -706,9 +706,9 @@ Partial Public Class ESXEnvironment
                                     Case Vim25Api.VirtualMachineToolsStatus.toolsNotRunning
                                         myVM.ToolsStatus = VMToolsStatus.NotRunning
                                     Case Vim25Api.VirtualMachineToolsStatus.toolsOk
-                                        myVM.ToolsStatus = VMToolsStatus.Ok
+                                        myVM.ToolsStatus = VMToolsStatus.ToolsOk
                                     Case Vim25Api.VirtualMachineToolsStatus.toolsOld
-                                        myVM.ToolsStatus = VMToolsStatus.Old
+                                        myVM.ToolsStatus = VMToolsStatus.ToolsOld
                                     Case Else
                                         myVM.ToolsStatus = VMToolsStatus.NotInstalled
                                 End Select

@@ -20,10 +20,10 @@ Partial Public Class ESXEnvironment
         ' VEType, MyType and Identifier are filled only when still unset, so values already on
         ' the item are kept.
         If (datastore.VEType = VirtualEnvironmentType.None) Then
-            datastore.VEType = VirtualEnvironmentType.ESXContainer
+            datastore.VEType = VirtualEnvironmentType.VMware
         End If
         If (Not summary.datastore Is Nothing) Then
-            If (datastore.MyType = VEStructureTypes.None) Then
+            If (datastore.MyType = VEStructureTypes.UnKnown) Then
                 datastore.MyType = GetVEStructureType(summary.datastore)
             End If
             If (String.IsNullOrEmpty(datastore.Identifier)) Then
@@ -88,7 +88,7 @@ Partial Public Class ESXEnvironment
         If (m_service Is Nothing) Then
             Dim bSuccess As Boolean = ConnectEnvironment()
             If (Not bSuccess) Then
-                Return VEFunctionsResult.CommunicationError
+                Return VEFunctionsResult.ConnectionFailed
             End If
         End If
         ' The permission check comes before the power state query and before any task starts.
@@ -96,15 +96,15 @@ Partial Public Class ESXEnvironment
         ' running.
         If (Not CheckEntityPermissions(My.Resources.StartVMPrivilege, _
                                New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine))) Then
-            Return VEFunctionsResult.NoPermission
+            Return VEFunctionsResult.PermissionFailed
         End If
 
         ' Retrieve vm power state
         Dim powerState As PowerState = GetVMPowerStatus(VMObject.Identifier)
         ' Only poweredOff VMs are started. Suspended ones are refused here rather than
         ' resumed.
-        If (powerState = PowerState.suspended) OrElse (powerState = PowerState.poweredOn) Then
-            Return VEFunctionsResult.InvalidConditon
+        If (powerState = PowerState.suspended) OrElse (powerState = PowerState.PowerOn) Then
+            Return VEFunctionsResult.PowerStateFailed
         End If
 
         Dim vmRef As New ManagedObjectReference()
@@ -120,7 +120,7 @@ Partial Public Class ESXEnvironment
             ' Returns at once. The outcome of the power-on is not reported through this return
             ' value.
             PowerOnVM_TaskAsync(vmRef, hostRef, VMObject)
-            Return VEFunctionsResult.Async
+            Return VEFunctionsResult.Complete
         End If
 
         Dim taskRef As ManagedObjectReference = PowerOnVM_Task(vmRef, hostRef)
@@ -136,9 +136,9 @@ Partial Public Class ESXEnvironment
                     If Not (taskInfo.error.localizedMessage Is Nothing) AndAlso (taskInfo.error.localizedMessage.Length > 0) Then
                         VEConnector.LastErrorDescription = taskInfo.error.localizedMessage
                     End If
-                    Return VEFunctionsResult.JobNotCompleted
+                    Return VEFunctionsResult.ErrorOccurred
                 Case TaskInfoState.success
-                    Return VEFunctionsResult.Success
+                    Return VEFunctionsResult.Complete
             End Select
             Thread.Sleep(1000)
         End While
@@ -155,19 +155,19 @@ Partial Public Class ESXEnvironment
         If (m_service Is Nothing) Then
             Dim bSuccess As Boolean = ConnectEnvironment()
             If (Not bSuccess) Then
-                Return VEFunctionsResult.CommunicationError
+                Return VEFunctionsResult.ConnectionFailed
             End If
         End If
         If (Not CheckEntityPermissions(My.Resources.StopVMPrivilege, _
                                New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine))) Then
-            Return VEFunctionsResult.NoPermission
+            Return VEFunctionsResult.PermissionFailed
         End If
 
         ' Retrieve vm power state
         Dim powerState As PowerState = GetVMPowerStatus(VMObject.Identifier)
         ' Only poweredOff is refused, so suspended VMs are powered off.
-        If (powerState = PowerState.poweredOff) Then
-            Return VEFunctionsResult.InvalidConditon
+        If (powerState = PowerState.PowerOff) Then
+            Return VEFunctionsResult.PowerStateFailed
         End If
 
         Dim vmRef As New ManagedObjectReference()
@@ -175,7 +175,7 @@ Partial Public Class ESXEnvironment
         vmRef.Value = VMObject.Identifier
         If (Asynchron = True) Then
             PowerOffVM_TaskAsync(vmRef, VMObject)
-            Return VEFunctionsResult.Async
+            Return VEFunctionsResult.Complete
         End If
 
         Dim taskRef As ManagedObjectReference = PowerOffVM_Task(vmRef)
@@ -190,9 +190,9 @@ Partial Public Class ESXEnvironment
                     If Not (taskInfo.error.localizedMessage Is Nothing) AndAlso (taskInfo.error.localizedMessage.Length > 0) Then
                         VEConnector.LastErrorDescription = taskInfo.error.localizedMessage
                     End If
-                    Return VEFunctionsResult.JobNotCompleted
+                    Return VEFunctionsResult.ErrorOccurred
                 Case TaskInfoState.success
-                    Return VEFunctionsResult.Success
+                    Return VEFunctionsResult.Complete
             End Select
             Thread.Sleep(1000)
         End While

@@ -639,7 +639,7 @@ Partial Public Class ESXEnvironment
             ' itself. It is announced first and then handed to MonitoringTask tagged
             ' StartCreateVM.
             EventCreateVMTaskIdentifier(e.UserState.ToString, e.Result.Value)
-            MonitoringTask(New TaskEntry(e.Result.Value, String.Empty, e.UserState.ToString, TaskSuccessEvent.StartCreateVM))
+            MonitoringTask(New TaskEntry(e.Result.Value, String.Empty, e.UserState.ToString, TaskSuccessEvent.SendVMPropertiesAfterCreate))
         End If
     End Sub
 
@@ -709,7 +709,7 @@ Partial Public Class ESXEnvironment
             ' When the read returns Nothing or an empty array, no refresh is raised and the
             ' error branch is not taken, so no notification follows the call.
             If dp IsNot Nothing AndAlso dp.Length > 0 Then
-                EventRefreshChildProperties(SetVMProperties(CType(e.UserState, VirtualMachine).Identifier, dp, ObjectTypes.None, Nothing, False))
+                EventRefreshChildProperties(SetVMProperties(CType(e.UserState, VirtualMachine).Identifier, dp, ObjectTypes.All, Nothing, False))
             End If
         Else
             EventTaskErrorOccurred(e.Error.Source, e.Error.Message, CType(e.UserState, VirtualMachine).Identifier, Nothing, Me.ConnectedAddress)
@@ -720,7 +720,7 @@ Partial Public Class ESXEnvironment
         ' Monitoring starts only when the call succeeded and produced a task reference. The
         ' task id and the VM identifier are handed on together, tagged StartedMigrateVM.
         If e.Error Is Nothing AndAlso e.Result IsNot Nothing Then
-            MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.StartedMigrateVM))
+            MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.RefreshVMProperties))
         Else
             EventTaskErrorOccurred(e.Error.Source, e.Error.Message, CType(e.UserState, VirtualMachine).Identifier, Nothing, Me.ConnectedAddress)
         End If

@@ -22,7 +22,7 @@ Partial Public Class ESXEnvironment
 				EventTaskErrorOccurred(e.Error.Source, e.Error.Message, CType(e.UserState, VirtualMachine).Identifier, Nothing, ConnectedAddress)
 			End If
 		ElseIf e.Result IsNot Nothing AndAlso e.UserState IsNot Nothing Then
-			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.VM_State_Changed))
+			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.PowerStateRefresh))
 		End If
 	End Sub
 
@@ -37,7 +37,7 @@ Partial Public Class ESXEnvironment
 				EventTaskErrorOccurred(e.Error.Source, e.Error.Message, CType(e.UserState, VirtualMachine).Identifier, Nothing, ConnectedAddress)
 			End If
 		ElseIf e.Result IsNot Nothing AndAlso e.UserState IsNot Nothing Then
-			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.VM_State_Changed))
+			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.PowerStateRefresh))
 		End If
 	End Sub
 
@@ -67,7 +67,7 @@ Partial Public Class ESXEnvironment
 	''' </summary>
 	Private Sub m_service_RelocateVM_TaskCompleted(ByVal sender As Object, ByVal e As Vim25Api.RelocateVM_TaskCompletedEventArgs) Handles m_service.RelocateVM_TaskCompleted
 		If e.Error Is Nothing AndAlso e.Result IsNot Nothing Then
-			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.ResynchStorage))
+			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.RefreshVMProperties))
 		Else
 			EventTaskErrorOccurred(e.Error.Source, e.Error.Message, CType(e.UserState, VirtualMachine).Identifier, Nothing, ConnectedAddress)
 		End If
@@ -75,7 +75,7 @@ Partial Public Class ESXEnvironment
 
 	Private Sub m_service_ApplyStorageRecommendation(ByVal sender As Object, ByVal e As Vim25Api.ApplyStorageDrsRecommendation_TaskCompletedEventArgs) Handles m_service.ApplyStorageDrsRecommendation_TaskCompleted
 		If e.Error Is Nothing AndAlso e.Result IsNot Nothing Then
-			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.ResynchStorage))
+			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.RefreshVMProperties))
 		Else
 			EventTaskErrorOccurred(e.Error.Source, e.Error.Message, CType(e.UserState, VirtualMachine).Identifier, Nothing, ConnectedAddress)
 		End If
@@ -92,7 +92,7 @@ Partial Public Class ESXEnvironment
 				EventTaskErrorOccurred(e.Error.Source, e.Error.Message, CType(e.UserState, VirtualMachine).Identifier, Nothing, ConnectedAddress)
 			End If
 		ElseIf e.Result IsNot Nothing AndAlso e.UserState IsNot Nothing Then
-			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.VM_State_Changed))
+			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.PowerStateRefresh))
 		End If
 	End Sub
 
@@ -128,7 +128,7 @@ Partial Public Class ESXEnvironment
 				EventTaskErrorOccurred(e.Error.Source, e.Error.Message, CType(e.UserState, VirtualMachine).Identifier, Nothing, ConnectedAddress)
 			End If
 		ElseIf e.Result IsNot Nothing AndAlso e.UserState IsNot Nothing Then
-			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.VM_State_Changed))
+			MonitoringTask(New TaskEntry(e.Result.Value, CType(e.UserState, VirtualMachine).Identifier, TaskSuccessEvent.PowerStateRefresh))
 		End If
 	End Sub
 
@@ -196,7 +196,7 @@ Partial Public Class ESXEnvironment
 					strLocalizedMessage = String.Empty
 					If m_lstTasks(i).TimeStamp <> intTimeStampRequest Then
 						objTaskIdentifier.Value = m_lstTasks(i).TaskIdentifier
-						Task = GetTaskInfo(objTaskIdentifier, GetManagedObjectByType(VEStructureTypes.VMGroup, m_lstTasks(i).VMIdentifier))
+						Task = GetTaskInfo(objTaskIdentifier, GetManagedObjectByType(VEStructureTypes.VirtualMachine, m_lstTasks(i).VMIdentifier))
 						' A task that can no longer be read is dropped without raising any
 						' event.
 						If Task Is Nothing Then
@@ -219,8 +219,8 @@ Partial Public Class ESXEnvironment
 						ElseIf Task.state = Vim25Api.TaskInfoState.success Then
 							objVM = Nothing
 							Select Case m_lstTasks(i).SuccessEvent
-								Case TaskSuccessEvent.Clone, _
-									 TaskSuccessEvent.Create
+								Case TaskSuccessEvent.SendVMPropertiesAfterClone, _
+									 TaskSuccessEvent.SendVMPropertiesAfterCreate
 									' A clone or create resolves the new VM from the task
 									' result, or by name when there is no result. If the VM is
 									' not found yet, the entry stays and is tried again on the
@@ -233,7 +233,7 @@ Partial Public Class ESXEnvironment
 									If objVM IsNot Nothing Then
 										blnIsCompleted = True
 									End If
-								Case TaskSuccessEvent.VM_Started
+								Case TaskSuccessEvent.PowerOnAndRefreshProperties
 									objVM = GetVirtualMachineOrTemplateByName(m_lstTasks(i).VMName, True)
 									blnIsCompleted = True
 								Case Else
@@ -280,17 +280,17 @@ Partial Public Class ESXEnvironment
 			objRes = DirectCast(e.Result, KeyValuePair(Of TaskSuccessEvent, VirtualMachine))
 			If objRes.Value IsNot Nothing Then
 				Select Case objRes.Key
-					Case TaskSuccessEvent.Clone, TaskSuccessEvent.Create
-						If objRes.Key = TaskSuccessEvent.Create Then
+					Case TaskSuccessEvent.SendVMPropertiesAfterClone, TaskSuccessEvent.SendVMPropertiesAfterCreate
+						If objRes.Key = TaskSuccessEvent.SendVMPropertiesAfterCreate Then
 							EventCreateVMTaskComplete(CType(objRes.Value.Clone, VirtualMachine))
 						Else
 							EventCloneVMTaskComplete(CType(objRes.Value.Clone, VirtualMachine))
 						End If
-					Case TaskSuccessEvent.VM_Started
+					Case TaskSuccessEvent.PowerOnAndRefreshProperties
 						StartVM(objRes.Value)
-					Case TaskSuccessEvent.VM_State_Changed
+					Case TaskSuccessEvent.PowerStateRefresh
 						EventRefreshVMPowerStatus(CType(objRes.Value.Clone, VirtualMachine))
-					Case TaskSuccessEvent.ResynchStorage
+					Case TaskSuccessEvent.RefreshVMProperties
 						EventRefreshChildProperties(CType(objRes.Value.Clone, VirtualMachine))
 				End Select
 			End If

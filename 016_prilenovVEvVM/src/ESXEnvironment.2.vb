@@ -15,16 +15,16 @@ Partial Public Class ESXEnvironment
 	''' a storage pod with Storage DRS enabled, asks for a placement recommendation and applies
 	''' it. CloneTaskIdentifier is written only when a task reference with a value comes back.
 	''' </summary>
-	Private Function CloneVMExtended(ByVal Sources As VMCloneModes.PropertiesToCommit, ByRef CloneTaskIdentifier As String, ByVal AsTemplate As Boolean) As CloneCreateResults
+	Private Function CloneVMExtended(ByVal Sources As PropertiesToCommit, ByRef CloneTaskIdentifier As String, ByVal AsTemplate As Boolean) As CloneCreateResults
 		' Connects on first use. A failed connection is reported as CloneFailed rather than
 		' thrown.
-		If m_service Is Nothing Then If Not ConnectEnvironment() Then Return CloneCreateResults.CloneFailed
+		If m_service Is Nothing Then If Not ConnectEnvironment() Then Return CloneCreateResults.ErrorOccurred
 		Try
 #Region " == Validations == "
-			If Sources.VirtualMachineItem Is Nothing OrElse String.IsNullOrEmpty(Sources.VirtualMachineItem.Identifier) Then Return CloneCreateResults.ParameterMissing ' Source
-			If String.IsNullOrEmpty(Sources.Datastore.Identifier) Then Return CloneCreateResults.ParameterMissingDatastore
-			If String.IsNullOrEmpty(Sources.VMFolder.Identifier) Then Return CloneCreateResults.ParameterMissingFolder
-			If String.IsNullOrEmpty(Sources.ResourcePool.Identifier) Then Return CloneCreateResults.ParameterMissingPool
+			If Sources.VirtualMachineItem Is Nothing OrElse String.IsNullOrEmpty(Sources.VirtualMachineItem.Identifier) Then Return CloneCreateResults.SourceVMMissing ' Source
+			If String.IsNullOrEmpty(Sources.Datastore.Identifier) Then Return CloneCreateResults.DatastoreMissing
+			If String.IsNullOrEmpty(Sources.VMFolder.Identifier) Then Return CloneCreateResults.ParentFolderMissing
+			If String.IsNullOrEmpty(Sources.ResourcePool.Identifier) Then Return CloneCreateResults.ResourcePoolMissing
 #End Region
 			Dim DatastoreOrStoragePodIsStoragePod As Boolean = False
 			Dim StoragePodMor As vim2010.ManagedObjectReference = Nothing
@@ -34,7 +34,7 @@ Partial Public Class ESXEnvironment
 
 			' A pod with Storage DRS enabled is placed through RecommendDatastores further
 			' down. A pod with it disabled is treated as a plain datastore.
-			If Sources.Datastore.MyType = VEStructureTypes.ftypeStoragePod Then
+			If Sources.Datastore.MyType = VEStructureTypes.DatastoreCluster Then
 				StoragePodMor = GetManagedObject(Sources.Datastore)
 				StoragePodName = Sources.Datastore.Name
 				Dim tudobj As vim2010.ManagedObjectReference() = Nothing
@@ -211,7 +211,7 @@ Partial Public Class ESXEnvironment
 					' A distributed port group backing needs the portgroup key and the UUID of
 					' its switch. If the switch property is missing, the adapter is added with
 					' no backing.
-					If nw.Network.MyType = VEStructureTypes.ftypeDistributedVirtualPortGroup Then
+					If nw.Network.MyType = VEStructureTypes.DistributedVirtualPortgroup Then
 						Dim lDvPortGroup As New vim2010.ManagedObjectReference
 						lDvPortGroup.type = "DistributedVirtualPortgroup"
 						lDvPortGroup.Value = nw.Network.Identifier
@@ -291,7 +291,7 @@ Partial Public Class ESXEnvironment
 							' DNS servers are written only in the NotChanged mode with a
 							' preferred server given. The alternate server is added second
 							' when present.
-							If .ObtainDNSServerAddress = GuestCustomization.ObtainDNSServerAddress.NotChanged AndAlso Not String.IsNullOrEmpty(.PreferredDNSServerAddress) Then
+							If .ObtainDNSServerAddress = GuestCustomization.ObtainDNSServerAddress.StaticalFromTemplate AndAlso Not String.IsNullOrEmpty(.PreferredDNSServerAddress) Then
 								Dim dnsServerIPs As String()
 								If Not String.IsNullOrEmpty(.AlternateDNSServerAddress) Then
 									dnsServerIPs = New String() {.PreferredDNSServerAddress, .AlternateDNSServerAddress}
@@ -303,7 +303,7 @@ Partial Public Class ESXEnvironment
 							' A fixed address is used only when settings exist for this index.
 							' With two adapters and one settings entry, adapter 0 gets the
 							' fixed address and adapter 1 uses DHCP.
-							If .ObtainIPAddress = GuestCustomization.ObtainIPAddress.NotChanged AndAlso Not .NetworkAdapterIpSettings Is Nothing AndAlso .NetworkAdapterIpSettings.Length > iAdapter Then
+							If .ObtainIPAddress = GuestCustomization.ObtainIPAddress.StaticalFromGeneralTab AndAlso Not .NetworkAdapterIpSettings Is Nothing AndAlso .NetworkAdapterIpSettings.Length > iAdapter Then
 								Dim fixedIP As New vim2010.CustomizationFixedIp()
 								fixedIP.ipAddress = .NetworkAdapterIpSettings(iAdapter).IPv4Address
 								cam.adapter.ip = fixedIP
@@ -394,7 +394,7 @@ Partial Public Class ESXEnvironment
 					End If
 					Dim userSetting As New vim2010.CustomizationUserData
 					' Outside Custom mode the guest takes the virtual machine's name.
-					If .ComputerNamingMode = GuestCustomization.ComputerNamingMode.Custom Then
+					If .ComputerNamingMode = GuestCustomization.ComputerNamingMode.UseComputerName Then
 						Dim computerName As New vim2010.CustomizationFixedName
 						computerName.name = .ComputerName
 						userSetting.computerName = computerName
@@ -519,10 +519,10 @@ Partial Public Class ESXEnvironment
 				CloneTaskIdentifier = cloneTask.Value
 				If m_bSendEvents Then
 					EventCloneVMTaskIdentifier(cloneTask.Value)
-					MonitoringTask(New TaskEntry(cloneTask.Value, String.Empty, Sources.VMName, TaskSuccessEvent.TaskToVmCloneCreation))
+					MonitoringTask(New TaskEntry(cloneTask.Value, String.Empty, Sources.VMName, TaskSuccessEvent.SendVMPropertiesAfterClone))
 				End If
 			End If
-			Return CloneCreateResults.CloneExecuted
+			Return CloneCreateResults.Complete
 		Catch ex As EsxManagedObjectNotFoundException
 			Select Case ex.ManagedObjectType.ToUpper
 				Case "ResourcePool".ToUpper
@@ -536,14 +536,14 @@ Partial Public Class ESXEnvironment
 							' A cluster identifier may refer to either a ComputeResource or a
 							' ClusterComputeResource. Both are tried, and lookup errors are
 							' swallowed, so only "not found" matters here.
-							If Sources.Cluster.MyType = VEStructureTypes.ftypeCluster Then
+							If Sources.Cluster.MyType = VEStructureTypes.Cluster Then
 								Try
-									pr = GetProperty(GetManagedObjectByType(VEStructureTypes.ftypeComputeResource, Sources.Cluster.Identifier), "name")
+									pr = GetProperty(GetManagedObjectByType(VEStructureTypes.ComputeResource, Sources.Cluster.Identifier), "name")
 								Catch
 								End Try
 								If pr Is Nothing Then
 									Try
-										pr = GetProperty(GetManagedObjectByType(VEStructureTypes.ftypeClusterComputeResource, Sources.Cluster.Identifier), "name")
+										pr = GetProperty(GetManagedObjectByType(VEStructureTypes.Cluster, Sources.Cluster.Identifier), "name")
 									Catch
 									End Try
 								End If

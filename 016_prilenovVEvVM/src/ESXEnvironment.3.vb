@@ -3,13 +3,12 @@ Option Explicit On
 
 
 Partial Public Class ESXEnvironment
-    Inherits prileno.vVE.vVM.VEConnector
+    Inherits VEConnector
 
 #Region "Private members"
 
   'references to VIM objects
 
-    Private Property m_service As Vim25Api.VimService
 
 #End Region
 
@@ -99,28 +98,28 @@ Partial Public Class ESXEnvironment
         End If
     End Function
 
-    Private Function GetEnvironmentVersion(ByVal sic As Vim25Api.ServiceContent) As prileno.vVE.vVM.VirtualEnvironmentVersion
+    Private Function GetEnvironmentVersion(ByVal sic As Vim25Api.ServiceContent) As VirtualEnvironmentVersion
         If Not sic Is Nothing Then
             Select Case sic.about.version.Substring(0, 3)
                 Case "5.5"
-                    Return prileno.vVE.vVM.VirtualEnvironmentVersion.ESX55
+                    Return VirtualEnvironmentVersion.VMware_5_5_0
                 Case "5.1"
-                    Return prileno.vVE.vVM.VirtualEnvironmentVersion.ESX51
+                    Return VirtualEnvironmentVersion.VMware_5_1_0
                 Case "5.0"
-                    Return prileno.vVE.vVM.VirtualEnvironmentVersion.ESX50
+                    Return VirtualEnvironmentVersion.VMware_5_0_0
                 Case "4.1"
-                    Return prileno.vVE.vVM.VirtualEnvironmentVersion.ESX41
+                    Return VirtualEnvironmentVersion.VMware_4_1_0
                 Case "4.0"
-                    Return prileno.vVE.vVM.VirtualEnvironmentVersion.ESX40
+                    Return VirtualEnvironmentVersion.VMware_4_0_0
                 Case "3.5"
-                    Return prileno.vVE.vVM.VirtualEnvironmentVersion.ESX35
+                    Return VirtualEnvironmentVersion.VMware_3_5_0
                 Case "2.5"
-                    Return prileno.vVE.vVM.VirtualEnvironmentVersion.ESX25
+                    Return VirtualEnvironmentVersion.VMware_2_5_0
                 Case Else
-                    Return prileno.vVE.vVM.VirtualEnvironmentVersion.ESX55
+                    Return VirtualEnvironmentVersion.VMware_5_5_0
             End Select
         Else
-            Return prileno.vVE.vVM.VirtualEnvironmentVersion.NotDefined
+            Return VirtualEnvironmentVersion.Unknown
         End If
     End Function
 
@@ -175,7 +174,7 @@ Partial Public Class ESXEnvironment
             End If
         End If
         Dim vmTemplate As VirtualMachine = Me.GetVirtualMachineOrTemplate(VMObject.Identifier, m_strShortVMPathSet)
-        If (vmTemplate Is Nothing OrElse Not VMObject.PowerStatus = PowerState.Off) Then
+        If (vmTemplate Is Nothing OrElse Not VMObject.PowerStatus = PowerState.PowerOff) Then
             Return False
         End If
 
@@ -202,7 +201,7 @@ Partial Public Class ESXEnvironment
             End If
         End If
         Dim vmTemplate As VirtualMachine = Me.GetVirtualMachineOrTemplate(VMObject.Identifier, m_strShortVMPathSet)
-        If (vmTemplate Is Nothing OrElse Not VMObject.PowerStatus = PowerState.Off) Then
+        If (vmTemplate Is Nothing OrElse Not VMObject.PowerStatus = PowerState.PowerOff) Then
             Return False
         End If
 
@@ -214,21 +213,21 @@ Partial Public Class ESXEnvironment
         Return True
     End Function
 
-    Public Overrides Function CopyVMTemplate(ByVal NewName As String, ByVal NewDescription As String, ByVal SourceIdentifier As String, ByVal Asynchron As Boolean) As prileno.vVE.vVM.CopyResult
-        Dim Copy As New prileno.vVE.vVM.CopyResult
+    Public Overrides Function CopyVMTemplate(ByVal NewName As String, ByVal NewDescription As String, ByVal SourceIdentifier As String, ByVal Asynchron As Boolean) As CopyResult
+        Dim Copy As New CopyResult
         If String.IsNullOrEmpty(SourceIdentifier) Then
-            Copy.Result = prileno.vVE.vVM.CloneCreateResults.NoDataAvailable
+            Copy.Result = CloneCreateResults.UnKnown
             Return Copy
         End If
         Copy.SourceMachine = Me.GetVirtualMachineOrTemplate(SourceIdentifier, True)
-        Dim NewProperties As New prileno.vVE.vVM.PropertiesToCommit(VirtualEnvironmentType.VMWareESX)
+        Dim NewProperties As New PropertiesToCommit(VirtualEnvironmentType.VMware)
         With NewProperties
             .VMName = NewName
             .VMDescription = NewDescription
-            .VirtualMachineItem = New VEStructureItem(Copy.SourceMachine.Name, Copy.SourceMachine.Identifier, VEStructureTypes.Machine)
+            .VirtualMachineItem = New VEStructureItem(Copy.SourceMachine.Name, Copy.SourceMachine.Identifier, VEStructureTypes.VirtualMachine)
             .Datastore = New VEStructureItem(String.Empty, Copy.SourceMachine.DatastoreIdentifier, VEStructureTypes.Datastore)
-            .ResourcePool = New VEStructureItem(String.Empty, Copy.SourceMachine.ResourcePoolIdentifier, VEStructureTypes.Pool)
-            .VMFolder = New VEStructureItem(String.Empty, Copy.SourceMachine.ParentFolderIdentifier, VEStructureTypes.Folder)
+            .ResourcePool = New VEStructureItem(String.Empty, Copy.SourceMachine.ResourcePoolIdentifier, VEStructureTypes.ResourcePool)
+            .VMFolder = New VEStructureItem(String.Empty, Copy.SourceMachine.ParentFolderIdentifier, VEStructureTypes.HostFolder)
             .PowerOn = False
             .HardDiskFormat = 0
         End With
@@ -238,7 +237,7 @@ Partial Public Class ESXEnvironment
             Copy.TaskIdentifier = strTaskID
         Catch ex As Exception
             Copy.ErrorDescription = ex.Message
-            Copy.Result = prileno.vVE.vVM.CloneCreateResults.ExecutionError
+            Copy.Result = CloneCreateResults.ErrorOccurred
         End Try
         If Asynchron Then
             Return Copy
@@ -253,9 +252,9 @@ Partial Public Class ESXEnvironment
                         Copy.ErrorDescription = objTask.error.localizedMessage
                     End If
                     bFinished = True
-                    Copy.Result = CloneCreateResults.ExecutionError
+                    Copy.Result = CloneCreateResults.ErrorOccurred
                 Case Vim25Api.TaskInfoState.success
-                    Copy.Result = CloneCreateResults.Successfull
+                    Copy.Result = CloneCreateResults.Complete
                     Copy.TargetMachine = Me.GetVirtualMachineOrTemplate(DirectCast(objTask.result, Vim25Api.ManagedObjectReference).Value, True)
                     bFinished = True
             End Select

@@ -60,7 +60,7 @@ Partial Public Class ESXEnvironment
                     .numCoresPerSocket = CreateProperties.CoresPerSocket : .numCoresPerSocketSpecified = True
                 End If
 
-                If CreateProperties.Datastore.MyType = VEStructureTypes.StoragePod Then
+                If CreateProperties.Datastore.MyType = VEStructureTypes.DatastoreCluster Then
                     '//storage pod
                     PodMor = GetManagedObject(CreateProperties.Datastore)
                     filespodName = CreateProperties.Datastore.Name
@@ -153,7 +153,7 @@ Partial Public Class ESXEnvironment
                     ' error from that second lookup propagates.
                     environmentBrowserPropSet = GetProperty(GetManagedObjectByType(VEStructureTypes.ComputeResource, CreateProperties.Cluster.Identifier), "environmentBrowser")
                 Catch
-                    environmentBrowserPropSet = GetProperty(GetManagedObjectByType(VEStructureTypes.ClusterComputeResource, CreateProperties.Cluster.Identifier), "environmentBrowser")
+                    environmentBrowserPropSet = GetProperty(GetManagedObjectByType(VEStructureTypes.Cluster, CreateProperties.Cluster.Identifier), "environmentBrowser")
                 End Try
             Else
                 '//Server -- ESX is connected directly
@@ -189,11 +189,11 @@ Partial Public Class ESXEnvironment
                     .operation = VirtualDeviceConfigSpecOperation.add : .operationSpecified = True
 
                     Select Case CreateProperties.SCSIControllerType
-                        Case SCSIControllerTypes.BusLogic
+                        Case SCSIControllerTypes.BusLogicParallel
                             scsicontroller = New VirtualBusLogicController()
-                        Case SCSIControllerTypes.LSISAS
+                        Case SCSIControllerTypes.LSILogicSAS
                             scsicontroller = New VirtualLsiLogicSASController()
-                        Case SCSIControllerTypes.paravirtual
+                        Case SCSIControllerTypes.VMwareParavirtual
                             scsicontroller = New ParaVirtualSCSIController()
                         Case Else
                             scsicontroller = New VirtualLsiLogicController()
@@ -213,7 +213,7 @@ Partial Public Class ESXEnvironment
                 End With
             End If
 
-            If CreateProperties.VirtualDiskOption = VirtualDiskOptions.CreateVirtualDisk And CreateProperties.Disks IsNot Nothing Then
+            If CreateProperties.VirtualDiskOption = VirtualDiskOptions.CreateNewVirtualDisk And CreateProperties.Disks IsNot Nothing Then
                 Dim unitNumber As Integer = -1
                 For Each disk As CreateDiskOptions In CreateProperties.Disks.Values
                     Dim vmcissDisks As VirtualDeviceConfigSpec = New VirtualDeviceConfigSpec()
@@ -293,7 +293,7 @@ Partial Public Class ESXEnvironment
                 Next
             End If
 
-            If CreateProperties.CDRomType <> CDRomTypes.NoConnection Then
+            If CreateProperties.CDRomType <> CDRomTypes.NoCDRomDVDDrive Then
                 Dim vde As VirtualDeviceConfigSpec = Nothing
                 ' The CD-ROM is added only when the host's default devices include at least one
                 ' IDE controller. Otherwise the request is ignored without an error.
@@ -318,7 +318,7 @@ Partial Public Class ESXEnvironment
                             ' the next unit after the disks. Example: with two IDE disks, idenum
                             ' is 2, so the drive goes on the second IDE controller at unit updunum
                             ' (0 if no disk is there yet).
-                            If CreateProperties.CDRomType = CDRomTypes.IDEconnection Then
+                            If CreateProperties.CDRomType = CDRomTypes.IDE Then
                                 ' With IDEconnection the drive is placed on the SCSI controller
                                 ' built above, at the next free SCSI unit. That controller must
                                 ' therefore have been requested.
@@ -633,7 +633,7 @@ Partial Public Class ESXEnvironment
                 '//check requirement: monitoring environment create task
                 If m_bSendEvents Then
                     MyBase.EventCreateVMTaskIdentifier(CreateProperties.VMName, CreateVMTaskMor.Value)
-                    Me.MonitoringTask(New TaskEntry(CreateVMTaskMor.Value, String.Empty, CreateProperties.VMName, TaskSuccessEvent.VMCreateSuccess))
+                    Me.MonitoringTask(New TaskEntry(CreateVMTaskMor.Value, String.Empty, CreateProperties.VMName, TaskSuccessEvent.SendVMPropertiesAfterCreate))
                 End If
             End If
         Catch ex As EsxManagedObjectNotFoundException
@@ -662,7 +662,7 @@ Partial Public Class ESXEnvironment
                                 End Try
                                 If clusternamepropset Is Nothing Then
                                     Try
-                                        clusternamepropset = GetProperty(GetManagedObjectByType(VEStructureTypes.ClusterComputeResource, CreateProperties.Cluster.Identifier), "name")
+                                        clusternamepropset = GetProperty(GetManagedObjectByType(VEStructureTypes.Cluster, CreateProperties.Cluster.Identifier), "name")
                                     Catch
                                     End Try
                                 End If

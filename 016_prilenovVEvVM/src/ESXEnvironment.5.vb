@@ -23,7 +23,7 @@ Partial Public Class ESXEnvironment
 
 #End Region
 
-    Public Overrides Function DeleteVM(ByVal VM As Structures.VirtualMachine) As Boolean
+    Public Overrides Function DeleteVM(ByVal VM As VirtualMachine) As Boolean
         If m_service Is Nothing Then
             If Not ConnectEnvironment() Then Return False
         End If
@@ -35,7 +35,7 @@ Partial Public Class ESXEnvironment
         ' poweredOff, including suspended, leads to a power-off before the destroy.
         Dim VMState = GetVirtualMachineOrTemplate(VM.Identifier, False).PowerStatus
 
-        If Not VMState = PowerState.poweredOff Then
+        If Not VMState = PowerState.PowerOff Then
             Dim mor_Task As ManagedObjectReference = PowerOffVM_Task(mor_vm)
 
             ' The task is polled every 500 ms until it succeeds or fails. If this object is
@@ -132,8 +132,8 @@ Partial Public Class ESXEnvironment
 
             ' The ObjectType entry holds the integer value of a VEStructureTypes member as a
             ' string. ObjectIdentifier must be present whenever ObjectType is.
-            If Filter.ContainsKey(SearchOptions.ObjectType) Then
-                morEntity = GetManagedObjectByType(CType(Convert.ToInt32(Filter(SearchOptions.ObjectType)), VEStructureTypes), Filter(SearchOptions.ObjectIdentifier))
+            If Filter.ContainsKey(SearchOptions.ItemType) Then
+                morEntity = GetManagedObjectByType(CType(Convert.ToInt32(Filter(SearchOptions.ItemType)), VEStructureTypes), Filter(SearchOptions.ItemIdentifier))
             End If
 
             Dim dpTriggered As DynamicProperty
@@ -204,7 +204,7 @@ Partial Public Class ESXEnvironment
     ''' compute resources, hosts and resource pools. Specs refer to each other only by name, so
     ''' every name used in a selectSet must match a spec placed in selectionSpecs.
     ''' </summary>
-    Private Function GetChilds(ByVal StartObject As VEStructureItem, ByVal ChildType As ObjectTypes, ByVal PathSet() As String) As Dictionary(Of String, Structures.VirtualMachine)
+    Private Function GetChilds(ByVal StartObject As VEStructureItem, ByVal ChildType As ObjectTypes, ByVal PathSet() As String) As Dictionary(Of String, VirtualMachine)
         If m_service Is Nothing Then
             If Not ConnectEnvironment() Then Return Nothing
         End If
@@ -213,7 +213,7 @@ Partial Public Class ESXEnvironment
 
         ' A missing start object, or one of type Root or Unknown, starts the walk at the root
         ' folder.
-        If StartObject IsNot Nothing AndAlso (Not (StartObject.MyType = VEStructureTypes.Root) And Not (StartObject.MyType = VEStructureTypes.Unknown)) Then
+        If StartObject IsNot Nothing AndAlso (Not (StartObject.MyType = VEStructureTypes.VirtualEnvironment) And Not (StartObject.MyType = VEStructureTypes.Unknown)) Then
             morStart = GetManagedObject(StartObject)
         End If
 
@@ -316,7 +316,7 @@ Partial Public Class ESXEnvironment
         propFilterSpec.objectSet(0).skip = False
         propFilterSpec.objectSet(0).selectSet = selectionSpecs
 
-        Dim dicVMs As New Dictionary(Of String, Structures.VirtualMachine)
+        Dim dicVMs As New Dictionary(Of String, VirtualMachine)
         Dim objContents() As ObjectContent = RetrieveProperties(m_sic.propertyCollector, New PropertyFilterSpec() {propFilterSpec})
 
         If objContents IsNot Nothing Then
@@ -329,7 +329,7 @@ Partial Public Class ESXEnvironment
             For Each objContent As ObjectContent In objContents
                 MyBase.EventStepReadObjectChilds()
 
-                Dim vm As New Structures.VirtualMachine()
+                Dim vm As New VirtualMachine()
 
                 ' A child already marked AllProperties in m_ChildList is read again with the
                 ' extended path set, even when this call asked for the short set.
@@ -354,14 +354,14 @@ Partial Public Class ESXEnvironment
     ''' Same as GetChilds, but the walk goes through datastore folders and storage pods, and
     ''' True is passed to SetVMProperties.
     ''' </summary>
-    Private Function GetDataStorePodChilds(ByVal StartObject As VEStructureItem, ByVal ChildType As ObjectTypes, ByVal PathSet() As String) As Dictionary(Of String, Structures.VirtualMachine)
+    Private Function GetDataStorePodChilds(ByVal StartObject As VEStructureItem, ByVal ChildType As ObjectTypes, ByVal PathSet() As String) As Dictionary(Of String, VirtualMachine)
         If m_service Is Nothing Then
             If Not ConnectEnvironment() Then Return Nothing
         End If
 
         Dim morStart As ManagedObjectReference = m_sic.rootFolder
 
-        If StartObject IsNot Nothing AndAlso (Not (StartObject.MyType = VEStructureTypes.Root) And Not (StartObject.MyType = VEStructureTypes.Unknown)) Then
+        If StartObject IsNot Nothing AndAlso (Not (StartObject.MyType = VEStructureTypes.VirtualEnvironment) And Not (StartObject.MyType = VEStructureTypes.Unknown)) Then
             morStart = GetManagedObject(StartObject)
         End If
 
@@ -440,10 +440,10 @@ Partial Public Class ESXEnvironment
         propFilterSpec.objectSet(0).skip = False
         propFilterSpec.objectSet(0).selectSet = selectionSpecs
 
-        Dim dicVMs As New Dictionary(Of String, Structures.VirtualMachine)
+        Dim dicVMs As New Dictionary(Of String, VirtualMachine)
         ' One instance is cleared and refilled for each object. It is stored as a Clone, so
         ' later passes do not change entries already added.
-        Dim vm As New Structures.VirtualMachine()
+        Dim vm As New VirtualMachine()
         Dim objContents() As ObjectContent = RetrieveProperties(m_sic.propertyCollector, New PropertyFilterSpec() {propFilterSpec})
 
         If objContents IsNot Nothing Then
@@ -464,7 +464,7 @@ Partial Public Class ESXEnvironment
                 End If
 
                 If vm IsNot Nothing Then
-                    dicVMs.Add(vm.Identifier, DirectCast(vm.Clone(), Structures.VirtualMachine))
+                    dicVMs.Add(vm.Identifier, DirectCast(vm.Clone(), VirtualMachine))
                 End If
             Next
         End If
@@ -527,7 +527,7 @@ Partial Public Class ESXEnvironment
             For Each objContent As ObjectContent In objContents
                 If objContent.obj.type = "StoragePod" Then
                     podItem = New VEStructureItem()
-                    podItem.VEType = VirtualEnvironmentType.ESX
+                    podItem.VEType = VirtualEnvironmentType.VMware
                     podItem.MyType = VEStructureTypes.DatastoreCluster
                     podItem.Datastores = New SortedList(Of String, VEStructureItem)
                     podItem.Properties = New Dictionary(Of String, Object)
@@ -578,7 +578,7 @@ Partial Public Class ESXEnvironment
                 For Each dsContent As ObjectContent In objContents
                     If dsContent.obj.type = "Datastore" Then
                         Dim dsItem As New VEStructureItem()
-                        dsItem.VEType = VirtualEnvironmentType.ESX
+                        dsItem.VEType = VirtualEnvironmentType.VMware
                         dsItem.MyType = VEStructureTypes.Datastore
                         dsItem.Properties = New Dictionary(Of String, Object)
                         dsItem.Identifier = dsContent.obj.Value

@@ -3,7 +3,7 @@ Imports VI = Vim25Api
 Partial Public Class ESXEnvironment
     Inherits VEConnector
 
-    Private Function GetVmAndTemplatesView(ByVal StartObject As VEStructureItem, ByVal PathSet() As String) As VEStructureItem
+    Private Overloads Function GetVmAndTemplatesView(ByVal StartObject As VEStructureItem, ByVal PathSet() As String) As VEStructureItem
 
         ' Connects lazily on first use; if the connection cannot be made, the caller gets
         ' Nothing rather than an empty tree.
@@ -14,7 +14,7 @@ Partial Public Class ESXEnvironment
         ' Without a start object, or when it is one of the two folder structure types, the
         ' walk begins at the inventory root folder. Otherwise it begins at the managed object
         ' behind the given item.
-        If Not StartObject Is Nothing AndAlso Not StartObject.MyType = VEStructureTypes.externalObjectsFolder And Not StartObject.MyType = VEStructureTypes.ObjectsFolder Then hStartObject = GetManagedObject(StartObject)
+        If Not StartObject Is Nothing AndAlso Not StartObject.MyType = VEStructureTypes.NoDisplayChilds AndAlso Not StartObject.MyType = VEStructureTypes.NoDisplayChilds Then hStartObject = GetManagedObject(StartObject)
 
         Dim traversalDcToVmFolders As New Vim25Api.TraversalSpec With {
             .name = "dcToVmf",
@@ -171,7 +171,7 @@ Partial Public Class ESXEnvironment
 
                 Dim vmsandVApps As New VEStructureItem
                 vmsandVApps.Identifier = hStartObject.Value
-                vmsandVApps.VEType = VirtualEnvironmentType.vSphere
+                vmsandVApps.VEType = VirtualEnvironmentType.VMware
                 AddNestedObjects(vmsandVApps, objectContentDictionary, objectCache)
                 'copy gathered entities into structure-object....
 
@@ -232,7 +232,7 @@ Partial Public Class ESXEnvironment
             Select Case item.MyType
                 ' These types list their children in childEntity. Types handled by neither
                 ' case get a name and a type but no children.
-                Case VEStructureTypes.Datacenter, VEStructureTypes.vVEVmsandTemplates, VEStructureTypes.DataCenters
+                Case VEStructureTypes.Datacenter, VEStructureTypes.VMFolder, VEStructureTypes.DataCenterFolder
                     If Not childEntityObjects Is Nothing Then
                         For Each child As VI.ManagedObjectReference In childEntityObjects
                             ' Children that the traversal did not return are skipped without
@@ -241,16 +241,16 @@ Partial Public Class ESXEnvironment
                                 Dim childContent As VI.ObjectContent = objectContentDictionary(child.Value)
                                 If child.type.ToLower = "VirtualMachine".ToLower Then
                                     'add the vm to the item
-                                    Dim vm As VirtualMachine = SetVMProperties(child.Value, childContent.propSet, ObjectTypes.VM, managedObjectCache, False)
+                                    Dim vm As VirtualMachine = SetVMProperties(child.Value, childContent.propSet, ObjectTypes.VirtualMachines, managedObjectCache, False)
                                     ' VMs are stored by identifier in VMsAndTemplates and are
                                     ' not added to Childs, so Childs holds only groups.
-                                    Dim childItem As New VEStructureItem With {.VEType = VirtualEnvironmentType.vSphere, .Identifier = vm.Identifier, .Name = vm.Name, .MyType = VEStructureTypes.VM, .Networks = New SortedList(Of String, VEStructureItem), .Properties = New Dictionary(Of String, Object)}
+                                    Dim childItem As New VEStructureItem With {.VEType = VirtualEnvironmentType.VMware, .Identifier = vm.Identifier, .Name = vm.Name, .MyType = VEStructureTypes.VirtualMachine, .Networks = New SortedList(Of String, VEStructureItem), .Properties = New Dictionary(Of String, Object)}
                                     CType(childItem.Properties, Dictionary(Of String, Object)).Add("VirtualMachine", vm)
                                     If item.VMsAndTemplates Is Nothing Then item.VMsAndTemplates = New SortedList(Of String, VEStructureItem)
                                     item.VMsAndTemplates.Add(childItem.Identifier, childItem)
 
                                 ElseIf child.type.ToLower = "VirtualApp".ToLower OrElse child.type.ToLower = "ResourcePool".ToLower Then
-                                    Dim childItem As New VEStructureItem With {.Identifier = child.Value, .VEType = VirtualEnvironmentType.vSphere}
+                                    Dim childItem As New VEStructureItem With {.Identifier = child.Value, .VEType = VirtualEnvironmentType.VMware}
                                     AddNestedObjects(childItem, objectContentDictionary, managedObjectCache)
                                     'add group to item
                                     If item.Childs Is Nothing Then item.Childs = New SortedList(Of String, VEStructureItem)
@@ -262,7 +262,7 @@ Partial Public Class ESXEnvironment
                                     If item.VAppsAndResPools Is Nothing Then item.VAppsAndResPools = New SortedList(Of String, VEStructureItem)
                                     item.VAppsAndResPools.Add(childItem.Identifier, childItem)
                                 Else
-                                    Dim childItem As New VEStructureItem With {.Identifier = child.Value, .VEType = VirtualEnvironmentType.vSphere}
+                                    Dim childItem As New VEStructureItem With {.Identifier = child.Value, .VEType = VirtualEnvironmentType.VMware}
                                     AddNestedObjects(childItem, objectContentDictionary, managedObjectCache)
                                     'add group to item
                                     If item.Childs Is Nothing Then item.Childs = New SortedList(Of String, VEStructureItem)
@@ -276,11 +276,11 @@ Partial Public Class ESXEnvironment
                     End If
                 ' Pools and vApps list their sub-groups in resourcePool and their VMs in vm,
                 ' not in childEntity.
-                Case VEStructureTypes.vVEfolders_vms_vapps, VEStructureTypes.ResourcePool
+                Case VEStructureTypes.VMFolder, VEStructureTypes.ResourcePool
                     If Not resourcePools Is Nothing Then
                         For Each resPool As VI.ManagedObjectReference In resourcePools
                             If objectContentDictionary.ContainsKey(resPool.Value) Then
-                                Dim childItem As New VEStructureItem With {.Identifier = resPool.Value, .VEType = VirtualEnvironmentType.vSphere}
+                                Dim childItem As New VEStructureItem With {.Identifier = resPool.Value, .VEType = VirtualEnvironmentType.VMware}
                                 AddNestedObjects(childItem, objectContentDictionary, managedObjectCache)
                                 'add group to item
                                 If item.Childs Is Nothing Then item.Childs = New SortedList(Of String, VEStructureItem)
@@ -296,8 +296,8 @@ Partial Public Class ESXEnvironment
                         For Each vm As VI.ManagedObjectReference In vms
                             If objectContentDictionary.ContainsKey(vm.Value) Then
                                 Dim childContent As VI.ObjectContent = objectContentDictionary(vm.Value)
-                                Dim myVM As VirtualMachine = SetVMProperties(vm.Value, childContent.propSet, ObjectTypes.VM, managedObjectCache, False)
-                                Dim childItem As New VEStructureItem With {.VEType = VirtualEnvironmentType.vSphere, .Identifier = myVM.Identifier, .Name = myVM.Name, .MyType = VEStructureTypes.VM, .Networks = New SortedList(Of String, VEStructureItem), .Properties = New Dictionary(Of String, Object)}
+                                Dim myVM As VirtualMachine = SetVMProperties(vm.Value, childContent.propSet, ObjectTypes.VirtualMachines, managedObjectCache, False)
+                                Dim childItem As New VEStructureItem With {.VEType = VirtualEnvironmentType.VMware, .Identifier = myVM.Identifier, .Name = myVM.Name, .MyType = VEStructureTypes.VirtualMachine, .Networks = New SortedList(Of String, VEStructureItem), .Properties = New Dictionary(Of String, Object)}
                                 CType(childItem.Properties, Dictionary(Of String, Object)).Add("VirtualMachine", myVM)
                                 If item.VMsAndTemplates Is Nothing Then item.VMsAndTemplates = New SortedList(Of String, VEStructureItem)
                                 item.VMsAndTemplates.Add(childItem.Identifier, childItem)
@@ -319,7 +319,7 @@ Partial Public Class ESXEnvironment
         Dim dsChilds() As VI.DynamicProperty = Nothing
         ' HostSystem and Datastore keep this default and are read by name only.
         Dim sPropers() As String = New String() {"name"}
-        folderGroup.VEType = VirtualEnvironmentType.vSphere
+        folderGroup.VEType = VirtualEnvironmentType.VMware
         folderGroup.Identifier = objEntity.Value
         ' Type names are compared with case here, unlike in AddNestedObjects.
         Select Case objEntity.type
@@ -328,7 +328,7 @@ Partial Public Class ESXEnvironment
                 folderGroup.MyType = VEStructureTypes.Datacenter
             Case "Folder"
                 sPropers = New String() {"name", "childEntity", "childType"}
-                folderGroup.MyType = VEStructureTypes.Folder
+                folderGroup.MyType = VEStructureTypes.HostFolder
             Case "ClusterComputeResource"
                 sPropers = New String() {"name", "host", "resourcePool", "environmentBrowser"}
 
@@ -337,18 +337,18 @@ Partial Public Class ESXEnvironment
                 'standalone host doesn´t have an vmFolder or childEntity like a cluster
                 sPropers = New String() {"name", "host", "resourcePool", "environmentBrowser"}
 
-                folderGroup.MyType = VEStructureTypes.Host
+                folderGroup.MyType = VEStructureTypes.HostSystem
             Case "ResourcePool"
                 sPropers = New String() {"name", "resourcePool"}
 
                 folderGroup.MyType = VEStructureTypes.ResourcePool
             Case "HostSystem"
                 'not in the moment....
-                folderGroup.MyType = VEStructureTypes.ESX
+                folderGroup.MyType = VEStructureTypes.HostSystem
             Case "StoragePod"
                 sPropers = New String() {"name", "childEntity", "childType", "summary", "podStorageDrsEntry.storageDrsConfig.podConfig"}
 
-                folderGroup.MyType = VEStructureTypes.StoragePod
+                folderGroup.MyType = VEStructureTypes.DatastoreCluster
                 'not in the moment....
             Case "Datastore"
                 folderGroup.MyType = VEStructureTypes.Datastore
@@ -390,20 +390,20 @@ Partial Public Class ESXEnvironment
                     ' childType refines a plain folder, and the first recognised entry wins.
                     ' For {"Folder", "Datacenter"} the first entry matches no case, so the
                     ' folder becomes DataCenters.
-                    If folderGroup.MyType = VEStructureTypes.Folder Then
+                    If folderGroup.MyType = VEStructureTypes.HostFolder Then
                         For Each sType As String In sChildes
                             Select Case sType.ToUpper
                                 Case "Datacenter".ToUpper
-                                    folderGroup.MyType = VEStructureTypes.DataCenters
+                                    folderGroup.MyType = VEStructureTypes.DataCenterFolder
                                     Exit For
                                 Case "ComputeResource".ToUpper
-                                    folderGroup.MyType = VEStructureTypes.Folder
+                                    folderGroup.MyType = VEStructureTypes.HostFolder
                                     Exit For
                                 Case "Virtualmachine".ToUpper, "VirtualApp".ToUpper
-                                    folderGroup.MyType = VEStructureTypes.vVEVmsandTemplates
+                                    folderGroup.MyType = VEStructureTypes.VMFolder
                                     Exit For
                                 Case "Datastore".ToUpper, "StoragePod".ToUpper
-                                    folderGroup.MyType = VEStructureTypes.vVEDatastorefolders
+                                    folderGroup.MyType = VEStructureTypes.DatastoreFolder
                                     Exit For
 
                             End Select
@@ -429,7 +429,7 @@ Partial Public Class ESXEnvironment
                     Else
                         Dim resPoolGroup As New VEStructureItem
                         With resPoolGroup
-                            .VEType = VirtualEnvironmentType.vSphere
+                            .VEType = VirtualEnvironmentType.VMware
                             .MyType = VEStructureTypes.ResourcePool
                             .Identifier = CType(propfolder.val, VI.ManagedObjectReference).Value
                             Dim nameProp As VI.DynamicProperty = GetProperty(CType(propfolder.val, VI.ManagedObjectReference), "name")
@@ -500,16 +500,16 @@ Partial Public Class ESXEnvironment
                         For Each sType As String In sdsChilds
                             Select Case sType.ToUpper
                                 Case "Datacenter".ToUpper
-                                    folderGroup.MyType = VEStructureTypes.DataCenters
+                                    folderGroup.MyType = VEStructureTypes.DataCenterFolder
                                     Exit For
                                 Case "ComputeResource".ToUpper
-                                    folderGroup.MyType = VEStructureTypes.Folder
+                                    folderGroup.MyType = VEStructureTypes.HostFolder
                                     Exit For
                                 Case "Virtualmachine".ToUpper, "VirtualApp".ToUpper
-                                    folderGroup.MyType = VEStructureTypes.vVEVmsandTemplates
+                                    folderGroup.MyType = VEStructureTypes.VMFolder
                                     Exit For
                                 Case "Datastore".ToUpper, "StoragePod".ToUpper
-                                    folderGroup.MyType = VEStructureTypes.vVEDatastorefolders
+                                    folderGroup.MyType = VEStructureTypes.DatastoreFolder
                                     Exit For
 
                             End Select

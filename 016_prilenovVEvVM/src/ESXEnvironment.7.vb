@@ -14,25 +14,25 @@ Partial Public Class ESXEnvironment
     '''' <param name="virtualMachine">VM of interest.</param>
     '''' <returns>List of VEStructureItem objects that identify the path.  First entry is the VM, followed by its parents up to the root.</returns>
     '''' <remarks>Uses recursive GetInventoryPathRecursive method.</remarks>
-    Public Overrides Function GetInventoryPath(ByVal virtualMachine As prileno.vVE.vVM.VirtualMachine) As System.Collections.Generic.List(Of prileno.vVE.vVM.VEStructureItem)
+    Public Overrides Function GetInventoryPath(ByVal virtualMachine As VirtualMachine) As System.Collections.Generic.List(Of VEStructureItem)
 
-        Dim path As New System.Collections.Generic.List(Of prileno.vVE.vVM.VEStructureItem)
+        Dim path As New System.Collections.Generic.List(Of VEStructureItem)
         Dim objectRef As Vim25Api.ManagedObjectReference
 
         ' Work from the VM on up to the root of the hierarchy.
-        objectRef = GetManagedObject(virtualMachine.Identifier, prileno.vVE.vVM.VEStructureTypes.VirtualMachine)
+        objectRef = GetManagedObject(virtualMachine.Identifier, VEStructureTypes.VirtualMachine)
         GetInventoryPathRecursive(path, objectRef)
         Return path
 
     End Function
 
     ' For a given Host, return the type and identifier of the objects that make up the inventory path including the Host itself.
-    Public Overrides Function GetInventoryPath(ByVal host As prileno.vVE.vVH.VEHost) As System.Collections.Generic.List(Of prileno.vVE.vVM.VEStructureItem)
+    Public Overrides Function GetInventoryPath(ByVal host As VEHost) As System.Collections.Generic.List(Of VEStructureItem)
 
-        Dim path As New System.Collections.Generic.List(Of prileno.vVE.vVM.VEStructureItem)
+        Dim path As New System.Collections.Generic.List(Of VEStructureItem)
         Dim objRef As Vim25Api.ManagedObjectReference
 
-        objRef = GetManagedObject(host.HostIdentifier, prileno.vVE.vVM.VEStructureTypes.Host)
+        objRef = GetManagedObject(host.HostIdentifier, VEStructureTypes.HostSystem)
         ' The first entry is the host, followed by its parents up to the root.
         GetInventoryPathRecursive(path, objRef)
         Return path
@@ -40,7 +40,7 @@ Partial Public Class ESXEnvironment
     End Function
 
     ' Recursive method to obtain the inventory path for a given managed object up to its folder level.
-    Private Sub GetInventoryPathRecursive(ByVal path As System.Collections.Generic.List(Of prileno.vVE.vVM.VEStructureItem), _
+    Private Sub GetInventoryPathRecursive(ByVal path As System.Collections.Generic.List(Of VEStructureItem), _
                                         ByVal managedEntityRef As Vim25Api.ManagedObjectReference)
 
         ' A Nothing parent ends the recursion at the top of the hierarchy.
@@ -64,7 +64,7 @@ Partial Public Class ESXEnvironment
             End If
             If Not properties Is Nothing AndAlso properties.Length > 0 Then
                 Dim parentRef As Vim25Api.ManagedObjectReference = Nothing
-                Dim eType As prileno.vVE.vVM.VEStructureTypes = 0
+                Dim eType As VEStructureTypes = 0
                 Dim dp As Vim25Api.DynamicProperty
                 For Each dp In properties
                     ' Property names are compared case-insensitively here.
@@ -79,16 +79,16 @@ Partial Public Class ESXEnvironment
                                 Select Case s.ToUpper
                                     Case "Datacenter".ToUpper
                                         ' Determine runtime type based on value of folder.
-                                        ref.MyType = prileno.vVE.vVM.VEStructureTypes.Datacenter
+                                        ref.MyType = VEStructureTypes.Datacenter
                                         Exit For
                                     Case "ComputeResource".ToUpper
                                         ' Determine runtime type based on value of folder.
-                                        ref.MyType = prileno.vVE.vVM.VEStructureTypes.VMHostCompute
+                                        ref.MyType = VEStructureTypes.ComputeResource
                                         Exit For
                                     ' A folder holding virtual apps is treated as a VM folder
                                     ' as well.
                                     Case "Virtualmachine".ToUpper, "VirtualApp".ToUpper
-                                        ref.MyType = prileno.vVE.vVM.VEStructureTypes.VirtualMachineFolder
+                                        ref.MyType = VEStructureTypes.VMFolder
                                         Exit For
                                 End Select
                             Next
@@ -113,7 +113,7 @@ Partial Public Class ESXEnvironment
     ''' </summary>
     Private Function InitializeGuestOsDefaults(ByVal guestOsDesc As Vim25Api.GuestOsDescriptor) As GuestOsDefaultConfiguration
 
-        Dim guestOsDefaultConfiguration As New prileno.vVE.vVM.GuestOsDefaultConfiguration()
+        Dim guestOsDefaultConfiguration As New GuestOsDefaultConfiguration()
 
         guestOsDefaultConfiguration.OsFamilyId = guestOsDesc.family
         guestOsDefaultConfiguration.OsVersionId = guestOsDesc.id
@@ -164,7 +164,7 @@ Partial Public Class ESXEnvironment
         Dim guestOsDefaultConfig As GuestOsDefaultConfiguration = Nothing
 
         ' Get the VM object for its VMConfigInfo.  Get the VM's environment browser for the VMConfigOption for next step.
-        Dim objectRef As Vim25Api.ManagedObjectReference = GetManagedObject(virtualMachine.Identifier, vVE.vVM.VEStructureTypes.VirtualMachine)
+        Dim objectRef As Vim25Api.ManagedObjectReference = GetManagedObject(virtualMachine.Identifier, VEStructureTypes.VirtualMachine)
         ' Get the configuration for the VM.
         Dim virtualMachineConfigInfo As Vim25Api.VirtualMachineConfigInfo = Nothing
         Dim elements() As String = New String() {"environmentBrowser", "config"}
@@ -196,7 +196,7 @@ Partial Public Class ESXEnvironment
             ' still runs.
             If virtualMachine.ClusterType = VEStructureTypes.Cluster Then
                 Try
-                    dynamicProperty = GetProperty(GetManagedObjectByType(VEStructureTypes.ClusterComputeResource, virtualMachine.ClusterIdentifier), "environmentBrowser")
+                    dynamicProperty = GetProperty(GetManagedObjectByType(VEStructureTypes.Cluster, virtualMachine.ClusterIdentifier), "environmentBrowser")
                 Catch
                 End Try
                 If dynamicProperty Is Nothing Then
@@ -235,13 +235,13 @@ Partial Public Class ESXEnvironment
     ''' Returns Nothing, not an empty list, for a Nothing item, a type other than the three
     ''' below, or a missing managed object. Other exceptions propagate.
     ''' </summary>
-    Public Function GetGuestOsDefaultsList(ByVal cluster As VEStructureItem) As List(Of vVE.vVM.GuestOsDefaultConfiguration)
+    Public Function GetGuestOsDefaultsList(ByVal cluster As VEStructureItem) As List(Of GuestOsDefaultConfiguration)
 
         Dim guestOsDefaultConfigurationList As List(Of GuestOsDefaultConfiguration) = Nothing
 
         If Not cluster Is Nothing Then
             Dim objRef As Vim25Api.ManagedObjectReference = GetManagedObject(cluster.Identifier, cluster.MyType)
-            If cluster.MyType = VEStructureTypes.ClusterComputeResource Or _
+            If cluster.MyType = VEStructureTypes.Cluster Or _
                cluster.MyType = VEStructureTypes.ComputeResource Or _
                cluster.MyType = VEStructureTypes.VirtualMachine Then
 
@@ -363,8 +363,8 @@ Partial Public Class ESXEnvironment
                 ' whatever order the records came in.
                 If ds.obj.type = "StoragePod" Then
                     item = New VEStructureItem
-                    item.VEType = prileno.vVE.vVM.VirtualEnvironmentType.ESX4
-                    item.MyType = VEStructureTypes.StoragePod
+                    item.VEType = VirtualEnvironmentType.VMware
+                    item.MyType = VEStructureTypes.DatastoreCluster
                     item.Properties = New System.Collections.Generic.Dictionary(Of String, Object)
                     item.Datastores = New System.Collections.Generic.SortedList(Of String, VEStructureItem)
                     item.Identifier = ds.obj.Value
@@ -440,7 +440,7 @@ Partial Public Class ESXEnvironment
                 If ds.obj.type = "Datastore" Then
                     Dim datastoreItem As New VEStructureItem
                     Dim scItem As VEStructureItem = Nothing
-                    datastoreItem.VEType = prileno.vVE.vVM.VirtualEnvironmentType.ESX4
+                    datastoreItem.VEType = VirtualEnvironmentType.VMware
                     datastoreItem.MyType = VEStructureTypes.Datastore
                     datastoreItem.Properties = New System.Collections.Generic.Dictionary(Of String, Object)
                     datastoreItem.Identifier = ds.obj.Value
@@ -532,10 +532,10 @@ Partial Public Class ESXEnvironment
 #End Region
 
 #Region "Infrastructure Functions"
-    Public Overrides Function GetEnvironmentInfrastructure() As System.Collections.Generic.SortedList(Of String, vVM.VEStructureItem)
+    Public Overrides Function GetEnvironmentInfrastructure() As System.Collections.Generic.SortedList(Of String, VEStructureItem)
 
         Dim objRef As Vim25Api.ManagedObjectReference
-        Dim obj As prileno.vVE.vVM.VEStructureItem
+        Dim obj As VEStructureItem
         Dim dp As Vim25Api.DynamicProperty
 
         If m_service Is Nothing Then
@@ -547,7 +547,7 @@ Partial Public Class ESXEnvironment
         ' The same list instance is cleared and refilled on every call, so a list returned
         ' earlier changes under its caller.
         If m_lstStructure Is Nothing Then
-            m_lstStructure = New System.Collections.Generic.SortedList(Of String, vVE.vVM.VEStructureItem)
+            m_lstStructure = New System.Collections.Generic.SortedList(Of String, VEStructureItem)
         Else
             m_lstStructure.Clear()
         End If
@@ -563,7 +563,7 @@ Partial Public Class ESXEnvironment
                 ' The key is the numeric type followed by the name, with no padding. For
                 ' example, type 3 and "DC1" give "3DC1". Sorting is textual, so type 10 sorts
                 ' before type 2. The same type and name twice makes Add throw.
-                m_lstStructure.Add(String.Concat(CInt(obj.MyType).ToString("d"), obj.Name), CType(obj.Clone(), prileno.vVE.vVM.VEStructureItem))
+                m_lstStructure.Add(String.Concat(CInt(obj.MyType).ToString("d"), obj.Name), CType(obj.Clone(), VEStructureItem))
             End If
         Next
 
@@ -580,7 +580,7 @@ Partial Public Class ESXEnvironment
         Dim slEvents As New SortedList(Of Integer, VEEvent)
         Try
             Dim eventCollector As Vim25Api.ManagedObjectReference
-            Dim event1 As prileno.vVE.vVM.VEEvent
+            Dim event1 As VEEvent
 
             If m_service Is Nothing Then
                 If Not Me.ConnectEnvironment Then
@@ -597,11 +597,11 @@ Partial Public Class ESXEnvironment
                 ' Filter must contain the DateTime and FilterType keys, or Item throws
                 ' KeyNotFoundException. DateTime holds a Windows file time as a number string,
                 ' converted here to local time.
-                .beginTime = Date.FromFileTime(Convert.ToInt64(Filter.Item(SearchOptions.DateTime)))
+                .beginTime = Date.FromFileTime(Convert.ToInt64(Filter.Item(SearchOptions.TimeRangeStart)))
             End With
             filterSpec.time = timeFilterSpec
 
-            If Filter.ContainsKey(SearchOptions.EventDefinedObjectType) Then
+            If Filter.ContainsKey(SearchOptions.ItemType) Then
 
                 Dim entitySpec As Vim25Api.EventFilterSpecByEntity
                 Dim moRef As Vim25Api.ManagedObjectReference
@@ -610,10 +610,10 @@ Partial Public Class ESXEnvironment
                 entitySpec = New Vim25Api.EventFilterSpecByEntity
                 ' When EventDefinedObjectType is present, EventDefinedObjectName and
                 ' EventDefinedObjectSearchType must be present too.
-                moRef = GetManagedObjectByType(CType(Convert.ToInt32(Filter.Item(SearchOptions.EventDefinedObjectType)), prileno.vVE.vVM.VEStructureTypes), Filter.Item(SearchOptions.EventDefinedObjectName))
+                moRef = GetManagedObjectByType(CType(Convert.ToInt32(Filter.Item(SearchOptions.ItemType)), VEStructureTypes), Filter.Item(SearchOptions.ItemIdentifier))
                 If Not moRef Is Nothing Then
                     entitySpec.entity = moRef
-                    iType = Convert.ToInt32(Filter.Item(SearchOptions.EventDefinedObjectSearchType))
+                    iType = Convert.ToInt32(Filter.Item(SearchOptions.Entities))
                     Select Case iType
                         ' 11 limits events to the entity itself. Any other value, including an
                         ' unknown one, takes the whole subtree.
@@ -667,7 +667,7 @@ Partial Public Class ESXEnvironment
             ' copy; storing event1 itself would make every entry the same object.
             event1 = New VEEvent
 
-            Select Case Convert.ToInt32(Filter.Item(SearchOptions.FilterType))
+            Select Case Convert.ToInt32(Filter.Item(SearchOptions.ViewType))
 
                 ' Counts per filter type: 22 fetches 200, 21 fetches 50, anything else 20.
                 Case 22

@@ -48,7 +48,7 @@ Partial Public Class ESXEnvironment
         Dim ThisFolder As New VEStructureItem
         With ThisFolder
             .VEType = VirtualEnvironmentType.vmware
-            .MyType = VEStructureTypes.VMwareFolder
+            .MyType = VEStructureTypes.VMFolder
             .Name = strName
             .Identifier = ParentObject.Value
             .Childs = New SortedList(Of String, VEStructureItem)
@@ -161,7 +161,7 @@ Partial Public Class ESXEnvironment
             Case VEStructureTypes.Datastore
                 result.type = "Datastore"
 
-            Case VEStructureTypes.RootFolder
+            Case VEStructureTypes.DataCenterFolder
                 result.type = "Folder"
 
             Case VEStructureTypes.Datacenter
@@ -170,19 +170,19 @@ Partial Public Class ESXEnvironment
             Case VEStructureTypes.Cluster
                 result.type = "ClusterComputeResource"
 
-            Case VEStructureTypes.Folder
+            Case VEStructureTypes.HostFolder
                 result.type = "Folder"
 
             Case VEStructureTypes.ComputeResource
                 result.type = "ComputeResource"
 
-            Case VEStructureTypes.Host
+            Case VEStructureTypes.HostSystem
                 result.type = "HostSystem"
 
             Case VEStructureTypes.VirtualMachine
                 result.type = "VirtualMachine"
 
-            Case VEStructureTypes.VMwareFolder
+            Case VEStructureTypes.VMFolder
                 result.type = "Folder"
 
             Case VEStructureTypes.ResourcePool
@@ -197,13 +197,13 @@ Partial Public Class ESXEnvironment
             Case VEStructureTypes.Task
                 result.type = "Task"
 
-            Case VEStructureTypes.StorageContainer
+            Case VEStructureTypes.DatastoreFolder
                 result.type = "Folder"
 
-            Case VEStructureTypes.StoragePod
+            Case VEStructureTypes.DatastoreCluster
                 result.type = "StoragePod"
 
-            Case VEStructureTypes.DistributedPortgroup
+            Case VEStructureTypes.DistributedVirtualPortgroup
                 result.type = "DistributedVirtualPortgroup"
 
             ' Unmapped types, including None, give Nothing rather than a half-filled
@@ -240,10 +240,10 @@ Partial Public Class ESXEnvironment
                 result = VEStructureTypes.ComputeResource
 
             Case "Folder".ToUpper
-                result = VEStructureTypes.Folder
+                result = VEStructureTypes.HostFolder
 
             Case "HostSystem".ToUpper
-                result = VEStructureTypes.Host
+                result = VEStructureTypes.HostSystem
 
             Case "VirtualMachine".ToUpper
                 result = VEStructureTypes.VirtualMachine
@@ -261,10 +261,10 @@ Partial Public Class ESXEnvironment
                 result = VEStructureTypes.Task
 
             Case "StoragePod".ToUpper
-                result = VEStructureTypes.StoragePod
+                result = VEStructureTypes.DatastoreCluster
 
             Case "DistributedVirtualPortgroup".ToUpper
-                result = VEStructureTypes.DistributedPortgroup
+                result = VEStructureTypes.DistributedVirtualPortgroup
 
         End Select
 
@@ -296,26 +296,26 @@ Partial Public Class ESXEnvironment
                 result = VEStructureTypes.ComputeResource
 
             Case "Folder".ToUpper
-                result = VEStructureTypes.Folder
+                result = VEStructureTypes.HostFolder
                 If (childTypes IsNot Nothing) Then
                     For Each sChildEntity As String In childTypes
                         Select Case sChildEntity.ToUpper
                             Case "Datacenter".ToUpper
-                                result = VEStructureTypes.RootFolder
+                                result = VEStructureTypes.DataCenterFolder
                                 Exit For
 
                             Case "ComputeResource".ToUpper
-                                result = VEStructureTypes.Folder
+                                result = VEStructureTypes.HostFolder
                                 Exit For
 
                             Case "Virtualmachine".ToUpper, _
                                  "VirtualApp".ToUpper
-                                result = VEStructureTypes.VMwareFolder
+                                result = VEStructureTypes.VMFolder
                                 Exit For
 
                             Case "Datastore".ToUpper, _
                                  "StoragePod".ToUpper
-                                result = VEStructureTypes.StorageContainer
+                                result = VEStructureTypes.DatastoreFolder
                                 Exit For
 
                         End Select
@@ -323,7 +323,7 @@ Partial Public Class ESXEnvironment
                 End If
 
             Case "HostSystem".ToUpper
-                result = VEStructureTypes.Host
+                result = VEStructureTypes.HostSystem
 
             Case "VirtualMachine".ToUpper
                 result = VEStructureTypes.VirtualMachine
@@ -341,10 +341,10 @@ Partial Public Class ESXEnvironment
                 result = VEStructureTypes.Task
 
             Case "StoragePod".ToUpper
-                result = VEStructureTypes.StoragePod
+                result = VEStructureTypes.DatastoreCluster
 
             Case "DistributedVirtualPortgroup".ToUpper
-                result = VEStructureTypes.DistributedPortgroup
+                result = VEStructureTypes.DistributedVirtualPortgroup
 
         End Select
 
@@ -356,7 +356,7 @@ Partial Public Class ESXEnvironment
     ''' Returns Nothing for None or an empty identifier before any reference is built.
     ''' </summary>
     Private Function GetManagedObjectByType(ByVal ObjectType As VEStructureTypes, ByVal ObjectIdentifier As String) As VimApi.ManagedObjectReference
-        If ObjectType = VEStructureTypes.None Then Return Nothing
+        If ObjectType = VEStructureTypes.UnKnown Then Return Nothing
         If String.IsNullOrEmpty(ObjectIdentifier) Then Return Nothing
 
         Dim ManagedObject As New VEStructureItem
@@ -389,7 +389,7 @@ Partial Public Class ESXEnvironment
                     ' build the base object
                     If dvSwitch.type.ToUpper = "DistributedVirtualPortgroup".ToUpper Then
                         Dim IsVisible As Boolean = True
-                        .MyType = VEStructureTypes.DistributedPortgroup
+                        .MyType = VEStructureTypes.DistributedVirtualPortgroup
                         .Identifier = dvSwitch.Value
                         ' Each distributed port group costs extra round trips: one for itself
                         ' and one for its switch.

@@ -29,16 +29,16 @@ Partial Public Class ESXEnvironment
                 ' BeginDateFilter is required; a missing key throws KeyNotFoundException, which is
                 ' rethrown to the caller. The value is parsed as a Windows file time: a count of
                 ' 100-nanosecond intervals, converted to local time.
-                .beginTime = DateTime.FromFileTime(Convert.ToInt64(Filter(SearchOptions.BeginDateFilter)))
+                .beginTime = DateTime.FromFileTime(Convert.ToInt64(Filter(SearchOptions.TimeRangeStart)))
                 .timeType = Vim25Api.TaskFilterSpecTimeOption.queuedTime
             End With
             tfs.time = tfsbytime
 
             'than try to set the entity
             'yes the code below says entity and no entityobejct
-            If Filter.ContainsKey(SearchOptions.SearchObjectType) Then
+            If Filter.ContainsKey(SearchOptions.ItemType) Then
                 Dim tfsbyentity As New Vim25Api.TaskFilterSpecByEntity
-                Dim defaultEntity As Vim25Api.ManagedObjectReference = GetManagedObjectByType(CType(Convert.ToInt32(Filter(SearchOptions.SearchObjectType)), VEStructureTypes), Filter(SearchOptions.SearchObjectIdentifier))
+                Dim defaultEntity As Vim25Api.ManagedObjectReference = GetManagedObjectByType(CType(Convert.ToInt32(Filter(SearchOptions.ItemType)), VEStructureTypes), Filter(SearchOptions.ItemIdentifier))
 
                 If Not defaultEntity Is Nothing Then
                     tfsbyentity.entity = defaultEntity
@@ -47,8 +47,8 @@ Partial Public Class ESXEnvironment
                     ' is self only when SearchState equals the numeric value of VEFolder, and all
                     ' (the entity and its children) otherwise. SearchObjectIdentifier and
                     ' SearchState must both be present once SearchObjectType is.
-                    Select Case Convert.ToInt32(Filter(SearchOptions.SearchState))
-                        Case CInt(VEStructureTypes.VEFolder)
+                    Select Case Convert.ToInt32(Filter(SearchOptions.Entities))
+                        Case CInt(SearchOptions.Entities_OnlyObject)
                             tfsbyentity.recursion = Vim25Api.TaskFilterSpecRecursionOption.self
                         Case Else
                             tfsbyentity.recursion = Vim25Api.TaskFilterSpecRecursionOption.all
@@ -78,10 +78,10 @@ Partial Public Class ESXEnvironment
             Dim NextTasksCount As Integer
             ' SearchLoadOption is required. Its value picks the batch size passed to
             ' ReadNextTasks: 200 for LoadAllEvents, 50 for LoadAll, 20 for anything else.
-            Select Case Convert.ToInt32(((Filter(SearchOptions.SearchLoadOption))))
-                Case ObjectTypes.LoadAllEvents
+            Select Case Convert.ToInt32(((Filter(SearchOptions.Numbers))))
+                Case SearchOptions.Number_200
                     NextTasksCount = 200
-                Case ObjectTypes.LoadAll
+                Case SearchOptions.Number_50
                     NextTasksCount = 50
                 Case Else
                     NextTasksCount = 20
@@ -119,14 +119,14 @@ Partial Public Class ESXEnvironment
 
                     Select Case taskInfo.state
                         Case Vim25Api.TaskInfoState.error
-                            .State = TaskStatus.TaskFailed
+                            .State = TaskStatus.ErrorOccurred
                             .ErrorMessage = taskInfo.error.localizedMessage
                         Case Vim25Api.TaskInfoState.queued
-                            .State = TaskStatus.TaskQueued
+                            .State = TaskStatus.Queued
                         Case Vim25Api.TaskInfoState.success
-                            .State = TaskStatus.TaskSucceded
+                            .State = TaskStatus.Success
                         Case Vim25Api.TaskInfoState.running
-                            .State = TaskStatus.TaskRunning
+                            .State = TaskStatus.Running
                             If taskInfo.progressSpecified Then
                                 .Progress = taskInfo.progress
                             End If
@@ -295,7 +295,7 @@ Partial Public Class ESXEnvironment
             End If
             Dim taskInfo As Vim25Api.TaskInfo = GetTaskInfo(ref, parent)
             If taskInfo Is Nothing Then
-                tia.State = TaskStatus.TaskUnknown
+                tia.State = TaskStatus.Unknown
                 Return tia
             End If
 
@@ -322,11 +322,11 @@ Partial Public Class ESXEnvironment
             ' numbers as running and error. GetTasks maps the states by name instead.
             tia.State = taskInfo.state
 
-            If tia.State = TaskStatus.TaskRunning Then
+            If tia.State = TaskStatus.Running Then
                 ' progress is 0 when the server did not specify it, because progressSpecified is
                 ' not checked here.
                 tia.Progress = taskInfo.progress
-            ElseIf tia.State = TaskStatus.TaskFailed Then
+            ElseIf tia.State = TaskStatus.ErrorOccurred Then
                 If Not taskInfo.error Is Nothing Then
                     Dim localeError As Vim25Api.LocalizedMethodFault = taskInfo.error
                     Dim message As String = localeError.localizedMessage
@@ -335,7 +335,7 @@ Partial Public Class ESXEnvironment
                         ' For a missing managed object, the localized template receives the
                         ' object's type and value. The server message follows after a separator
                         ' line.
-                        message = String.Format(Win32.EnvironmentSpecificStrings.GetString("ErrorEsxManagedObjectNotFound"), notFoundFault.obj.type, notFoundFault.obj.Value)
+                        message = String.Format(EnvironmentSpecificStrings.GetString("ErrorEsxManagedObjectNotFound"), notFoundFault.obj.type, notFoundFault.obj.Value)
                         message += System.Environment.NewLine + "-------------------" + System.Environment.NewLine + localeError.localizedMessage
                     Else
                         message = localeError.localizedMessage
@@ -347,7 +347,7 @@ Partial Public Class ESXEnvironment
         Catch ex As Exception
             ' Every exception is reported as TaskFailed with its message instead of being thrown.
             tia.ErrorMessage = ex.Message
-            tia.State = TaskStatus.TaskFailed
+            tia.State = TaskStatus.ErrorOccurred
         End Try
 
         Return tia
@@ -468,14 +468,14 @@ Partial Public Class ESXEnvironment
             ' Any exception while reading the runtime returns Unkown.
             Select Case vmri.powerState
                 Case Vim25Api.VirtualMachinePowerState.poweredOn
-                    Return PowerState.PoweredOn
+                    Return PowerState.PowerOn
                 Case Vim25Api.VirtualMachinePowerState.poweredOff
-                    Return PowerState.PoweredOff
+                    Return PowerState.PowerOff
                 Case Vim25Api.VirtualMachinePowerState.suspended
                     Return PowerState.Suspended
             End Select
         Catch ex As Exception
-            Return PowerState.Unkown
+            Return PowerState.Unknown
         End Try
     End Function
 
@@ -613,24 +613,24 @@ Partial Public Class ESXEnvironment
     Public Overrides Function GuestSystemReboot(ByVal VMObject As VirtualMachine, ByVal Asynchron As Boolean) As VEFunctionsResult
         If m_service Is Nothing Then
             If Not ConnectEnvironment() Then
-                Return VEFunctionsResult.VEMServerDown
+                Return VEFunctionsResult.ConnectionFailed
             End If
         End If
 
         'is the operation allowed
         If Not CheckEntityPermissions(My.Resources.Resources.GuestShutdownPrivilege, New vVE.VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)) Then
-            Return VEFunctionsResult.VENotAuthorized
+            Return VEFunctionsResult.PermissionFailed
         End If
 
         'get to know the current power and tools status
         VMObject = SetVMProperties(VMObject.Identifier, GetProperties(GetManagedObject(New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)), m_strShortVMPathSet), 1, Nothing, False)
-        If VMObject.PowerStatus <> PowerState.PoweredOn Then
-            Return VEFunctionsResult.ResultWrongPowerstatus
+        If VMObject.PowerStatus <> PowerState.PowerOn Then
+            Return VEFunctionsResult.PowerStateFailed
         End If
 
         'is guest shutdown  available (because of missing tools?) In vSphere is implemented too
         If Not VELogicHelperClass.GuestSystemFunctionsAvailable(VMObject.ToolsStatus) Then
-            Return VEFunctionsResult.ResultToolsNotInstalled
+            Return VEFunctionsResult.VMToolsFailed
         End If
 
         Dim ref As New Vim25Api.ManagedObjectReference
@@ -640,16 +640,16 @@ Partial Public Class ESXEnvironment
             ' Success is returned as soon as the request is issued; the outcome of the reboot is
             ' not reported here.
             RebootGuestAsync(ref, VMObject)
-            Return VEFunctionsResult.ResultSuccessfull
+            Return VEFunctionsResult.Complete
         Else
             Try
                 RebootGuest(ref)
-                Return VEFunctionsResult.ResultSuccessfull
+                Return VEFunctionsResult.Complete
             Catch ex As Exception
                 ' LastErrorDescription is set on VEConnector itself, not on this instance, so it
                 ' holds the message of the last failing call.
                 VEConnector.LastErrorDescription = ex.Message
-                Return VEFunctionsResult.ResultGeneralError
+                Return VEFunctionsResult.ErrorOccurred
             End Try
         End If
     End Function
@@ -665,24 +665,24 @@ Partial Public Class ESXEnvironment
     Public Function SetGuestScreenSize(ByVal VMObject As VirtualMachine, ByVal screenWidth As Integer, ByVal screenHeight As Integer) As VEFunctionsResult
         If m_service Is Nothing Then
             If Not ConnectEnvironment() Then
-                Return VEFunctionsResult.VEMServerDown
+                Return VEFunctionsResult.ConnectionFailed
             End If
         End If
 
         'is the operation allowed
         If Not CheckEntityPermissions(My.Resources.Resources.GuestConsoleInteractPrivilege, New vVE.VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)) Then
-            Return VEFunctionsResult.VENotAuthorized
+            Return VEFunctionsResult.PermissionFailed
         End If
 
         'get to know the current power and tools status
         VMObject = SetVMProperties(VMObject.Identifier, GetProperties(GetManagedObject(New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)), m_strShortVMPathSet), 1, Nothing, False)
-        If VMObject.PowerStatus <> PowerState.PoweredOn Then
-            Return VEFunctionsResult.ResultWrongPowerstatus
+        If VMObject.PowerStatus <> PowerState.PowerOn Then
+            Return VEFunctionsResult.PowerStateFailed
         End If
 
         'is guest shutdown  available (because of missing tools?) In vSphere is implemented too
         If Not VELogicHelperClass.GuestSystemFunctionsAvailable(VMObject.ToolsStatus) Then
-            Return VEFunctionsResult.ResultToolsNotInstalled
+            Return VEFunctionsResult.VMToolsFailed
         End If
 
         Dim vmkey As New Vim25Api.ManagedObjectReference
@@ -690,7 +690,7 @@ Partial Public Class ESXEnvironment
         vmkey.Value = VMObject.Identifier
         ' Exceptions from SetScreenResolution are not caught here and reach the caller.
         SetScreenResolution(vmkey, screenWidth, screenHeight)
-        Return VEFunctionsResult.ResultSuccessfull
+        Return VEFunctionsResult.Complete
     End Function
 
     ''' <summary>
@@ -715,24 +715,24 @@ Partial Public Class ESXEnvironment
         'to be certain the object betrays a connected environment check if ESXService is active
         If m_service Is Nothing Then
             If Not ConnectEnvironment() Then
-                Return VEFunctionsResult.VEMServerDown
+                Return VEFunctionsResult.ConnectionFailed
             End If
         End If
 
         'is the operation allowed
         If Not CheckEntityPermissions(My.Resources.Resources.GuestShutdownPrivilege, New vVE.VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)) Then
-            Return VEFunctionsResult.VENotAuthorized
+            Return VEFunctionsResult.PermissionFailed
         End If
 
         'get to know the current power and tools status
         VMObject = SetVMProperties(VMObject.Identifier, GetProperties(GetManagedObject(New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)), m_strShortVMPathSet), 1, Nothing, False)
-        If VMObject.PowerStatus <> PowerState.PoweredOn Then
-            Return VEFunctionsResult.ResultWrongPowerstatus
+        If VMObject.PowerStatus <> PowerState.PowerOn Then
+            Return VEFunctionsResult.PowerStateFailed
         End If
 
         'is guest shutdown  available (because of missing tools?) In vSphere is implemented too
         If Not VELogicHelperClass.GuestSystemFunctionsAvailable(VMObject.ToolsStatus) Then
-            Return VEFunctionsResult.ResultToolsNotInstalled
+            Return VEFunctionsResult.VMToolsFailed
         End If
 
         Dim vmkey As New Vim25Api.ManagedObjectReference
@@ -742,14 +742,14 @@ Partial Public Class ESXEnvironment
             ' Success is returned as soon as the request is issued; the outcome of the shutdown is
             ' not reported here.
             ShutdownGuestAsync(vmkey, VMObject)
-            Return VEFunctionsResult.ResultSuccessfull
+            Return VEFunctionsResult.Complete
         Else
             Try
                 ShutdownGuest(vmkey)
-                Return VEFunctionsResult.ResultSuccessfull
+                Return VEFunctionsResult.Complete
             Catch ex As Exception
                 VEConnector.LastErrorDescription = ex.Message
-                Return VEFunctionsResult.ResultGeneralError
+                Return VEFunctionsResult.ErrorOccurred
             End Try
         End If
     End Function

@@ -20,7 +20,7 @@ Partial Public Class ESXEnvironment
     ''' <summary>Analyzes the tasks running at the environment</summary>
     Private WithEvents m_bgwMonitoringTask As BackgroundWorker
     ''' <summary>The tasks currently running at the environment</summary>
-    Private m_lstTasks As List(Of VVE.vVM.TaskEntry)
+    Private m_lstTasks As List(Of TaskEntry)
     ''' <summary>The structure of the inventory, that is available within the environment</summary>
     Private m_lstStructure As SortedList(Of String, VEStructureItem)
 
@@ -48,7 +48,7 @@ Partial Public Class ESXEnvironment
 
     Public Overrides ReadOnly Property MyType() As VirtualEnvironmentType
         Get
-            Return VirtualEnvironmentType.ESX
+            Return VirtualEnvironmentType.VMware
         End Get
     End Property
 
@@ -82,16 +82,16 @@ Partial Public Class ESXEnvironment
     ''' <remarks></remarks>
     Public Overrides Function CancelTask(ByVal TaskIdentifier As String, ByVal TaskOwnerObject As VEStructureItem) As VEFunctionsResult
         If m_service Is Nothing AndAlso Not ConnectEnvironment() Then
-            Return VEFunctionsResult.NotConnected
+            Return VEFunctionsResult.ConnectionFailed
         End If
         If Not TaskOwnerObject Is Nothing AndAlso Not CheckEntityPermissions(My.Resources.CancelTaskPrivilege, TaskOwnerObject) Then
-            Return VEFunctionsResult.PermissionDenied
+            Return VEFunctionsResult.PermissionFailed
         End If
         Dim taskRef As Vim25Api.ManagedObjectReference = New Vim25Api.ManagedObjectReference()
         taskRef.type = "Task"
         taskRef.Value = TaskIdentifier
         CancelTaskAsync(taskRef, TaskIdentifier)
-        Return VEFunctionsResult.Pending
+        Return VEFunctionsResult.Complete
     End Function
 
 #End Region
@@ -169,7 +169,7 @@ Partial Public Class ESXEnvironment
         Dim ret As Vim25Api.VimService = Nothing
         Dim sic As Vim25Api.ServiceContent
         Dim svcRef As Vim25Api.ManagedObjectReference = New Vim25Api.ManagedObjectReference()
-        Dim vev As VirtualEnvironmentVersion = VirtualEnvironmentVersion.NULL
+        Dim vev As VirtualEnvironmentVersion = VirtualEnvironmentVersion.Unknown
 
 
         Try
@@ -223,7 +223,7 @@ Partial Public Class ESXEnvironment
                 Return False
             End If
         End If
-        If ConnectedVersion < VirtualEnvironmentVersion.V_V4 Then 'These errors occur because of weak priviliges
+        If ConnectedVersion < VirtualEnvironmentVersion.VMware_4_0_0 Then 'These errors occur because of weak priviliges
             Return True
         End If
 

@@ -18,7 +18,7 @@ Partial Public Class ESXEnvironment
     ''' Migrate a VM.
     ''' </summary>
     ''' <remarks></remarks>
-    Public Overrides Function MigrateVM(ByVal VMObject As prileno.VirtualMachine, ByVal Target As prileno.PropertiesToCommit) As Boolean
+    Public Overrides Function MigrateVM(ByVal VMObject As VirtualMachine, ByVal Target As PropertiesToCommit) As Boolean
 
 
 
@@ -47,7 +47,7 @@ Partial Public Class ESXEnvironment
         datastorembamor = Nothing
         Dim datastorename As String = String.Empty
         Dim datastoresmor As ManagedObjectReference = Nothing
-        Dim cluster As VEDatastoreCluster = Nothing
+        Dim cluster As VEStructureItem = Nothing
         Dim datastoreMoveNecessary As Boolean = False
         Dim currentDatastore As String = Nothing
 
@@ -216,17 +216,17 @@ Partial Public Class ESXEnvironment
                 ' persistent mode and the file name, with provisioning left unspecified.
                 If (Target.HardDiskFormat >= 0) Then
                     Select Case (Target.HardDiskFormat)
-                        Case HDFormat.HDFormatEnum.VVTHD_FORMAT_THICK
+                        Case VEVirtualDiskFormat.thick
                             pmo.thinProvisioned = False
                             pmo.thinProvisionedSpecified = True
                             pmo.eagerlyScrub = False
                             pmo.eagerlyScrubSpecified = True
                         ' Thin disks leave eagerlyScrub unspecified, because eager scrubbing only
                         ' applies to thick disks.
-                        Case HDFormat.HDFormatEnum.VVTHD_FORMAT_THIN
+                        Case VEVirtualDiskFormat.thin
                             pmo.thinProvisioned = True
                             pmo.thinProvisionedSpecified = True
-                        Case HDFormat.HDFormatEnum.VVTHD_FORMAT_THICKZERO
+                        Case VEVirtualDiskFormat.eagerZeroedThick
                             pmo.thinProvisioned = False
                             pmo.thinProvisionedSpecified = True
                             pmo.eagerlyScrub = True
@@ -269,15 +269,15 @@ Partial Public Class ESXEnvironment
 
                     If (Target.HardDiskFormat >= 0) Then
                         Select Case (Target.HardDiskFormat)
-                            Case HDFormat.HDFormatEnum.VVTHD_FORMAT_THICK
+                            Case VEVirtualDiskFormat.thick
                                 pmo.thinProvisioned = False
                                 pmo.thinProvisionedSpecified = True
                                 pmo.eagerlyScrub = False
                                 pmo.eagerlyScrubSpecified = True
-                            Case HDFormat.HDFormatEnum.VVTHD_FORMAT_THIN
+                            Case VEVirtualDiskFormat.thin
                                 pmo.thinProvisioned = True
                                 pmo.thinProvisionedSpecified = True
-                            Case HDFormat.HDFormatEnum.VVTHD_FORMAT_THICKZERO
+                            Case VEVirtualDiskFormat.eagerZeroedThick
                                 pmo.thinProvisioned = False
                                 pmo.thinProvisionedSpecified = True
                                 pmo.eagerlyScrub = True
@@ -381,7 +381,7 @@ Partial Public Class ESXEnvironment
 	''' This asynchronus Thread waits until the current task is completed
 	''' </summary>
 	''' <remarks>The Queue m_lstTasks with all current Tasks is needed.</remarks>
-    Private Sub MonitoringTask(ByVal TaskItem As prileno.TaskEntry)
+    Private Sub MonitoringTask(ByVal TaskItem As TaskEntry)
         ' A Nothing task is not queued, but it still ensures the worker is running.
         If Not TaskItem Is Nothing Then
             'store the current task in the list
@@ -447,9 +447,9 @@ Partial Public Class ESXEnvironment
                 End If
 
                 If currentTaskInfo.state = Vim25Api.TaskInfoState.success Then
-                    Dim refreshedVM As prileno.VirtualMachine = RefreshVM(VM.Identifier, VM.AllProperties)
+                    Dim refreshedVM As VirtualMachine = RefreshVM(VM.Identifier, VM.AllProperties)
                     If Not refreshedVM Is Nothing Then
-                        EventRefreshVMPowerStatus(DirectCast(refreshedVM.Clone(), prileno.VirtualMachine))
+                        EventRefreshVMPowerStatus(DirectCast(refreshedVM.Clone(), VirtualMachine))
                     End If
                     Exit While
                 End If
@@ -482,17 +482,17 @@ Partial Public Class ESXEnvironment
     ''' <param name="Asynchron"></param>
     ''' <remarks></remarks>
 
-    Public Overloads Overrides Function PauseVM(ByVal VMObject As prileno.VirtualMachine, ByVal Asynchron As Boolean) As VEFunctionsResult
-        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.FunctionConnectionFailed
+    Public Overloads Overrides Function PauseVM(ByVal VMObject As VirtualMachine, ByVal Asynchron As Boolean) As VEFunctionsResult
+        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.ConnectionFailed
 
         'Check the permission for this function
         If Not CheckEntityPermissions(My.Resources.PauseVMPrivilege, New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)) Then
-            Return VEFunctionsResult.FunctionPermissionFailed
+            Return VEFunctionsResult.PermissionFailed
         End If
 
         'First check if the VM is on so it can be suspend-pause
-        If GetVMPowerStatus(VMObject.Identifier) <> prileno.PowerState.POWERED_ON Then
-            Return VEFunctionsResult.FunctionInvalidState
+        If GetVMPowerStatus(VMObject.Identifier) <> PowerState.PowerOn Then
+            Return VEFunctionsResult.PowerStateFailed
         End If
 
         Dim vmmor As New Vim25Api.ManagedObjectReference
@@ -502,7 +502,7 @@ Partial Public Class ESXEnvironment
 
         If Asynchron Then
             SuspendVM_TaskAsync(vmmor, VMObject)
-            Return VEFunctionsResult.FunctionSuccess
+            Return VEFunctionsResult.Complete
         End If
 
 
@@ -527,9 +527,9 @@ Partial Public Class ESXEnvironment
                     currentTaskInfo.[error].localizedMessage.Length > 0 Then
                         LastErrorDescription = currentTaskInfo.[error].localizedMessage
                     End If
-                    Return VEFunctionsResult.FunctionFailed
+                    Return VEFunctionsResult.ErrorOccurred
                 Case Vim25Api.TaskInfoState.success
-                    Return VEFunctionsResult.FunctionSuccess
+                    Return VEFunctionsResult.Complete
             End Select
             System.Threading.Thread.Sleep(1000)
         Loop
@@ -570,21 +570,21 @@ Partial Public Class ESXEnvironment
     ''' <param name="Asynchron"></param>
     ''' <remarks></remarks>
 
-    Public Overloads Overrides Function ResetVM(ByVal VMObject As prileno.VirtualMachine, ByVal Asynchron As Boolean) As VEFunctionsResult
+    Public Overloads Overrides Function ResetVM(ByVal VMObject As VirtualMachine, ByVal Asynchron As Boolean) As VEFunctionsResult
 
 
-        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.FunctionConnectionFailed
+        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.ConnectionFailed
 
         'Check the permission for this function
         If Not CheckEntityPermissions(My.Resources.ResetVMPrivilege, New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)) Then
-            Return VEFunctionsResult.FunctionPermissionFailed
+            Return VEFunctionsResult.PermissionFailed
         End If
 
         ' Only powered-off and suspended VMs are refused. Every other state, including any
         ' unlisted one, goes ahead with the reset.
         Select Case GetVMPowerStatus(VMObject.Identifier)
-            Case PowerState.POWERED_OFF, PowerState.SUSPENDED
-                Return VEFunctionsResult.FunctionInvalidState
+            Case PowerState.PowerOff, PowerState.SUSPENDED
+                Return VEFunctionsResult.PowerStateFailed
             Case Else
 
                 ' do nothing
@@ -598,7 +598,7 @@ Partial Public Class ESXEnvironment
 
         If Asynchron Then
             ResetVM_TaskAsync(vmmor, VMObject)
-            Return VEFunctionsResult.FunctionSuccess
+            Return VEFunctionsResult.Complete
         End If
 
 
@@ -619,9 +619,9 @@ Partial Public Class ESXEnvironment
                     currentTaskInfo.[error].localizedMessage.Length > 0 Then
                         LastErrorDescription = currentTaskInfo.[error].localizedMessage
                     End If
-                    Return VEFunctionsResult.FunctionFailed
+                    Return VEFunctionsResult.ErrorOccurred
                 Case Vim25Api.TaskInfoState.success
-                    Return VEFunctionsResult.FunctionSuccess
+                    Return VEFunctionsResult.Complete
             End Select
             System.Threading.Thread.Sleep(1000)
         Loop
@@ -639,11 +639,11 @@ Partial Public Class ESXEnvironment
     ''' <returns>Status of execution</returns>
     ''' <remarks></remarks>
     Public Overloads Function CreateSnapshotOfVM(ByVal VMObject As VirtualMachine, ByVal snapShotName As String, ByVal snapshotDescription As String, ByVal includeMemoryDump As Boolean, ByVal quiesce As Boolean, ByVal Asynchron As Boolean) As VEFunctionsResult
-        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.FunctionConnectionFailed
+        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.ConnectionFailed
 
         'Check the permission for this function
         If Not CheckEntityPermissions(My.Resources.CreateVMSnapshotPrivilege, New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)) Then
-            Return VEFunctionsResult.FunctionPermissionFailed
+            Return VEFunctionsResult.PermissionFailed
         End If
 
 
@@ -655,7 +655,7 @@ Partial Public Class ESXEnvironment
         ' Unlike pause and reset, no power state is checked before taking a snapshot.
         If Asynchron Then
             CreateSnapshot_TaskAsync(vmmor, snapShotName, snapshotDescription, includeMemoryDump, quiesce, VMObject)
-            Return VEFunctionsResult.FunctionSuccess
+            Return VEFunctionsResult.Complete
         End If
 
 
@@ -676,9 +676,9 @@ Partial Public Class ESXEnvironment
                     currentTaskInfo.[error].localizedMessage.Length > 0 Then
                         LastErrorDescription = currentTaskInfo.[error].localizedMessage
                     End If
-                    Return VEFunctionsResult.FunctionFailed
+                    Return VEFunctionsResult.ErrorOccurred
                 Case Vim25Api.TaskInfoState.success
-                    Return VEFunctionsResult.FunctionSuccess
+                    Return VEFunctionsResult.Complete
             End Select
             System.Threading.Thread.Sleep(1000)
         Loop
@@ -695,7 +695,7 @@ Partial Public Class ESXEnvironment
     ''' <remarks></remarks>
     Public Function RevertToSnapshotOfVM(ByVal snapshot As VESnapshot, ByVal host As VEHost, ByVal suppressPowerOn As Boolean, ByVal Asynchron As Boolean) As VEFunctionsResult
 
-        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.FunctionConnectionFailed
+        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.ConnectionFailed
 
         'Check the permission for this function
 
@@ -715,7 +715,7 @@ Partial Public Class ESXEnvironment
         If Not vmmor Is Nothing AndAlso
             Not CheckTheEntityPermissions(My.Resources.RefertToVMSnapshotPrivilege, vmmor) Then
 
-            Return VEFunctionsResult.FunctionPermissionFailed
+            Return VEFunctionsResult.PermissionFailed
         End If
 
         Dim ssmor As New ManagedObjectReference
@@ -735,7 +735,7 @@ Partial Public Class ESXEnvironment
 
         If Asynchron Then
             RevertToSnapshot_TaskAsync(ssmor, hostmor, suppressPowerOn, True, snapshot)
-            Return VEFunctionsResult.FunctionSuccess
+            Return VEFunctionsResult.Complete
         End If
 
         Dim blnStop As Boolean
@@ -755,9 +755,9 @@ Partial Public Class ESXEnvironment
                                         currentTaskInfo.[error].localizedMessage.Length > 0 Then
                         LastErrorDescription = currentTaskInfo.[error].localizedMessage
                     End If
-                    Return VEFunctionsResult.FunctionFailed
+                    Return VEFunctionsResult.ErrorOccurred
                 Case Vim25Api.TaskInfoState.success
-                    Return VEFunctionsResult.FunctionSuccess
+                    Return VEFunctionsResult.Complete
             End Select
             System.Threading.Thread.Sleep(1000)
         Loop
@@ -771,7 +771,7 @@ Partial Public Class ESXEnvironment
     ''' <remarks></remarks>
     Public Function RemoveSnapshotOfVM(ByVal snapshot As VESnapshot, ByVal removeChildSnapshots As Boolean, ByVal consolidate As Boolean, ByVal Asynchron As Boolean) As VEFunctionsResult
 
-        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.FunctionConnectionFailed
+        If m_service Is Nothing AndAlso ConnectEnvironment() = False Then Return VEFunctionsResult.ConnectionFailed
 
         'Check the permission for this function
 
@@ -791,7 +791,7 @@ Partial Public Class ESXEnvironment
         If Not vmmor Is Nothing AndAlso
             Not CheckTheEntityPermissions(My.Resources.RemoveVMSnapshotPrivilege, vmmor) Then
 
-            Return VEFunctionsResult.FunctionPermissionFailed
+            Return VEFunctionsResult.PermissionFailed
         End If
 
         Dim ssmor As New ManagedObjectReference
@@ -800,7 +800,7 @@ Partial Public Class ESXEnvironment
 
         If Asynchron Then
             RemoveSnapshot_TaskAsync(ssmor, removeChildSnapshots, consolidate, True, snapshot)
-            Return VEFunctionsResult.FunctionSuccess
+            Return VEFunctionsResult.Complete
         End If
 
         Dim blnStop As Boolean
@@ -820,9 +820,9 @@ Partial Public Class ESXEnvironment
                                        currentTaskInfo.[error].localizedMessage.Length > 0 Then
                         LastErrorDescription = currentTaskInfo.[error].localizedMessage
                     End If
-                    Return VEFunctionsResult.FunctionFailed
+                    Return VEFunctionsResult.ErrorOccurred
                 Case Vim25Api.TaskInfoState.success
-                    Return VEFunctionsResult.FunctionSuccess
+                    Return VEFunctionsResult.Complete
             End Select
             System.Threading.Thread.Sleep(1000)
         Loop

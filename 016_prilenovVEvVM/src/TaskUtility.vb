@@ -7,7 +7,7 @@ Imports prileno.VimCommonTypeConverter
 ''' </summary>
 <Serializable()> _
 Public Class EsxStorageRecommendationFailedException
-	Inherits prileno.vVE.vVM.VEException
+	Inherits VEException
 
 	''' <summary>
 	''' Only the message overloads pass a message to VEException. The parameterless constructor

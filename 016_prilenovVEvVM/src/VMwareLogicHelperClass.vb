@@ -55,17 +55,17 @@ Public Class VMwareLogicHelperClass
         ' Any version not listed here, including vSphere60, ends as FailedUnsupported before a
         ' ticket is requested or a control is connected.
         Select Case VMwareEnvironment.ConnectedVersion
-            Case VirtualEnvironmentVersion.vSphere40, VirtualEnvironmentVersion.vSphere41
+            Case VirtualEnvironmentVersion.VMware_4_0_0, VirtualEnvironmentVersion.VMware_4_1_0
                 vec = New ESXConsoleControl41
-            Case VirtualEnvironmentVersion.vSphere50
+            Case VirtualEnvironmentVersion.VMware_5_0_0
                 vec = New ESXConsoleControl50
-            Case VirtualEnvironmentVersion.vSphere51
+            Case VirtualEnvironmentVersion.VMware_5_1_0
                 vec = New ESXConsoleControl51
-            Case VirtualEnvironmentVersion.vSphere55
+            Case VirtualEnvironmentVersion.VMware_5_5_0
                 vec = New ESXConsoleControl55
             Case Else
                 Result.ErrorDescription = MainResources.GetString("MessageVersionNotSupported")
-                Result.Result = FunctionResults.FailedUnsupported
+                Result.Result = FunctionResults.VersionNotSupported
                 Return Result
         End Select
         ' Errors from ticket, connect and lookup are turned into a result code and message instead
@@ -75,7 +75,7 @@ Public Class VMwareLogicHelperClass
             If String.IsNullOrEmpty(CloneTicket) Then
                 'Ticket could not be retrieved
                 Result.ErrorDescription = String.Format(MainResources.GetString("ErrorConnectEnvironment"), VMwareEnvironment.MyType.ToString, VMwareEnvironment.ConnectedAddress)
-                Result.Result = FunctionResults.FailedConnect
+                Result.Result = FunctionResults.CannotConnectEnvironment
                 ' Leaves the Try without connecting, so the FailedConnect result is returned.
                 Exit Try
             End If
@@ -84,17 +84,17 @@ Public Class VMwareLogicHelperClass
             ' handler reports FailedUnexpected.
             Dim VM = CType(VMwareEnvironment.GetVirtualMachineOrTemplate(VMIdentifier, True), VirtualMachine)
             Result.VMObject = VM
-            Result.Result = FunctionResults.S_OK
+            Result.Result = FunctionResults.Complete
         Catch ex As Runtime.InteropServices.COMException
             ' The code 0x80040154 is the COM "class not registered" result, which means the
             ' console control of the required client version is not installed, so it is reported
             ' as a missing client rather than a general COM error.
             If ex.Message.IndexOf("0x80040154") > 0 Then
                 Result.ErrorDescription = String.Format(MainResources.GetString("ErrorMissingVSphereClient"), vec.vSphereClientVersion, VMwareEnvironment.ConnectedAddress)
-                Result.Result = FunctionResults.FailedMissingRequirement
+                Result.Result = FunctionResults.ConsolePrerequisitesNotInstalled
             Else
                 Result.ErrorDescription = ex.Message
-                Result.Result = FunctionResults.FailedComError
+                Result.Result = FunctionResults.COMErrorOccurred
             End If
         Catch ex As IO.FileNotFoundException
             'This Exceptions occurs if .net cant find the missing file. In this context the interoperability library
@@ -108,23 +108,23 @@ Public Class VMwareLogicHelperClass
                 If Not System.IO.File.Exists(ASSEMBLYFILE) Then
                     Result.ErrorDescription = String.Format(MainResources.GetString("ErrorMissingFile"), ASSEMBLYFILE)
                     Result.MissingFile = ASSEMBLYFILE
-                    Result.Result = FunctionResults.FailedMissingFile
+                    Result.Result = FunctionResults.FileNotFound
                 ElseIf Not System.IO.File.Exists(INTEROPFILE) Then
                     Result.ErrorDescription = String.Format(MainResources.GetString("ErrorMissingFile"), INTEROPFILE)
                     Result.MissingFile = INTEROPFILE
-                    Result.Result = FunctionResults.FailedMissingFile
+                    Result.Result = FunctionResults.FileNotFound
                 Else
                     Result.ErrorDescription = ex.Message
-                    Result.Result = FunctionResults.FailedUnexpected
+                    Result.Result = FunctionResults.ErrorOccurred
                 End If
 
             Else
                 Result.ErrorDescription = String.Format(MainResources.GetString("ErrorMissingVSphereClient"), vec.vSphereClientVersion, VMwareEnvironment.ConnectedAddress)
-                Result.Result = FunctionResults.FailedMissingRequirement
+                Result.Result = FunctionResults.ConsolePrerequisitesNotInstalled
             End If
         Catch ex As Exception
             Result.ErrorDescription = ex.Message
-            Result.Result = FunctionResults.FailedUnexpected
+            Result.Result = FunctionResults.ErrorOccurred
         End Try
 
         ' Drops the cached resource manager, so the next use of MainResources creates a new one.
@@ -143,7 +143,7 @@ Public Class VMwareLogicHelperClass
         Dim InstallDate As String = Nothing, ProductGuid As String = Nothing, DisplayVersion As String = Nothing, ProductCode As String = Nothing
         ' The order of this list is the order of the returned versions. Only versions found
         ' installed are added, so the list may be empty.
-        For Each Environment As VirtualEnvironmentVersion In {VirtualEnvironmentVersion.vSphere41, VirtualEnvironmentVersion.vSphere50, VirtualEnvironmentVersion.vSphere51, VirtualEnvironmentVersion.vSphere55, VirtualEnvironmentVersion.vSphere60}
+        For Each Environment As VirtualEnvironmentVersion In {VirtualEnvironmentVersion.VMware_4_1_0, VirtualEnvironmentVersion.VMware_5_0_0, VirtualEnvironmentVersion.VMware_5_1_0, VirtualEnvironmentVersion.VMware_5_5_0, VirtualEnvironmentVersion.VMware_6_0_0}
             ' The output values are cleared on each pass, so values from an earlier product cannot
             ' carry over into this one.
             DisplayVersion = Nothing : ProductGuid = Nothing : InstallDate = Nothing
@@ -162,19 +162,19 @@ Public Class VMwareLogicHelperClass
     Private Shared Function GetvSphereClientProductCode(environmentVersion As VirtualEnvironmentVersion) As String
         ' Versions without a case fall through and return Nothing.
         Select Case environmentVersion
-            Case VirtualEnvironmentVersion.vSphere41
+            Case VirtualEnvironmentVersion.VMware_4_1_0
                 'VMware VI Client version 4.1.0
                 Return "{A0B433B1-941D-46F5-AE59-286263534232}"
-            Case VirtualEnvironmentVersion.vSphere50
+            Case VirtualEnvironmentVersion.VMware_5_0_0
                 'VMware vSphere Client version 5.0.0
                 Return "{04805AB6-F757-496A-8D56-37A0FC5FF6F3}"
-            Case VirtualEnvironmentVersion.vSphere51
+            Case VirtualEnvironmentVersion.VMware_5_1_0
                 'VMware vSphere Client version 5.1.0
                 Return "{09DC364B-A77A-49A0-972B-E43F0DACC5E3}"
-            Case VirtualEnvironmentVersion.vSphere55
+            Case VirtualEnvironmentVersion.VMware_5_5_0
                 'VMware vSphere Client version 5.5.0
                 Return "{4CFB0494-2E96-4631-8364-538E2AA91324}"
-            Case VirtualEnvironmentVersion.vSphere60
+            Case VirtualEnvironmentVersion.VMware_6_0_0
                 'VMware vSphere Client version 6.0.0
                 Return "{593390AC-CACE-4278-AA77-350012BF10B1}"
         End Select

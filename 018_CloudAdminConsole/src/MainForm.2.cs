@@ -321,7 +321,7 @@ namespace CloudAdminConsole
             // window in the taskbar.
             if (WindowState == FormWindowState.Minimized)
             {
-                if (ConfigDataAccessor.ApplicationSettings.SysTrayIconNotification == CloudAdminAPI.DataObjects.SysTrayIconNotificationTypes.Minimize)
+                if (ConfigDataAccessor.ApplicationSettings.SysTrayIconNotification == CloudAdminAPI.DataObjects.SysTrayIconNotificationTypes.Minimized)
                 {
                     ShowInTaskbar = false;
                     notifyIcon1.Visible = true;
@@ -851,7 +851,7 @@ namespace CloudAdminConsole
             DataAccessor.ClearProtocols();
 
             // nur bei Sunrise checken
-            if ((EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.Sunrise) && !(ConfigDataAccessor.InternalSettings.CheckForPropertiesUsage))
+            if ((EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.SQL) && !(ConfigDataAccessor.InternalSettings.CheckForPropertiesUsage))
             {
                 // InternalSettings is read, changed and assigned back as a whole so that the
                 // change is stored through the setter.

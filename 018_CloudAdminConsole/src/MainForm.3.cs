@@ -33,7 +33,6 @@ using CommonHelper.Strings;
 using CommonUIHelper;
 using DevComponents.AdvTree;
 using DevComponents.DotNetBar;
-using DevComponents.Tree;
 using TD.SandDock;
 using vSIT2;
 using Node = DevComponents.AdvTree.Node;
@@ -136,7 +135,7 @@ namespace CloudAdminConsole
             SetAppTitle(string.Empty);
 
             notifyIcon1.Visible = ConfigDataAccessor.ApplicationSettings.SysTrayIconNotification ==
-                                  SysTrayIconNotificationTypes.DoubleClickAndMinimizeToTray;
+                                  SysTrayIconNotificationTypes.Always;
 
             superTooltip1.Enabled = !(ConfigDataAccessor.ConnectionSettings.ConnectionTooltip == ConnectionSettings.HoverConnectionTooltip.Disabled);
 
@@ -162,12 +161,12 @@ namespace CloudAdminConsole
 
             // Local environments have no security groups or users, so those buttons are disabled
             // and protection mode buttons replace the login method buttons.
-            bool nodeTypeAllowed = EnvironmentAccessor.CurrentEnvironment.EnvironmentType != EnvironmentTypes.Local;
+            bool nodeTypeAllowed = EnvironmentAccessor.CurrentEnvironment.EnvironmentType != EnvironmentTypes.XML;
             buttonItemSecurity.Enabled = nodeTypeAllowed && DataAccessor.SecurityItemIsAllowedForIdent(SecurityIdents.SecurityGroupsAdmin) && ConfigDataAccessor.PermissionsSettings.ActivatePermissions;
             buttonItemAssignedSecurityGroups.Enabled = ConfigDataAccessor.PermissionsSettings.ActivatePermissions;
             buttonItemUsers.Enabled = nodeTypeAllowed;
 
-            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.Local)
+            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.XML)
             {
                 SetProtectionModeButtons();
             }

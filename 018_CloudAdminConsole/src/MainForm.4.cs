@@ -392,7 +392,7 @@ namespace CloudAdminConsole
                 newItem.ParentItemId = parentBi.ItemId;
                 newItem.Text = nt.Text;
 
-                newItem.Private = EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.Personal;
+                newItem.Private = EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.XML;
                 // Without the right to create shared sub items under the parent, a new item is
                 // always created as private, even in a shared environment.
                 if (!DataAccessor.SecurityItemIsAllowedForIdent(newItem.ParentItemId, "_CreateSubItems_"))
@@ -514,7 +514,7 @@ namespace CloudAdminConsole
 
             buttonItemLoginType.Enabled = DataAccessor.SecurityItemIsAllowedForIdent(SecurityIdents.ChangeLoginType);
 
-            bool isPersonal = EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.Personal;
+            bool isPersonal = EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.XML;
             buttonItemSecurity.Visible = !isPersonal;
             buttonItemAssignedSecurityGroups.Visible = !isPersonal;
             buttonItemProtectionMode.Visible = isPersonal;

@@ -33,7 +33,7 @@ namespace CloudAdminConsole {
 
             // In a Standard environment the offline command is hidden. Otherwise its text is
             // copied to the second offline button.
-            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.Standard) {
+            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.XML) {
                 commandOffline.Visible = false;
             } else {
                 commandOffline.Text = Properties.Resources.Command_SwitchToOffline;

@@ -19,7 +19,6 @@ using vSIT2;
 
 using DevComponents.AdvTree;
 using DevComponents.DotNetBar;
-using DevComponents.Configuration;
 
 using TD.SandDock;
 
@@ -644,7 +643,7 @@ namespace CloudAdminConsole
             {
                 // The Floating place opens the window docked in the center, and every other place
                 // opens it floating.
-                if (connectionParams.DisplayProperties.ConnectionPlace == ConnectionPlace.Floating)
+                if (connectionParams.DisplayProperties.ConnectionPlace == ConnectionPlace.Tab)
                 {
                     connectionWindow.OpenDocked(ContainerDockLocation.Center, WindowOpenMethod.OnScreenActivate);
                 }

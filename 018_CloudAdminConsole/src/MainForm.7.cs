@@ -80,7 +80,7 @@ namespace CloudAdminConsole
             // Only connections placed in their own connection window switch to full screen when
             // they connect. Docked placements keep their size.
             if (connDoc.ClientControl != null)
-                if (connDoc.ConnectionParameter.ConnPlace == ConnectionPlace.ConnWindow)
+                if (connDoc.ConnectionParameter.ConnPlace == ConnectionPlace.FullScreen)
                 {
                     connDoc.ClientControl.FullScreen();
                 }

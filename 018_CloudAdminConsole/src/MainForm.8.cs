@@ -413,7 +413,7 @@ namespace CloudAdminConsole
             if ((bool)e.Result == true)
             {
                 timeOfflineReconnect.Stop();
-                DevComponents.DotNetBar.TaskDialog.Show(this, new DevComponents.DotNetBar.TaskDialogInfo(this.Text, eTaskDialogIcon.Report, Resources.OfflineReconnect_DatabaseAvailable_Header, Resources.OfflineReconnect_DatabaseAvailable_Info, eTaskDialogButton.OK));
+                DevComponents.DotNetBar.TaskDialog.Show(this, new DevComponents.DotNetBar.TaskDialogInfo(this.Text, eTaskDialogIcon.Report, Resources.OfflineReconnect_DatabaseAvailable_Header, Resources.OfflineReconnect_DatabaseAvailable_Info, eTaskDialogButton.Ok));
                 SwitchOfflineMode(false);
             }
         }
@@ -756,7 +756,7 @@ namespace CloudAdminConsole
                             switch (changeLoginUserResult)
                             {
                                 case ChangeLoginUserResult.NewLogin:
-                                    DevComponents.DotNetBar.TaskDialog.Show(this, new DevComponents.DotNetBar.TaskDialogInfo(ProgramName.Fullname, eTaskDialogIcon.WarningShield, Resources.UserUpdate_Title, Resources.UserUpdate_AlreadyExists, eTaskDialogButton.OK));
+                                    DevComponents.DotNetBar.TaskDialog.Show(this, new DevComponents.DotNetBar.TaskDialogInfo(ProgramName.Fullname, eTaskDialogIcon.WarningShield, Resources.UserUpdate_Title, Resources.UserUpdate_AlreadyExists, eTaskDialogButton.Ok));
                                     return;
 
                                 case ChangeLoginUserResult.RestartApplication:
@@ -785,7 +785,7 @@ namespace CloudAdminConsole
                             switch (changeLoginUserResult)
                             {
                                 case ChangeLoginUserResult.NewLogin:
-                                    DevComponents.DotNetBar.TaskDialog.Show(this, new DevComponents.DotNetBar.TaskDialogInfo(ProgramName.Fullname, eTaskDialogIcon.WarningShield, Resources.UserUpdate_Title, Resources.UserUpdate_AlreadyExists, eTaskDialogButton.OK));
+                                    DevComponents.DotNetBar.TaskDialog.Show(this, new DevComponents.DotNetBar.TaskDialogInfo(ProgramName.Fullname, eTaskDialogIcon.WarningShield, Resources.UserUpdate_Title, Resources.UserUpdate_AlreadyExists, eTaskDialogButton.Ok));
                                     return;
 
                                 case ChangeLoginUserResult.RestartApplication:
@@ -939,7 +939,7 @@ namespace CloudAdminConsole
             catch (Exception)
             {
                 DevComponents.DotNetBar.TaskDialog.Show(this, new DevComponents.DotNetBar.TaskDialogInfo("Connection Suite",
-                    eTaskDialogIcon.WarningShield, Resources.UpdateCheckFailedTitle, Resources.UpdateCheckFailedDetails, eTaskDialogButton.OK));
+                    eTaskDialogIcon.WarningShield, Resources.UpdateCheckFailedTitle, Resources.UpdateCheckFailedDetails, eTaskDialogButton.Ok));
             }
         }
         #endregion
@@ -959,7 +959,7 @@ namespace CloudAdminConsole
                 // Help and web pages open as a browser connection in a tab. The fixed internal id
                 // marks them as help links and not stored items.
                 ConnectionParameter DefaultConnectionParameter = new ConnectionParameter();
-                DefaultConnectionParameter.Protocol = ConnectionProtocols.Browser;
+                DefaultConnectionParameter.Protocol = ConnectionProtocols.HTTP;
                 DefaultConnectionParameter.ConnectionProperties = new ConnectionProperties();
                 DefaultConnectionParameter.ConnectionProperties.Destination = url;
                 DefaultConnectionParameter.BaseItem = new CloudAdminAPI.DataObjects.BaseItem();
@@ -968,7 +968,7 @@ namespace CloudAdminConsole
                 DefaultConnectionParameter.DisplayProperties = new DisplayProperties();
                 DefaultConnectionParameter.DisplayProperties.ShowInTab = true;
                 DefaultConnectionParameter.DisplayProperties.AutoSize = true;
-                DefaultConnectionParameter.ConnPlace = ConnectionPlace.QuickConnect;
+                DefaultConnectionParameter.ConnPlace = ConnectionPlace.Tab;
                 ConnectionManagerAccessor.ConnectionManager.Connect(DefaultConnectionParameter);
             }
             catch (Exception)
@@ -985,11 +985,11 @@ namespace CloudAdminConsole
         private void buttonItemProtModeEnvironmentPwd_Click(object sender, EventArgs e)
         {
             // Choosing the mode that is already active does nothing, so no mode change is started.
-            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.Password)
+            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.EnvironmentPassword)
             {
                 return;
             }
-            ChangeProtectionMode(EnvironmentProtectionTypes.Password);
+            ChangeProtectionMode(EnvironmentProtectionTypes.EnvironmentPassword);
         }
 
         /// <summary>
@@ -997,11 +997,11 @@ namespace CloudAdminConsole
         /// </summary>
         private void buttonItemProtModeWindowsAccount_Click(object sender, EventArgs e)
         {
-            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.WindowsIdentity)
+            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.WindowsAccount)
             {
                 return;
             }
-            ChangeProtectionMode(EnvironmentProtectionTypes.WindowsIdentity);
+            ChangeProtectionMode(EnvironmentProtectionTypes.WindowsAccount);
         }
 
         /// <summary>

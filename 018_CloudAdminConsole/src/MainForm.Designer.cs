@@ -29,16 +29,16 @@ namespace CloudAdminConsole
                             CloudAdminCommon.Access.DataAccessor.ChangeEnvPassword(String.Empty);
                         }
                                                                       
-                        if (val == CloudAdminCommon.Config.EnvironmentProtectionTypes.NoPasswordButWindowsAuth)
+                        if (val == CloudAdminCommon.Config.EnvironmentProtectionTypes.WindowsAccount)
                         {
                             prileno.vSIT2.vSecureIT2.Initialize();
                         }
-                        else if (val == CloudAdminCommon.Config.EnvironmentProtectionTypes.StoredPassword)
+                        else if (val == CloudAdminCommon.Config.EnvironmentProtectionTypes.StandardPassword)
                         {                            
                             prileno.vSIT2.vSecureIT2.InitializeWithStandardPwd();
                             pwdCheckEncoded    = String.Empty;
                         }
-                        else if ((val == CloudAdminCommon.Config.EnvironmentProtectionTypes.SpecificPassword) || (val == CloudAdminCommon.Config.EnvironmentProtectionTypes.EnvironmentPassword))
+                        else if ((val == CloudAdminCommon.Config.EnvironmentProtectionTypes.UsernamePassword) || (val == CloudAdminCommon.Config.EnvironmentProtectionTypes.EnvironmentPassword))
                         {                            
                             // Ask user for a new password and save it encrypted
                             CloudAdminCommon.Dialogs.DialogChangePwd dlgChange = new CloudAdminCommon.Dialogs.DialogChangePwd();
@@ -101,9 +101,9 @@ namespace CloudAdminConsole
             CloudAdminCommon.Config.EnvironmentProtectionTypes method = CloudAdminCommon.Access.EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection;
 
             this.buttonItemProtModeEnvironmentPwd.Checked = (method == CloudAdminCommon.Config.EnvironmentProtectionTypes.EnvironmentPassword);
-            this.buttonItemProtModeWindowsAccount.Checked = (method == CloudAdminCommon.Config.EnvironmentProtectionTypes.NoPasswordButWindowsAuth);
-            this.buttonItemProtModeUsernamePwd.Checked    = (method == CloudAdminCommon.Config.EnvironmentProtectionTypes.SpecificPassword);
-            this.buttonItemProtModeStandardPwd.Checked    = (method == CloudAdminCommon.Config.EnvironmentProtectionTypes.StoredPassword);
+            this.buttonItemProtModeWindowsAccount.Checked = (method == CloudAdminCommon.Config.EnvironmentProtectionTypes.WindowsAccount);
+            this.buttonItemProtModeUsernamePwd.Checked    = (method == CloudAdminCommon.Config.EnvironmentProtectionTypes.UsernamePassword);
+            this.buttonItemProtModeStandardPwd.Checked    = (method == CloudAdminCommon.Config.EnvironmentProtectionTypes.StandardPassword);
         }
 
         #endregion Upgrade Support
@@ -413,12 +413,12 @@ namespace CloudAdminConsole
             conParam.BaseItem.ItemId = CloudAdminCommon.Access.ConnectionManager.ID_FOR_INTERNAL_WEBLINKS;
             conParam.ConnectionProperties = new CloudAdminCommon.DataObjects.ConnectionProperties();
             conParam.ConnectionProperties.Destination = System.IO.Path.Combine(System.IO.Path.Combine(Application.StartupPath, "ReleaseNotes"), Properties.Resources.ReleaseNotesFilename);            
-            conParam.ConnectionProperties.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.WebLink;
+            conParam.ConnectionProperties.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.HTTP;
             conParam.DisplayProperties = new CloudAdminCommon.DataObjects.DisplayProperties();
-            conParam.DisplayProperties.ConnectionPlace = CloudAdminCommon.DataObjects.ConnectionPlace.InTabbedPage;
+            conParam.DisplayProperties.ConnectionPlace = CloudAdminCommon.DataObjects.ConnectionPlace.Tab;
             conParam.DisplayProperties.ShowInTab = true;
             conParam.DisplayProperties.AutoSize = true;
-            conParam.ConnPlace = CloudAdminCommon.DataObjects.ConnectionPlace.InTabbedPage;
+            conParam.ConnPlace = CloudAdminCommon.DataObjects.ConnectionPlace.Tab;
             
             CloudAdminCommon.Access.ConnectionManagerAccessor.ConnectionManager.Connect(conParam);
         }
@@ -431,12 +431,12 @@ namespace CloudAdminConsole
             conParam.BaseItem.ItemId = CloudAdminCommon.Access.ConnectionManager.ID_FOR_INTERNAL_WEBLINKS;
             conParam.ConnectionProperties = new CloudAdminCommon.DataObjects.ConnectionProperties();
             conParam.ConnectionProperties.Destination = System.IO.Path.Combine(System.IO.Path.Combine(Application.StartupPath, "ReleaseNotes"), Properties.Resources.ReleaseNotesHistoryFilename);
-            conParam.ConnectionProperties.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.WebLink;
+            conParam.ConnectionProperties.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.HTTP;
             conParam.DisplayProperties = new CloudAdminCommon.DataObjects.DisplayProperties();
-            conParam.DisplayProperties.ConnectionPlace = CloudAdminCommon.DataObjects.ConnectionPlace.InTabbedPage;
+            conParam.DisplayProperties.ConnectionPlace = CloudAdminCommon.DataObjects.ConnectionPlace.Tab;
             conParam.DisplayProperties.ShowInTab = true;
             conParam.DisplayProperties.AutoSize = true;
-            conParam.ConnPlace = CloudAdminCommon.DataObjects.ConnectionPlace.InTabbedPage;
+            conParam.ConnPlace = CloudAdminCommon.DataObjects.ConnectionPlace.Tab;
             
             CloudAdminCommon.Access.ConnectionManagerAccessor.ConnectionManager.Connect(conParam);
         }

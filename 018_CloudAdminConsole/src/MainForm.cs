@@ -588,7 +588,7 @@ namespace CloudAdminConsole
             {
                 // The message handler is created inside the try block, so this logging relies on
                 // it having been set before the exception occurred.
-                MessagesAccessor.Messages.AddMessage(this, MessageTypes.LogEntry, Resources.Error_Initialize_Desktop, ex);
+                MessagesAccessor.Messages.AddMessage(this, MessageTypes.Error, Resources.Error_Initialize_Desktop, ex);
             }
 
             // Add Event for Closing MainForm

@@ -301,7 +301,7 @@ namespace CloudAdminConsole
                             PlugInSync.DataObjects.CsvProperties csvProperties = new PlugInSync.DataObjects.CsvProperties();
                             // Import never deletes: NothingToDelete with ImportOnly means existing
                             // entries missing from the file are kept.
-                            csvProperties.DeleteOption = CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.NothingToDelete;
+                            csvProperties.DeleteOption = CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.Ignore;
                             // Import files are read as semicolon-delimited.
                             csvProperties.Delimiter = ';';
                             csvProperties.SourceFile = cmdArgs.ImportSourceFile;

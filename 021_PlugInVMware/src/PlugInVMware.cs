@@ -160,7 +160,7 @@ namespace PlugInVMware
         {
             ConnectionOptions ConOptions = new ConnectionOptions();
             ConOptions.SetProtocol = true;
-            ConOptions.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.ESX_VMware;
+            ConOptions.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.VMware;
 
             ConnectionManagerAccessor.ConnectionManager.Connect(ContextMenuHelper.GetSelectedIdsFromSender(sender), ConOptions);
         }
@@ -363,7 +363,7 @@ namespace PlugInVMware
         /// </summary>
         public IClientControl GetClientControl(ConnectionProtocols protocol)
         {
-            if (protocol == ConnectionProtocols.ESX_VMware)
+            if (protocol == ConnectionProtocols.VMware)
             {
                 return new EsxConsoleControl();
             }
@@ -472,7 +472,7 @@ namespace PlugInVMware
                 }
 
                 check1.Text = string.Format(Properties.Resources.ComponentCheck_ConnectConsoleAvailable, clientString);
-                check1.Result = ComponentCheckResult.Ok;
+                check1.Result = ComponentCheckResult.Successful;
             }
             else
             {
@@ -502,7 +502,7 @@ namespace PlugInVMware
                 if (fPsVersion >= (float)20.0)
                 {
                     check2.Text = Properties.Resources.ComponentCheck_PowerShellAvailable;
-                    check2.Result = ComponentCheckResult.Ok;
+                    check2.Result = ComponentCheckResult.Successful;
                 }
                 else
                 {

@@ -297,7 +297,7 @@ Public Class CreatePropertiesToCommit
 		myDataRow("SettingID") = VESettings.CreateTemplateIsCustomConfiguration
 		' Booleans go through DataHelper.BooleanToString. The StringToBoolean helpers used in
 		' LoadProperties must read this format back.
-		myDataRow("SettingValue") = WinCommonLib.Helper.DataHelper.BooleanToString(Me.IsCustomConfiguration)
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.IsCustomConfiguration)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		Table.Rows.Add(myDataRow)
 		myID += 1
@@ -363,7 +363,7 @@ Public Class CreatePropertiesToCommit
 		myDataRow("VEType") = VEType
 		myDataRow("ObjectID") = ObjectID
 		myDataRow("SettingID") = VESettings.CreateTemplateConvertToTemplateAfterCreate
-		myDataRow("SettingValue") = WinCommonLib.Helper.DataHelper.BooleanToString(Me.ConvertToTemplateAfterCreate)
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.ConvertToTemplateAfterCreate)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		Table.Rows.Add(myDataRow)
 		myID += 1
@@ -552,7 +552,7 @@ Public Class CreatePropertiesToCommit
 		myDataRow("VEType") = VEType
 		myDataRow("ObjectID") = ObjectID
 		myDataRow("SettingID") = VESettings.CreateTemplatePowerOnAfterCreate
-		myDataRow("SettingValue") = WinCommonLib.Helper.DataHelper.BooleanToString(Me.PowerOnAfterCreate)
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.PowerOnAfterCreate)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		Table.Rows.Add(myDataRow)
 		myID += 1
@@ -602,7 +602,7 @@ Public Class CreatePropertiesToCommit
 		myDataRow("VEType") = VEType
 		myDataRow("ObjectID") = ObjectID
 		myDataRow("SettingID") = VESettings.CreateTemplateUseDefaultNetworkController
-		myDataRow("SettingValue") = WinCommonLib.Helper.DataHelper.BooleanToString(Me.UseDefaultNetworkController)
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.UseDefaultNetworkController)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		Table.Rows.Add(myDataRow)
 		myID += 1
@@ -692,7 +692,7 @@ Public Class CreatePropertiesToCommit
 		myDataRow("SettingID") = VESettings.CreateTemplateVideoRAMIsCustomized
 		' This setting ID carries VideoCardUseAutoDetect, and LoadProperties maps it back to the
 		' same field.
-		myDataRow("SettingValue") = WinCommonLib.Helper.DataHelper.BooleanToString(Me.VideoCardUseAutoDetect)
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.VideoCardUseAutoDetect)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		Table.Rows.Add(myDataRow)
 		myID += 1
@@ -712,7 +712,7 @@ Public Class CreatePropertiesToCommit
 		myDataRow("VEType") = VEType
 		myDataRow("ObjectID") = ObjectID
 		myDataRow("SettingID") = VESettings.CreateTemplateUseDefaultVideoCardSettings
-		myDataRow("SettingValue") = WinCommonLib.Helper.DataHelper.BooleanToString(Me.UseDefaultVideoCardSettings)
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.UseDefaultVideoCardSettings)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		Table.Rows.Add(myDataRow)
 		myID += 1
@@ -722,7 +722,7 @@ Public Class CreatePropertiesToCommit
 		myDataRow("VEType") = VEType
 		myDataRow("ObjectID") = ObjectID
 		myDataRow("SettingID") = VESettings.CreateTemplateAttachFloppy
-		myDataRow("SettingValue") = WinCommonLib.Helper.DataHelper.BooleanToString(Me.AttachFloppy)
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.AttachFloppy)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		Table.Rows.Add(myDataRow)
 		myID += 1
@@ -742,7 +742,7 @@ Public Class CreatePropertiesToCommit
 		myDataRow("VEType") = VEType
 		myDataRow("ObjectID") = ObjectID
 		myDataRow("SettingID") = VESettings.CreateTemplateAddSCSIController
-		myDataRow("SettingValue") = WinCommonLib.Helper.DataHelper.BooleanToString(Me.AddSCSIController)
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.AddSCSIController)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		' There is no increment after this row, as with MemoryinMB. Each disk row increments
 		' before it is written, and the increment before VEVersion keeps IDs unique whether or not
@@ -884,7 +884,7 @@ Public Class CreatePropertiesToCommit
 						Me.Host = New VEStructureItem(String.Empty, String.Empty, VEStructureTypes.HostSystem)
 					End If
 					Me.Host.Name = myDataRow("SettingValue").ToString
-				Case VESettings.CreateTemplateIsCustomConfiguration : Me.IsCustomConfiguration = WinCommonLib.Helper.DataHelper.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.CreateTemplateIsCustomConfiguration : Me.IsCustomConfiguration = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
 				Case VESettings.CreateTemplateMemoryinMB : Me.MemoryinMB = CInt(myDataRow("SettingValue"))
 				Case VESettings.CreateTemplateNetworkController1, VESettings.CreateTemplateNetworkController2, VESettings.CreateTemplateNetworkController3, VESettings.CreateTemplateNetworkController4
 					If Me.Networks Is Nothing Then
@@ -896,7 +896,7 @@ Public Class CreatePropertiesToCommit
 					myNetworkOptions.FromString(myDataRow("SettingValue").ToString)
 					Me.Networks.Add(Me.Networks.Count, myNetworkOptions.Copy)
 
-				Case VESettings.CreateTemplatePowerOnAfterCreate : Me.PowerOnAfterCreate = WinCommonLib.Helper.DataHelper.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.CreateTemplatePowerOnAfterCreate : Me.PowerOnAfterCreate = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
 				Case VESettings.CreateTemplateResourcePoolIdentifier
 					If Me.ResourcePool Is Nothing Then
 						Me.ResourcePool = New VEStructureItem(String.Empty, String.Empty, VEStructureTypes.ResourcePool)
@@ -911,7 +911,7 @@ Public Class CreatePropertiesToCommit
 					' The value is the enum's numeric string. CByte throws OverflowException for
 					' values outside 0 to 255.
 					Me.SCSIControllerType = CByte(myDataRow("SettingValue"))
-				Case VESettings.CreateTemplateUseDefaultNetworkController : Me.UseDefaultNetworkController = WinCommonLib.Helper.DataHelper.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.CreateTemplateUseDefaultNetworkController : Me.UseDefaultNetworkController = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
 				Case VESettings.CreateTemplateVirtualDiskOption
 					Me.VirtualDiskOption = CByte(myDataRow("SettingValue"))
 				Case VESettings.CreateTemplateVirtualProcessors : Me.VirtualProcessors = CInt(myDataRow("SettingValue"))
@@ -926,14 +926,14 @@ Public Class CreatePropertiesToCommit
 						Me.VMFolder = New VEStructureItem(String.Empty, String.Empty, VEStructureTypes.VMFolder)
 					End If
 					Me.VMFolder.Name = myDataRow("SettingValue").ToString
-				Case VESettings.CreatevQARouterDBIndex : Me.vQARouterIndex = CInt(myDataRow("SettingValue"))
-				Case VESettings.CreatevQARouterName : Me.vQARouterName = myDataRow("SettingValue").ToString
-				Case VESettings.CreateTemplateUseDefaultVideoCardSettings : Me.UseDefaultVideoCardSettings = WinCommonLib.Helper.DataHelper.StringToBoolean(myDataRow("SettingValue").ToString)
-				Case VESettings.CreateTemplateVideoRAMIsCustomized : Me.VideoCardUseAutoDetect = WinCommonLib.Helper.DataHelper.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.CreateTemplatevQARouterDBIndex : Me.vQARouterIndex = CInt(myDataRow("SettingValue"))
+				Case VESettings.CreateTemplatevQARouterName : Me.vQARouterName = myDataRow("SettingValue").ToString
+				Case VESettings.CreateTemplateUseDefaultVideoCardSettings : Me.UseDefaultVideoCardSettings = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.CreateTemplateVideoRAMIsCustomized : Me.VideoCardUseAutoDetect = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
 				Case VESettings.CreateTemplateVideoRAM : Me.VideoRAM = CLng(myDataRow("SettingValue"))
-				Case VESettings.CreateTemplateAttachFloppy : Me.AttachFloppy = WinCommonLib.Helper.DataHelper.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.CreateTemplateAttachFloppy : Me.AttachFloppy = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
 				Case VESettings.CreateTemplateCDRomType : Me.CDRomType = CByte(myDataRow("SettingValue"))
-				Case VESettings.CreateTemplateAddSCSIController : Me.AddSCSIController = WinCommonLib.Helper.DataHelper.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.CreateTemplateAddSCSIController : Me.AddSCSIController = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
 				Case VESettings.CreateTemplateDisk1, VESettings.CreateTemplateDisk2, VESettings.CreateTemplateDisk3, VESettings.CreateTemplateDisk4
 					If Me.Disks Is Nothing Then
 						Me.Disks = New SortedList(Of Integer, CreateDiskOptions)
@@ -944,10 +944,10 @@ Public Class CreatePropertiesToCommit
 					myDiskOptions.FromString(myDataRow("SettingValue").ToString, Me.VEType)
 					Me.Disks.Add(Me.Disks.Count, myDiskOptions.Copy)
 
-				Case VESettings.CreateTemplateSCVMMStoreInLibrary : Me.SCVMMStoreInLibrary = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
-				Case VESettings.CreateTemplateSCVMMAddPathToList : Me.SCVMMAddPathToList = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
-				Case VESettings.CreateTemplateSCVMMPinToPath : Me.SCVMMPinToPath = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
-				Case VESettings.CreateTemplateSCVMMFilePath : Me.SCVMMFilePath = myDataRow("SettingValue").ToString
+				Case VESettings.SCVMMStoreInLibrary : Me.SCVMMStoreInLibrary = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.SCVMMAddPathToList : Me.SCVMMAddPathToList = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.SCVMMPinToPath : Me.SCVMMPinToPath = VELogicHelperClass.StringToBoolean(myDataRow("SettingValue").ToString)
+				Case VESettings.SCVMMFilePath : Me.SCVMMFilePath = myDataRow("SettingValue").ToString
 				' An unknown version name throws ArgumentException.
 				Case VESettings.VEVersion : Me.VEVersion = CType([Enum].Parse(GetType(VirtualEnvironmentVersion), myDataRow("SettingValue").ToString), VirtualEnvironmentVersion)
 

@@ -254,51 +254,51 @@ Public Class PropertiesToCommit
             For Each drCurrent As DataRow In Settings
                 ' Setting IDs not listed below are ignored.
                 Select Case Convert.ToInt32(drCurrent.Item("SettingID"))
-                    Case VESettings.CloneTemplateEnvironmentID : .Environment.Identifier = drCurrent.Item("SettingValue").ToString()
-                    Case VESettings.CloneTemplateEnvironmentName : .Environment.Name = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateEnvironmentID : .Environment.Identifier = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateEnvironmentName : .Environment.Name = drCurrent.Item("SettingValue").ToString()
 
-                    Case VESettings.CloneTemplateVMIdentifier : .VirtualMachineItem.Identifier = drCurrent.Item("SettingValue").ToString()
-                    Case VESettings.CloneTemplateVMName : .VirtualMachineItem.Name = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateVMIdentifier : .VirtualMachineItem.Identifier = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateVMName : .VirtualMachineItem.Name = drCurrent.Item("SettingValue").ToString()
                     ' Enum.Parse throws on a name that is not in the enum. Nothing here catches
                     ' it, so rows already processed stay applied and the rest are skipped.
                     ' Convert.ToInt32 on non-numeric values behaves the same way.
-                    Case VESettings.CloneTemplateVMType : .VirtualMachineItem.MyType = CType([Enum].Parse(GetType(VEStructureTypes), drCurrent.Item("SettingValue").ToString), VEStructureTypes)
+                    Case VESettings.TemplateVMType : .VirtualMachineItem.MyType = CType([Enum].Parse(GetType(VEStructureTypes), drCurrent.Item("SettingValue").ToString), VEStructureTypes)
 
-                    Case VESettings.CloneTemplateDatacenterIdentifier : .Datacenter.Identifier = drCurrent.Item("SettingValue").ToString()
-                    Case VESettings.CloneTemplateDatacenterName : .Datacenter.Name = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateDatacenterIdentifier : .Datacenter.Identifier = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateDatacenterName : .Datacenter.Name = drCurrent.Item("SettingValue").ToString()
 
-                    Case VESettings.CloneTemplateVMFolderIdentifier : .VMFolder.Identifier = drCurrent.Item("SettingValue").ToString()
-                    Case VESettings.CloneTemplateVMFolderName : .VMFolder.Name = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateVMFolderIdentifier : .VMFolder.Identifier = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateVMFolderName : .VMFolder.Name = drCurrent.Item("SettingValue").ToString()
 
-                    Case VESettings.CloneTemplateClusterIdentifier : .Cluster.Identifier = drCurrent.Item("SettingValue").ToString()
-                    Case VESettings.CloneTemplateClusterType : .Cluster.MyType = CType([Enum].Parse(GetType(VEStructureTypes), drCurrent.Item("SettingValue").ToString), VEStructureTypes)
-                    Case VESettings.CloneTemplateClusterName : .Cluster.Name = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateClusterIdentifier : .Cluster.Identifier = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateClusterType : .Cluster.MyType = CType([Enum].Parse(GetType(VEStructureTypes), drCurrent.Item("SettingValue").ToString), VEStructureTypes)
+                    Case VESettings.TemplateClusterName : .Cluster.Name = drCurrent.Item("SettingValue").ToString()
 
-                    Case VESettings.CloneTemplateHostIdentifier : .Host.Identifier = drCurrent.Item("SettingValue").ToString()
-                    Case VESettings.CloneTemplateHostName : .Host.Name = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateHostIdentifier : .Host.Identifier = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateHostName : .Host.Name = drCurrent.Item("SettingValue").ToString()
 
-                    Case VESettings.CloneTemplateDatastoreIdentifier : .Datastore.Identifier = drCurrent.Item("SettingValue").ToString()
-                    Case VESettings.CloneTemplateDatastoreName : .Datastore.Name = drCurrent.Item("SettingValue").ToString()
-                    Case VESettings.CloneTemplateDatastoreType : .Datastore.MyType = CType([Enum].Parse(GetType(VEStructureTypes), drCurrent.Item("SettingValue").ToString), VEStructureTypes)
+                    Case VESettings.TemplateDatastoreIdentifier : .Datastore.Identifier = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateDatastoreName : .Datastore.Name = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateDatastoreType : .Datastore.MyType = CType([Enum].Parse(GetType(VEStructureTypes), drCurrent.Item("SettingValue").ToString), VEStructureTypes)
 
-                    Case VESettings.CloneTemplateResourcePoolIdentifier : .ResourcePool.Identifier = drCurrent.Item("SettingValue").ToString()
-                    Case VESettings.CloneTemplateResourcePoolName : .ResourcePool.Name = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateResourcePoolIdentifier : .ResourcePool.Identifier = drCurrent.Item("SettingValue").ToString()
+                    Case VESettings.TemplateResourcePoolName : .ResourcePool.Name = drCurrent.Item("SettingValue").ToString()
 
-                    Case VESettings.CloneTemplateNetworkIdentifier
+                    Case VESettings.TemplateNetworkIdentifier
                         loadNetworkAdapterOptions = True
                         nao.Network.Identifier = drCurrent.Item("SettingValue").ToString
 
-                    Case VESettings.CloneTemplateNetworkName
+                    Case VESettings.TemplateNetworkName
                         loadNetworkAdapterOptions = True
                         nao.Network.Name = drCurrent.Item("SettingValue").ToString
 
-                    Case VESettings.CloneTemplateHardDiskFormat : .HardDiskFormat = Convert.ToInt32(drCurrent.Item("SettingValue"))
-                    Case VESettings.CloneTemplatePowerOnByCreate : .PowerOn = VELogicHelperClass.StringToBoolean(drCurrent.Item("SettingValue").ToString)
+                    Case VESettings.TemplateHardDiskFormatID : .HardDiskFormat = Convert.ToInt32(drCurrent.Item("SettingValue"))
+                    Case VESettings.TemplatePowerOnByCreate : .PowerOn = VELogicHelperClass.StringToBoolean(drCurrent.Item("SettingValue").ToString)
 
                     ' These two flags alone do not set loadNetworkAdapterOptions. Without a
                     ' network identifier or name row, the adapter they configure is never added.
-                    Case VESettings.CloneTemplateNetworkAdapterUseMacAddress : nao.UseMACAddress = VELogicHelperClass.StringToBoolean(drCurrent.Item("SettingValue").ToString)
-                    Case VESettings.CloneTemplateNetworkAdapterWakeOnLanEnabled : nao.WakeOnLanEnabled = VELogicHelperClass.StringToBoolean(drCurrent.Item("SettingValue").ToString)
+                    Case VESettings.TemplateUseMACAddress : nao.UseMACAddress = VELogicHelperClass.StringToBoolean(drCurrent.Item("SettingValue").ToString)
+                    Case VESettings.TemplateEnableWakeOnLan : nao.WakeOnLanEnabled = VELogicHelperClass.StringToBoolean(drCurrent.Item("SettingValue").ToString)
 
                     ' SortedList.Add throws if the same controller row appears twice.
                     Case VESettings.CloneTemplateNetworkController1 : .Networks.Add(1, New NetworkAdapterOptions(drCurrent.Item("SettingValue").ToString))

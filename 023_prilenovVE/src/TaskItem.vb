@@ -17,7 +17,7 @@ Public Class TaskItem
     ''' Resets only the fields declared in TaskItem. Strings become String.Empty rather than
     ''' Nothing, so ToString never appends Nothing for them.
     ''' </summary>
-    Protected Sub Clear()
+    Public Sub Clear()
 
         Progress = 0
         ErrorMessage = String.Empty

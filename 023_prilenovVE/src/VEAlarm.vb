@@ -27,4 +27,10 @@ Public Class VEAlarm
 
     End Function
 
+    ''' <summary>Resets every field, for an instance that is filled again.</summary>
+    Public Sub Clear()
+        AlarmName = Nothing : AlarmDescription = Nothing : Username = Nothing : Target = Nothing
+        AlarmTime = Date.MinValue
+    End Sub
+
 End Class

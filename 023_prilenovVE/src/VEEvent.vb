@@ -1,7 +1,7 @@
 Imports System
 
 ''' <summary>
-''' Plain event record with no constructor or Clear, so a new instance starts with every string
+''' Plain event record with no constructor, so a new instance starts with every string
 ''' Nothing and EventTime at DateTime.MinValue.
 ''' </summary>
 Public Class VEEvent
@@ -42,5 +42,11 @@ Public Class VEEvent
     End Function
 
 #End Region
+
+    ''' <summary>Resets every field, for an instance that is filled again.</summary>
+    Public Sub Clear()
+        EventDescription = Nothing : Username = Nothing : Target = Nothing : TaskDescription = Nothing
+        EventTime = DateTime.MinValue
+    End Sub
 
 End Class

@@ -365,6 +365,17 @@ Public Enum VEFunctions As Byte
   CreateTemplate
   EditCloneObject
   EditCreateObject
+  ' storage policy based management
+  SPBM
+  ' functions a connector can list as not supported (022, 016)
+  ChangeNetworkConnectionState
+  ConnectDisconnectDeviceVM
+  NetworkConfiguration
+  ResumeVM
+  RollbackVM
+  SaveStateVM
+  SetVMNetwork
+  StorageDrsRecommendations
 End Enum
 
 ''' <summary>

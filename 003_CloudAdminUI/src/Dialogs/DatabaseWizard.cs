@@ -61,8 +61,8 @@ namespace CloudAdminUI.Dialogs
                 environmentData.EnvironmentName = textBoxEnvironmentName.Text;
                 // A new environment is always open and unprotected. The getter does not read these
                 // two from the UI.
-                environmentData.EnvironmentType = EnvironmentTypes.Open;
-                environmentData.EnvironmentProtection = EnvironmentProtectionTypes.None;
+                environmentData.EnvironmentType = EnvironmentTypes.SQL;
+                environmentData.EnvironmentProtection = EnvironmentProtectionTypes.Null;
                 environmentData.AllUsersEnvironment = checkBoxUseForAllProfiles.Checked;
                 // With the location option, the string is built from the fields and then
                 // encrypted. With the pasted option, the text is stored exactly as typed.

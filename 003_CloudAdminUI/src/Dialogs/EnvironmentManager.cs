@@ -174,7 +174,7 @@ namespace CloudAdminUI.Dialogs
                 string protection = String.Empty;
                 // For file environments, a protection type other than the four listed leaves the
                 // column empty. Every non-file environment shows the database text.
-                if (envItem.EnvironmentType == EnvironmentTypes.File)
+                if (envItem.EnvironmentType == EnvironmentTypes.XML)
                 {
                     if (envItem.EnvironmentProtection == EnvironmentProtectionTypes.EnvironmentPassword)
                     {
@@ -199,13 +199,13 @@ namespace CloudAdminUI.Dialogs
                 }
                 item.SubItems.Add(new ListViewItem.ListViewSubItem(item, protection));
                 item.Tag = envItem;
-                if (envItem.EnvironmentType == EnvironmentTypes.File)
+                if (envItem.EnvironmentType == EnvironmentTypes.XML)
                 {
                     // Groups[0] is File and Groups[1] is Database, in the order added by the
                     // designer. An environment of another type is added with no group.
                     item.Group = listViewExEnvironments.Groups[0];
                 }
-                else if (envItem.EnvironmentType == EnvironmentTypes.Database)
+                else if (envItem.EnvironmentType == EnvironmentTypes.SQL)
                 {
                     item.Group = listViewExEnvironments.Groups[1];
                 }
@@ -249,7 +249,7 @@ namespace CloudAdminUI.Dialogs
             // Edit, Remove, Connect, Shortcut and Copy all read the first selected item. They are
             // reachable only while a selection exists, because their enabled state requires one.
             EnvironmentData envDataOld = (EnvironmentData)listViewExEnvironments.SelectedItems[0].Tag;
-            if (envDataOld.EnvironmentType == EnvironmentTypes.Database)
+            if (envDataOld.EnvironmentType == EnvironmentTypes.SQL)
             {
                 DatabaseWizard wz = new DatabaseWizard(false);
                 wz.CurrentEnvironment = (EnvironmentData)listViewExEnvironments.SelectedItems[0].Tag;
@@ -263,7 +263,7 @@ namespace CloudAdminUI.Dialogs
                     ListEnvironmentsInListView(EnvironmentAccessor.ReadAllEnvironments());
                 }
             }
-            else if (envDataOld.EnvironmentType == EnvironmentTypes.File)
+            else if (envDataOld.EnvironmentType == EnvironmentTypes.XML)
             {
                 FileEnvironmentWizard wz = new FileEnvironmentWizard(false, m_AllEnvironments);
                 wz.CurrentEnvironment = (EnvironmentData)listViewExEnvironments.SelectedItems[0].Tag;

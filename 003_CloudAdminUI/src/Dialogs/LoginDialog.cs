@@ -69,7 +69,7 @@ namespace CloudAdminUI.Dialogs
 
         private void SetInputFocus()
         {
-            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.EnvironmentFile)
+            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.XML)
             {
                 if ((textBoxPassword.Enabled) && (textBoxPassword.Visible))
                 {
@@ -94,7 +94,7 @@ namespace CloudAdminUI.Dialogs
 
         private void CustomizeLoginDialog()
         {
-            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.EnvironmentFile)
+            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.XML)
             {
                 labelUsername.Visible = false;
                 textBoxUser.Visible = false;
@@ -311,7 +311,7 @@ namespace CloudAdminUI.Dialogs
             SetIntegratedState(true);
             // Only online environments change the enabled state of the labels and fields here;
             // file environments keep what CustomizeLoginDialog set.
-            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.EnvironmentOnline)
+            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.SQL)
             {
                 labelPassword.Enabled = !checkBoxIntegrated.Checked;
                 textBoxPassword.Enabled = !checkBoxIntegrated.Checked;
@@ -494,7 +494,7 @@ namespace CloudAdminUI.Dialogs
             {
 
                 // windows authentication
-                if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.EnvironmentOnline)
+                if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.SQL)
                 {
                     // The Key of the selected login type item (0 or 1) is cast directly to the
                     // protection type, so the keys in LocalizeControls must match the numeric
@@ -502,7 +502,7 @@ namespace CloudAdminUI.Dialogs
                     m_EnvironmentProtection = (CloudAdminCommon.Config.EnvironmentProtectionTypes)((CommonUIHelper.KeyValue.KeyValueIntString)comboBoxExLoginType.SelectedItem).Key;
                 }
                 // file with username password 
-                if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.EnvironmentFile && EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == CloudAdminCommon.Config.EnvironmentProtectionTypes.EnvironmentFileWithPassword)
+                if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.XML && EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == CloudAdminCommon.Config.EnvironmentProtectionTypes.EnvironmentPassword)
                 {
                     // decoding with password
                     if (!DataAccessor.InitializeWithPassword(textBoxPassword.Text))
@@ -546,7 +546,7 @@ namespace CloudAdminUI.Dialogs
 
         private void textBoxPassword_TextChanged(object sender, EventArgs e)
         {
-            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.EnvironmentFile)
+            if (EnvironmentAccessor.CurrentEnvironment.EnvironmentType == CloudAdminCommon.Config.EnvironmentTypes.XML)
             {
                 // A file environment only needs a password, whatever the login type says.
                 buttonXLogin.Enabled = !string.IsNullOrEmpty(textBoxPassword.Text);

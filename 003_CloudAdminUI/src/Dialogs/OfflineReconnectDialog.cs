@@ -6,7 +6,6 @@ using CloudAdminResources;
 using CommonHelper;
 using CommonUIHelper.KeyValue;
 using CloudAdminCommon.Access;
-using CommonUIHelper.DialogWrapper;
 using CommonHelper.Helper;
 using CloudAdminCommon.Helper;
 using CloudAdminAPI.Access;

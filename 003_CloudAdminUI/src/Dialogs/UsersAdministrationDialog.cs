@@ -234,9 +234,9 @@ namespace CloudAdminUI.Dialogs
                 listItem.Tag = u;
 
                 // A user whose type matches none of the three is added with no group.
-                if (u.UserType == SecurityUserTypes.DomainAccount)
+                if (u.UserType == SecurityUserTypes.ActiveDirectory)
                     listItem.Group = listViewExUsers.Groups[0];
-                else if (u.UserType == SecurityUserTypes.InternalUser)
+                else if (u.UserType == SecurityUserTypes.InternalUsername)
                     listItem.Group = listViewExUsers.Groups[1];
                 else if (u.UserType == SecurityUserTypes.LocalAccount)
                     listItem.Group = listViewExUsers.Groups[2];

@@ -7,7 +7,6 @@ using System.Data;
 
 using DevComponents.DotNetBar;
 using DevComponents.DotNetBar.Controls;
-using DevComponents.DotNetBar.SuperGrid;
 
 using CommonHelper.Helper;
 
@@ -17,8 +16,8 @@ using CloudAdminCommon.Helper;
 
 using CloudAdminAPI.Interfaces;
 using CloudAdminCommon.Dialogs;
+using CloudAdminCommon.Interfaces;
 using System.Runtime.InteropServices;
-using DevComponents.Editors;
 
 
 namespace CloudAdminUI.DockControls
@@ -321,7 +320,7 @@ namespace CloudAdminUI.DockControls
 				DataRow dr = ((DataRowView)dataGridViewX1.SelectedRows[0].DataBoundItem).Row;
 				// Selecting a single row copies its Details into the edit box, replacing whatever
 				// was typed; that raises TextChanged, which re-evaluates the add button.
-				textBoxLogText.Text = Helper.GetStringFromDataRow(dr, "Details");
+				textBoxLogText.Text = CommonHelper.Helper.Helper.GetStringFromDataRow(dr, "Details");
 				buttonXUpdateLog.Enabled = DataAccessor.SecurityItemIsAllowedForIdent(SecurityIdents.LogbookEdit);
 			}
 			else
@@ -384,7 +383,7 @@ namespace CloudAdminUI.DockControls
 				textBoxLogText.Enabled = true;
 
 				textBoxItemCurrent.Text = m_CurrentItemText;
-				List<LogItem> logItems = DataAccessor.LogsGet(LogTypes.Computer, m_CurrentItemId);
+				List<LogItem> logItems = DataAccessor.LogsGet(LogTypes.Logbook, m_CurrentItemId);
 				DataTable dtLogItems = LogHelper.GetComputerLogDataTable(logItems);
 
 				// The sort column and direction are captured before rebinding, because assigning a
@@ -492,9 +491,9 @@ namespace CloudAdminUI.DockControls
 			{
 				DataRow dr = ((DataRowView)dataGridViewRow.DataBoundItem).Row;
 
-				removeItems.Add(Helper.GetGuidFromDataRow(dr, "LogId"));
+				removeItems.Add(CommonHelper.Helper.Helper.GetGuidFromDataRow(dr, "LogId"));
 			}
-			DataAccessor.LogsRemove(LogTypes.Computer, m_CurrentItemId, removeItems);
+			DataAccessor.LogsRemove(LogTypes.Logbook, m_CurrentItemId, removeItems);
 			RefreshData();
 
 			Cursor = Cursors.Default;
@@ -523,7 +522,7 @@ namespace CloudAdminUI.DockControls
 
 			// Here null stands for all entries of the current computer, as opposed to the id list
 			// passed when deleting the selected rows.
-			DataAccessor.LogsRemove(LogTypes.Computer, m_CurrentItemId, null);
+			DataAccessor.LogsRemove(LogTypes.Logbook, m_CurrentItemId, null);
 
 			RefreshData();
 
@@ -545,11 +544,11 @@ namespace CloudAdminUI.DockControls
 			// SelectedRows.Count is 1.
 			DataRow dr = ((DataRowView)dataGridViewX1.SelectedRows[0].DataBoundItem).Row;
 
-			Guid oldLogItemId = Helper.GetGuidFromDataRow(dr, "LogId");
+			Guid oldLogItemId = CommonHelper.Helper.Helper.GetGuidFromDataRow(dr, "LogId");
 
 			// An update removes the selected entry and then adds a new one with the edited text,
 			// so the edited entry ends up with a new LogId instead of keeping the old one.
-			DataAccessor.LogsRemove(LogTypes.Computer, m_CurrentItemId, new List<Guid>() { oldLogItemId });
+			DataAccessor.LogsRemove(LogTypes.Logbook, m_CurrentItemId, new List<Guid>() { oldLogItemId });
 			DataAccessor.AddLogbookItem(m_CurrentItemId, textBoxLogText.Text);
 
 			RefreshData();

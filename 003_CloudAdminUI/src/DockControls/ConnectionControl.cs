@@ -192,7 +192,7 @@ namespace CloudAdminUI.DockControls
             // Local connections are sized to the chosen screen: its working area when the local
             // taskbar should remain visible, otherwise its full bounds. Remote connections use the
             // configured resolution. Auto leaves the designer size.
-            if (connectionParams.ConnPlace == CloudAdminCommon.DataObjects.ConnectionPlace.Local)
+            if (connectionParams.ConnPlace == CloudAdminCommon.DataObjects.ConnectionPlace.FullScreen)
             {
                 if (CloudAdminCommon.Access.ConfigDataAccessor.ConnectionSettings.ShowLocalTaskbarFullscreen == true)
                 {
@@ -205,7 +205,7 @@ namespace CloudAdminUI.DockControls
                     this.Location = new Point(scr.Bounds.X, scr.Bounds.Y);
                 }
             }
-            else if (connectionParams.ConnPlace == CloudAdminCommon.DataObjects.ConnectionPlace.Remote)
+            else if (connectionParams.ConnPlace == CloudAdminCommon.DataObjects.ConnectionPlace.Application)
             {
                 this.Size = new Size(connectionParams.DisplayProperties.ResolutionX, connectionParams.DisplayProperties.ResolutionY);
             }
@@ -991,7 +991,7 @@ namespace CloudAdminUI.DockControls
                         m_DockControl.GetFloatingForm().ClientSize = windowSize;
                     }
 
-                    if (m_ConnectionParameter.ConnPlace == CloudAdminCommon.DataObjects.ConnectionPlace.Local)
+                    if (m_ConnectionParameter.ConnPlace == CloudAdminCommon.DataObjects.ConnectionPlace.FullScreen)
                     {
                         if (CloudAdminCommon.Access.ConfigDataAccessor.ConnectionSettings.ShowLocalTaskbarFullscreen == true)
                         {
@@ -1581,7 +1581,7 @@ namespace CloudAdminUI.DockControls
 
                 CloudAdminAPI.Access.DesktopAccessor.DesktopInterface.RefreshNodeChilds(selBaseItem);
 
-                CloudAdminAPI.Access.MessagesAccessor.Messages.AddMessage(this, CloudAdminAPI.Access.MessageTypes.Info, "Quick Connect", Properties.Resources.MessageBox_QCConnectionAdded);
+                CloudAdminAPI.Access.MessagesAccessor.Messages.AddMessage(this, CloudAdminAPI.Access.MessageTypes.Information, "Quick Connect", Properties.Resources.MessageBox_QCConnectionAdded);
             }
 
         }

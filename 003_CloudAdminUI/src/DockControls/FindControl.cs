@@ -1,11 +1,10 @@
 using System;
 using System.Windows.Forms;
-using CloudAdminCommon.DataObjects.Ids;
 using DevComponents.AdvTree;
-using DevComponents.Editors;
 using DevComponents.DotNetBar;
 using DevComponents.DotNetBar.Controls;
 using CloudAdminResources;
+using CloudAdminCommon.Interfaces;
 
 namespace CloudAdminUI.DockControls
 {

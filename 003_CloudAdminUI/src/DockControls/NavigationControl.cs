@@ -3,15 +3,12 @@ using System.Windows.Forms;
 using CloudAdminResources;
 using CloudAdminCommon.Access;
 using CloudAdminCommon.Helper;
-using CloudAdminUI.FilesnFolders;
 using CloudAdminUI.DockControls;
-using CloudAdminUI.Configuration;
 using CloudAdminCommon;
-using CloudAdminDataAccess.Entities;
 
 namespace CloudAdminUI.DockControls
 {
-    public partial class NavigationControl : UserControl, CloudAdminUI.DockControls.IFloatExtension
+    public partial class NavigationControl : UserControl, CloudAdminCommon.Interfaces.IFloatExtension
     {
         private System.Drawing.Icon m_Icon = null;
 

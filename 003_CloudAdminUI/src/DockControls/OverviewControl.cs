@@ -4,7 +4,6 @@ using System.Windows.Forms;
 using System.Drawing;
 using System.Collections.Generic;
 
-using CloudAdminDataAccess.DataObjects;
 
 using CloudAdminCommon.Interfaces;
 using CloudAdminCommon.Access;
@@ -18,7 +17,7 @@ using ResourcesAlias = CloudAdminUI.Properties.Resources;
 
 namespace CloudAdminUI.DockControls
 {
-    public partial class OverviewControl : UserControl, IOverviewDocument, IDockWindowFloatingIcon, IDockWindowContextMenu
+    public partial class OverviewControl : UserControl, IOverviewDocument, IFloatExtension, IDockContextMenu
     {
         // ThumbnailSelected event
         private ThumbnailSelectedDelegate m_ThumbnailSelectedHandler;
@@ -317,7 +316,7 @@ namespace CloudAdminUI.DockControls
         {
             switch (toolbarPosition)
             {
-                case ToolbarPosition.Hidden:
+                case ToolbarPosition.Off:
                     {
                         // Hidden also removes docking and disables the strip, so its items cannot
                         // be reached by keyboard either.
@@ -604,7 +603,7 @@ namespace CloudAdminUI.DockControls
         /// This is the menu shown for the dock tab. It shares its click handlers with the toolbar
         /// menus, so both run the same actions.
         /// </summary>
-        System.Windows.Forms.ContextMenuStrip IDockWindowContextMenu.ContextMenuStrip
+        System.Windows.Forms.ContextMenuStrip IDockContextMenu.ContextMenuStrip
         {
             get
             {

@@ -8,7 +8,6 @@ using vSecureIT2 = prileno.vSIT2.vSecureIT2;
 
 using CloudAdminAPI.DataObjects;
 using CloudAdminAPI.Access;
-using CloudAdminAPI.Addins;
 using CloudAdminCommon.Helper;
 using CloudAdminCommon.DataObjects;
 using CloudAdminCommon.Dialogs;
@@ -210,7 +209,7 @@ namespace PlugInHttp.Controls
         private bool m_BrowserInitialized = false;
         HttpConnectionProperties httpConnProps = null;
 
-        private BrowserTypes UsedBrowser = BrowserTypes.Firefox;
+        private BrowserTypes UsedBrowser = BrowserTypes.GeckoFx;
 
         private ToolStripMenuItem btnAdministration2 = new ToolStripMenuItem();
         private ToolStripButton btnHttpBack = new ToolStripButton();
@@ -738,6 +737,34 @@ namespace PlugInHttp.Controls
 
 
         /// <summary>
+        /// Initialisiert den Internet Explorer.
+        /// </summary>
+        private void InitializeIEClient()
+        {
+            UsedBrowser = BrowserTypes.IE;
+
+            ieBrowser = new ExtendedWebBrowser();
+            ieBrowser.Name = "ieBrowser";
+            ieBrowser.Dock = DockStyle.Fill;
+            ieBrowser.Location = new Point(0, 0);
+            ieBrowser.TabIndex = 0;
+            ieBrowser.DocumentCompleted += new WebBrowserDocumentCompletedEventHandler(browser_DocumentCompleted);
+            ieBrowser.WindowClosed += new EventHandler(browser_WindowClosed);
+            this.Controls.Add(ieBrowser);
+
+            // Only Internet Explorer itself hands out its browser object; without it new windows open as the browser decides.
+            try
+            {
+                ie = ieBrowser.ActiveXInstance as SHDocVw.InternetExplorer;
+            }
+            catch (NotSupportedException)
+            {
+            }
+            if (ie != null)
+                ie.NewWindow2 += new SHDocVw.DWebBrowserEvents2_NewWindow2EventHandler(ie_NewWindow2);
+        }
+
+        /// <summary>
         /// Initialisiert den ClientBrowser.
         /// </summary>
         private void InitializeGeckoClient()
@@ -747,7 +774,7 @@ namespace PlugInHttp.Controls
             try
             {
                 GeckoFxHelper.Start();
-                UsedBrowser = BrowserTypes.Firefox;
+                UsedBrowser = BrowserTypes.GeckoFx;
 
                 geckoWebBrowser = new GeckoWebBrowser();
 
@@ -814,7 +841,7 @@ namespace PlugInHttp.Controls
             // HTTP-Verbindungsparameter
             var propertyGroup = new HttpConnectionProperties();
             propertyGroup.UseStandardBrowser = false;
-            propertyGroup.BrowserType = BrowserTypes.Firefox;
+            propertyGroup.BrowserType = BrowserTypes.GeckoFx;
 
             // Wird für Erstellung des Fensters benötigt (Subfenster soll anders abgelegt werden als andere Fenster)
             if (neueVerbindung.SpecialParameters == null)

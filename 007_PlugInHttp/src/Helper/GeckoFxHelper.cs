@@ -29,6 +29,19 @@ namespace PlugInHttp.Helper
         }
 
         /// <summary>
+        /// Starts the engine from its folder beside the program, once, and lets ThePromptService answer its
+        /// authentication requests.
+        /// </summary>
+        public static void Start()
+        {
+            if (m_GeckoInitialized)
+                return;
+            Gecko.Xpcom.Initialize(System.IO.Path.Combine(System.Windows.Forms.Application.StartupPath, "Firefox"));
+            Gecko.PromptFactory.PromptServiceCreator = () => m_ThePromptService;
+            m_GeckoInitialized = true;
+        }
+
+        /// <summary>
         /// Exceptions from Xpcom.Shutdown are discarded.
         /// </summary>
         public static void EndGecko()

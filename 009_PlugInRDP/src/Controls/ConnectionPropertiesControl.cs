@@ -6,7 +6,6 @@ using System.Windows.Forms;
 using CommonUIHelper.KeyValue;
 using PlugInRDP.DataObjects;
 using CloudAdminAPI.Interfaces;
-using CloudAdminAPI.Globals;
 using PlugInRDP.Properties;
 namespace PlugInRDP.Controls
 {
@@ -97,15 +96,15 @@ namespace PlugInRDP.Controls
             this.comboBoxExAuthentication.Items.Clear();
             this.comboBoxExAuthentication.Items.Add(
                 new KeyValueIntString(
-                    (Int32)RDPConnectionProperties.AuthenticationLevel.NoAuthentication,
+                    (Int32)RDPConnectionProperties.AuthenticationLevel.NoAuth,
                     Resources.Properties_Connection_Authentication_NoAuth));
             this.comboBoxExAuthentication.Items.Add(
                 new KeyValueIntString(
-                    (Int32)RDPConnectionProperties.AuthenticationLevel.RequireAuthentication,
+                    (Int32)RDPConnectionProperties.AuthenticationLevel.RequireAuth,
                     Resources.Properties_Connection_Authentication_RequireAuth));
             this.comboBoxExAuthentication.Items.Add(
                 new KeyValueIntString(
-                    (Int32)RDPConnectionProperties.AuthenticationLevel.AttemptAuthentication,
+                    (Int32)RDPConnectionProperties.AuthenticationLevel.AttemptAuth,
                     Resources.Properties_Connection_Authentication_AttemptAuth));
         }
 

@@ -391,9 +391,9 @@ namespace PlugInRDP.Controls
             {
                 // NLA Error
                 if (!SupportsNLA)
-                    MessagesAccessor.Messages.AddMessage(this, MessageTypes.Announcement, String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_NLANotSupported, host));
+                    MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning, String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_NLANotSupported, host));
                 else
-                    MessagesAccessor.Messages.AddMessage(this, MessageTypes.Announcement, String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_NLANotEnabled, host));
+                    MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning, String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_NLANotEnabled, host));
             }
             else if (e.DisconnectReason == 0x0904)
             {
@@ -403,7 +403,7 @@ namespace PlugInRDP.Controls
 				// The socket-closed message needs a description from the control. Without one,
 				// nothing is shown, but OnDisconnected is still raised.
 				if (description != "")
-					MessagesAccessor.Messages.AddMessage(this, MessageTypes.Announcement,
+					MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning,
 						 String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_Error, host, e.DisconnectReason),
 						description + Environment.NewLine + Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_SocketClosedError);
             }
@@ -428,7 +428,7 @@ namespace PlugInRDP.Controls
 					{
 						// Choosing Retry reconnects at once and returns, so OnDisconnected is not
 						// raised for a disconnect the user chose to retry.
-						if (MessagesAccessor.Messages.AddMessage(this, MessageTypes.Announcement,
+						if (MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning,
 							 String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_Error, host, e.DisconnectReason), description, false,
 							 DevComponents.DotNetBar.eTaskDialogButton.Cancel | DevComponents.DotNetBar.eTaskDialogButton.Retry) == DevComponents.DotNetBar.eTaskDialogResult.Retry)
 						{
@@ -446,7 +446,7 @@ namespace PlugInRDP.Controls
 					}
 					else
 					{
-						MessagesAccessor.Messages.AddMessage(this, MessageTypes.Announcement,
+						MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning,
 							 String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_Error, host, e.DisconnectReason), description);
 					}
 				}   
@@ -552,7 +552,7 @@ namespace PlugInRDP.Controls
             // Fatal errors without a description are ignored, and OnDisconnected is not raised
             // from here.
             if (!String.IsNullOrEmpty(description))
-                MessagesAccessor.Messages.AddMessage(this, MessageTypes.Announcement,
+                MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning,
                     String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Fatal_Error, host, e.ErrorCode.ToString()), description);
         }
 
@@ -664,7 +664,7 @@ namespace PlugInRDP.Controls
             }
             catch(Exception)
             {
-                MessagesAccessor.Messages.AddMessage(this, MessageTypes.Announcement, Properties.Resources.MessageBox_Warning_RDPClient_IllegalCharactersServerName);
+                MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning, Properties.Resources.MessageBox_Warning_RDPClient_IllegalCharactersServerName);
                 return;
             }
 
@@ -817,7 +817,7 @@ namespace PlugInRDP.Controls
 
             // RDP Gateway
 
-            m_rdpControl.TSGatewayUsageMethod = (RdpControl.TSGUsageMethod)rDPGatewayProperties.UsageType;
+            m_rdpControl.TSGatewayUsageMethod = (RdpControl.TSGUsageMethod)Enum.Parse(typeof(RdpControl.TSGUsageMethod), rDPGatewayProperties.UsageType.ToString());
             // Gateway settings apply only to the UseThese method. BypassRDG switches it to the
             // variant that bypasses the gateway for local addresses.
             if (m_rdpControl.TSGatewayUsageMethod == RdpControl.TSGUsageMethod.UseThese)

@@ -525,7 +525,8 @@ namespace PlugInVNC.Controls
                 // set by reflection before BeginInit and CreateControl, which is when the ActiveX
                 // control is instantiated with that key.
                 System.Reflection.FieldInfo licenseKeyFieldInfo = typeof(AxHost).GetField("licenseKey", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
-                licenseKeyFieldInfo.SetValue(axVNCClient, VNCLICENSEKEY);
+                if (licenseKeyFieldInfo != null && licenseKeyFieldInfo.DeclaringType.IsInstanceOfType(axVNCClient))
+                    licenseKeyFieldInfo.SetValue(axVNCClient, VNCLICENSEKEY);
 
                 ((System.ComponentModel.ISupportInitialize)(axVNCClient)).BeginInit();
 
@@ -564,7 +565,8 @@ namespace PlugInVNC.Controls
                 // control is created with it only when initialisation ends. Setting it after
                 // EndInit would have no effect on the instance already created.
                 System.Reflection.FieldInfo licenseKeyFieldInfo = typeof(AxHost).GetField("licenseKey", System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance);
-                licenseKeyFieldInfo.SetValue(this.axVNCClient, VNCLICENSEKEY);
+                if (licenseKeyFieldInfo != null && licenseKeyFieldInfo.DeclaringType.IsInstanceOfType(this.axVNCClient))
+                    licenseKeyFieldInfo.SetValue(this.axVNCClient, VNCLICENSEKEY);
 
                 ((System.ComponentModel.ISupportInitialize)(this.axVNCClient)).BeginInit();
                 this.SuspendLayout();
@@ -700,7 +702,7 @@ namespace PlugInVNC.Controls
                 // In a new window the requested resolution from the connection parameters is
                 // reported, not the remote screen size. Before Connect has stored the parameters,
                 // m_connParams is null and the viewer's value is used.
-                if (m_connParams != null && m_connParams.DisplayProperties.ConnectionPlace == ConnectionPlace.NewWindow)
+                if (m_connParams != null && m_connParams.DisplayProperties.ConnectionPlace == ConnectionPlace.Application)
                     return m_connParams.DisplayProperties.ResolutionX; 
 
                 // Reads the viewer directly with no null check, so this throws if setup failed and
@@ -715,7 +717,7 @@ namespace PlugInVNC.Controls
             {
                 // Same rule as DesktopWidth: for a new window the configured resolution wins over
                 // the viewer's ScreenHeight.
-                if (m_connParams != null && m_connParams.DisplayProperties.ConnectionPlace == ConnectionPlace.NewWindow)
+                if (m_connParams != null && m_connParams.DisplayProperties.ConnectionPlace == ConnectionPlace.Application)
                     return m_connParams.DisplayProperties.ResolutionY;
 
                 return axVNCClient.ScreenHeight; 
@@ -799,6 +801,15 @@ namespace PlugInVNC.Controls
                     default:
                         return VNCAutoSizeTypes.NoAutoSize;
                 }                       
+            }
+            set
+            {
+                // Mapped by name: the two enums list the modes in different orders.
+                this.axVNCClient.StretchMode = value == VNCAutoSizeTypes.FreeAutoSize ? ScreenStretchMode.SSM_FREE
+                    : value == VNCAutoSizeTypes.AspectAutoSize ? ScreenStretchMode.SSM_ASPECT : ScreenStretchMode.SSM_NONE;
+                this.btnVncNoAutoSize.Checked = this.btnVncNoAutoSize2.Checked = value == VNCAutoSizeTypes.NoAutoSize;
+                this.btnVncAspectAutoSize.Checked = this.btnVncAspectAutoSize2.Checked = value == VNCAutoSizeTypes.AspectAutoSize;
+                this.btnVncFreeAutoSize.Checked = this.btnVncFreeAutoSize2.Checked = value == VNCAutoSizeTypes.FreeAutoSize;
             }
         }
 

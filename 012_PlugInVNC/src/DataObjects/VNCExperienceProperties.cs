@@ -1,5 +1,4 @@
 using System;
-using PlugInVNC.Resources;
 using System.Xml.Serialization;
 
 namespace PlugInVNC.DataObjects
@@ -10,7 +9,7 @@ namespace PlugInVNC.DataObjects
 
         public string MSRC4KeyPath = string.Empty;
         public string SecureVNCKeyPath = string.Empty;
-        public VNCAutoSizeTypes AutoSizeMode = VNCAutoSizeTypes.Off;
+        public VNCAutoSizeTypes AutoSizeMode = VNCAutoSizeTypes.NoAutoSize;
 
         public bool ViewOnly = false;
         public bool ColorMode8Bit = false;

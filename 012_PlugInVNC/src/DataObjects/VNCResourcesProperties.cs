@@ -1,6 +1,5 @@
 using System;
 using System.Windows.Forms;
-using PlugInVNC.Resources;
 using System.Xml.Serialization;
 
 namespace PlugInVNC.DataObjects
@@ -13,7 +12,7 @@ namespace PlugInVNC.DataObjects
         
         public bool SwapMouseButtons = false;
 
-        public VNCCursorTypes CursorType = VNCCursorTypes.RemoteCursor;
+        public VNCCursorTypes CursorType = VNCCursorTypes.RemoteDeal;
         public VNCCursorShapeTypes CursorShapeType = VNCCursorShapeTypes.NormalCursor;
         public override bool Equals(object obj)
         {

@@ -744,13 +744,13 @@ namespace UpgradeHelper2012
         private CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions GetSyncDeleteOption(OldClasses.FolderSyncDeleteOptions oldOption)
         {
             if (oldOption == OldClasses.FolderSyncDeleteOptions.DropCompletely)
-                return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.DeleteCompletely;
+                return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.Delete;
             else if (oldOption == OldClasses.FolderSyncDeleteOptions.Ignore)
-                return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.IgnoreMissing;
+                return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.Ignore;
            else if (oldOption == OldClasses.FolderSyncDeleteOptions.ShowIcon)
-                return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.ShowIcon;
+                return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.ShowDeleteIcon;
 
-            return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.IgnoreMissing;
+            return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.Ignore;
         }
 
         /// <summary>
@@ -1156,7 +1156,7 @@ namespace UpgradeHelper2012
             CloudAdminAPI.Interfaces.LogItem l = new CloudAdminAPI.Interfaces.LogItem();
             l.Computername = p.ClientName;
             l.ItemName = p.ConnectionName;
-            l.LogType = CloudAdminAPI.Interfaces.LogTypes.ConnectionLogItem;
+            l.LogType = CloudAdminAPI.Interfaces.LogTypes.History;
             l.Timestamp = p.ConnectionDate;
             l.Username = p.UserName;
             // This is set on every log conversion, together with the old timestamp assigned just
@@ -1188,7 +1188,7 @@ namespace UpgradeHelper2012
             // migrated connection with the same old id.
             l.ItemId = GetConnectionId(p.ServerId);
             l.ItemName = p.Servername;
-            l.LogType = CloudAdminAPI.Interfaces.LogTypes.LogbookItem;
+            l.LogType = CloudAdminAPI.Interfaces.LogTypes.Logbook;
             l.Timestamp = p.ServerLogDate;
             l.Username = p.Username;
             l.SetTimestampByCode = true;
@@ -1211,7 +1211,7 @@ namespace UpgradeHelper2012
             CloudAdminAPI.Interfaces.LogItem l = new CloudAdminAPI.Interfaces.LogItem();
             l.Computername = p.Computer;
             l.ItemName = string.Empty;
-            l.LogType = CloudAdminAPI.Interfaces.LogTypes.ErrorLogItem;
+            l.LogType = CloudAdminAPI.Interfaces.LogTypes.Error;
             l.Timestamp = p.InsertDate;
             l.Username = p.UserName;
             l.SetTimestampByCode = true;
@@ -1243,7 +1243,7 @@ namespace UpgradeHelper2012
             CloudAdminAPI.Interfaces.LogItem l = new CloudAdminAPI.Interfaces.LogItem();
             l.Computername = p.Workstation;
             l.ItemName = p.DataItemName;
-            l.LogType = CloudAdminAPI.Interfaces.LogTypes.ChangeLogItem;
+            l.LogType = CloudAdminAPI.Interfaces.LogTypes.Change;
             l.Timestamp = p.InsertDate;
             l.Username = p.Username;
             l.SetTimestampByCode = true;
@@ -1266,7 +1266,7 @@ namespace UpgradeHelper2012
             CloudAdminAPI.Interfaces.LogItem l = new CloudAdminAPI.Interfaces.LogItem();
             l.Computername = p.Computername;
             l.ItemName = string.Empty;
-            l.LogType = CloudAdminAPI.Interfaces.LogTypes.SecurityLogItem;
+            l.LogType = CloudAdminAPI.Interfaces.LogTypes.Security;
             l.Timestamp = p.InsertDate;
             l.Username = p.Username;
             l.SetTimestampByCode = true;

@@ -67,7 +67,7 @@ namespace CloudAdminConsole.Helper
                     ||
                     (CloudAdminCommon.Access.EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.XML &&
                     (CloudAdminCommon.Access.EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.Null ||
-                    CloudAdminCommon.Access.EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.Domain)))
+                    CloudAdminCommon.Access.EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.WindowsAccount)))
                 {
                     System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.WaitCursor;
                     // On failure the environment manager is shown again; the wait cursor is not
@@ -269,7 +269,7 @@ namespace CloudAdminConsole.Helper
                 ||
                 (CloudAdminCommon.Access.EnvironmentAccessor.CurrentEnvironment.EnvironmentType == EnvironmentTypes.XML &&
                 (CloudAdminCommon.Access.EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.Null ||
-                CloudAdminCommon.Access.EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.Domain)))
+                CloudAdminCommon.Access.EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection == EnvironmentProtectionTypes.WindowsAccount)))
             {
                 if (!CloudAdminCommon.User.UserLogin.InitPassThrough())
                 {

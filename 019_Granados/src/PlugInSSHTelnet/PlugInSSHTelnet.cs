@@ -209,7 +209,7 @@ namespace PlugInSSHTelnet
                 {
                     if (isValidExternalTool)
                     {
-                        data.Result = ComponentCheckResult.OK;
+                        data.Result = ComponentCheckResult.Successful;
                         data.Text = string.Format(Properties.Resources.VersionCorrect_Info, retVal);
                     }
                     else
@@ -220,7 +220,7 @@ namespace PlugInSSHTelnet
                 }
                 else
                 {
-                    data.Result = ComponentCheckResult.OK;
+                    data.Result = ComponentCheckResult.Successful;
                     data.Text = string.Format(Properties.Resources.VersionCorrect_Internal_Info);
                 }
             }

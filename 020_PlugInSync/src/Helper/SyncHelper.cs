@@ -291,7 +291,7 @@ namespace PlugInSync.Helper
             }
             catch (Exception)
             {
-              conn.Protocol = ConnectionProtocols.NotSet;
+              conn.Protocol = ConnectionProtocols.Default;
             }
           }
           if(ConnectionUrlCol >-1)
@@ -322,7 +322,7 @@ namespace PlugInSync.Helper
       }
       catch (Exception ex)
       {
-        MessagesAccessor.Messages.AddMessage(null, MessageTypes.Fatal, Resources.Error_CSV_Import, ex);
+        MessagesAccessor.Messages.AddMessage(null, MessageTypes.Error, Resources.Error_CSV_Import, ex);
         return false;
       }
       return true;
@@ -553,7 +553,7 @@ namespace PlugInSync.Helper
       }
       catch (Exception ex)
       {
-        MessagesAccessor.Messages.AddMessage(null, MessageTypes.Fatal, Resources.SyncErrorReadingFromAD, ex);
+        MessagesAccessor.Messages.AddMessage(null, MessageTypes.Error, Resources.SyncErrorReadingFromAD, ex);
         return false;
       }
       return true;
@@ -634,7 +634,7 @@ namespace PlugInSync.Helper
       }
       catch (Exception ex)
       {
-        MessagesAccessor.Messages.AddMessage(null, MessageTypes.Fatal, Resources.SyncErrorReadingFromAD, ex);
+        MessagesAccessor.Messages.AddMessage(null, MessageTypes.Error, Resources.SyncErrorReadingFromAD, ex);
         return false;
       }
 
@@ -714,7 +714,7 @@ namespace PlugInSync.Helper
         }
         catch (Exception ex)
         {
-          MessagesAccessor.Messages.AddMessage(null, MessageTypes.Fatal, Resources.SyncErrorReadingFromAD, ex);
+          MessagesAccessor.Messages.AddMessage(null, MessageTypes.Error, Resources.SyncErrorReadingFromAD, ex);
           return false;
         }
       }

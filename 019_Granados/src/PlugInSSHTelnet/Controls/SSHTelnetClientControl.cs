@@ -255,7 +255,7 @@ namespace PlugInSSHTelnet.Controls
                 connParams.Properties, typeof (TelnetConnectionProperties));
 
             // Any protocol other than Ssh is treated as Telnet.
-            ConnectionMethod conMethod = (connParams.Protocol == ConnectionProtocols.Ssh ? ConnectionMethod.PLINK : ConnectionMethod.TELNET);
+            ConnectionMethod conMethod = (connParams.Protocol == ConnectionProtocols.SSH ? ConnectionMethod.PLINK : ConnectionMethod.TELNET);
             string username = string.Empty;
             string password = string.Empty;
             string targethostname = string.Empty;
@@ -308,7 +308,7 @@ namespace PlugInSSHTelnet.Controls
                 targethostname = connParams.ConnectionProperties.IpAddress;
             }
             // Convert.ToInt32 throws on a port that is not numeric. A null value gives 0.
-            port = (connParams.Protocol == ConnectionProtocols.Ssh ? Convert.ToInt32(sshProps.Port) : Convert.ToInt32(telnetProps.Port));
+            port = (connParams.Protocol == ConnectionProtocols.SSH ? Convert.ToInt32(sshProps.Port) : Convert.ToInt32(telnetProps.Port));
             // A quick-connect port replaces the configured port only when it is positive. A value
             // of 0 keeps the protocol's stored port.
             if (m_connParams.QuickConnect && m_connParams.QuickConnectPort > 0)
@@ -473,7 +473,7 @@ namespace PlugInSSHTelnet.Controls
         {
             get
             {
-                if (m_connParams != null && m_connParams.DisplayProperties.ConnectionPlace == CloudAdminCommon.DataObjects.ConnectionPlace.Fullscreen)
+                if (m_connParams != null && m_connParams.DisplayProperties.ConnectionPlace == CloudAdminCommon.DataObjects.ConnectionPlace.FullScreen)
                     return m_connParams.DisplayProperties.ResolutionX;
                 else return Width;
             }
@@ -486,7 +486,7 @@ namespace PlugInSSHTelnet.Controls
         {
             get
             {
-                if (m_connParams != null && m_connParams.DisplayProperties.ConnectionPlace == CloudAdminCommon.DataObjects.ConnectionPlace.Fullscreen)
+                if (m_connParams != null && m_connParams.DisplayProperties.ConnectionPlace == CloudAdminCommon.DataObjects.ConnectionPlace.FullScreen)
                     return m_connParams.DisplayProperties.ResolutionY;
                 else return Height;
             }

@@ -24,7 +24,7 @@ Public Class MSHDialogs : Inherits prileno.vVE.Dialogs.DialogAdministration
                 IsValidate = env.ConnectEnvironment(Host, User, Password, Port)
             End Using
         Catch ex As Exception
-            selbeTixException.LogError(selbeTixExceptionType.Type_Error, ex, selbeTixExceptionSource.Source_Dialog, String.Format(MainStrings.GetString("ErrorConnectEnvironment"), VirtualEnvironmentType.MicrosoftSCVMM.ToString(), Host), True)
+            selbeTixException.LogError(selbeTixExceptionType.Type_Error, ex, selbeTixExceptionSource.Source_Dialog, String.Format(MainStrings.GetString("ErrorConnectEnvironment"), VirtualEnvironmentType.Microsoft.ToString(), Host), True)
         End Try
     End Sub
 

@@ -56,7 +56,7 @@ Namespace vVE.vMSH
 
         Public Overrides ReadOnly Property MyType() As VirtualEnvironmentType
             Get
-                Return VirtualEnvironmentType.eMicrosoftHostServer
+                Return VirtualEnvironmentType.Microsoft
             End Get
         End Property
 
@@ -387,17 +387,17 @@ Namespace vVE.vMSH
             Get
                 If (m_lstNoSupFunctions Is Nothing) Then
                     m_lstNoSupFunctions = New List(Of VEFunctions)
-                    m_lstNoSupFunctions.Add(VEFunctions.eChangeNetworkConnectionState)
-                    m_lstNoSupFunctions.Add(VEFunctions.eCloneTemplateToVM)
-                    m_lstNoSupFunctions.Add(VEFunctions.eCloneToTemplate)
-                    m_lstNoSupFunctions.Add(VEFunctions.eConnectDisconnectDeviceVM)
-                    m_lstNoSupFunctions.Add(VEFunctions.eMigrateVM)
-                    m_lstNoSupFunctions.Add(VEFunctions.eNetworkConfiguration)
-                    m_lstNoSupFunctions.Add(VEFunctions.eResumeVM)
-                    m_lstNoSupFunctions.Add(VEFunctions.eRollbackVM)
-                    m_lstNoSupFunctions.Add(VEFunctions.eSaveStateVM)
-                    m_lstNoSupFunctions.Add(VEFunctions.eSetVMNetwork)
-                    m_lstNoSupFunctions.Add(VEFunctions.eStorageDrsRecommendations)
+                    m_lstNoSupFunctions.Add(VEFunctions.ChangeNetworkConnectionState)
+                    m_lstNoSupFunctions.Add(VEFunctions.ConvertTemplateInVM)
+                    m_lstNoSupFunctions.Add(VEFunctions.CloneToTemplate)
+                    m_lstNoSupFunctions.Add(VEFunctions.ConnectDisconnectDeviceVM)
+                    m_lstNoSupFunctions.Add(VEFunctions.Migrate)
+                    m_lstNoSupFunctions.Add(VEFunctions.NetworkConfiguration)
+                    m_lstNoSupFunctions.Add(VEFunctions.ResumeVM)
+                    m_lstNoSupFunctions.Add(VEFunctions.RollbackVM)
+                    m_lstNoSupFunctions.Add(VEFunctions.SaveStateVM)
+                    m_lstNoSupFunctions.Add(VEFunctions.SetVMNetwork)
+                    m_lstNoSupFunctions.Add(VEFunctions.StorageDrsRecommendations)
                 End If
 
                 Return m_lstNoSupFunctions
@@ -504,7 +504,7 @@ Namespace vVE.vMSH
             vmToClone = GetVirtualMachineOrTemplate(Sources.VirtualMachineItem.Identifier, True)
 
             If vmToClone Is Nothing Then
-                Return CloneCreateResults.eObjectToCloneNotExists
+                Return CloneCreateResults.SourceVMMissing
             End If
 
 
@@ -516,11 +516,11 @@ Namespace vVE.vMSH
             If Not vmToClone.IsTemplate Then
                 ' A source VM must be powered off before it can be cloned
                 Select Case vmToClone.PowerStatus
-                    Case PowerState.ePoweredOff
+                    Case PowerState.PowerOff
                         'OK
 
                     Case Else
-                        Return CloneCreateResults.eObjectToCloneMustShutdown
+                        Return CloneCreateResults.WrongPowerState
                 End Select
             Else
                 'for clone template to VM there is no need to check the templates state, templates are always powered off
@@ -577,7 +577,7 @@ Namespace vVE.vMSH
                         netCommand = """dynamic"""
                     End If
 
-                    If networkAdapter.Value.AdapterType = NetworkControllerTypes.eLegacyAdapter Then
+                    If networkAdapter.Value.AdapterType = NetworkControllerTypes.HyperVLegacy Then
                         netCommand &= Environment.NewLine & My.Resources.PSSC_New_NetworkAdapter_HyperVLegacy
                     Else
                         netCommand &= Environment.NewLine & My.Resources.PSSC_New_NetworkAdapter_HyperV
@@ -610,7 +610,7 @@ Namespace vVE.vMSH
             ' create VM asynchronously 
             If m_PowerShellHelper Is Nothing OrElse Not m_PowerShellHelper.IsPowerShellAvailable Then
                 If Not ConnectEnvironment() Then
-                    Return CloneCreateResults.eInternalError
+                    Return CloneCreateResults.ErrorOccurred
                 End If
             End If
 
@@ -649,9 +649,9 @@ Namespace vVE.vMSH
                     vcCentralDB = VEDataAccessFactorySQL.GetInstance.GetDataAccess
 
                     Try
-                        vcCentralDB.SetSetting(Sources.TreenodeItemID, VirtualEnvironmentType.eMicrosoftHostServer, VESettings.eMSHVMPropertySetBeforeStart, PSC_SetVM.ToString, selbeTixUser.GetUserIdentity.FullName)
+                        vcCentralDB.SetSetting(Sources.TreenodeItemID, VirtualEnvironmentType.Microsoft, VESettings.ClientServerCreateTaskFollowUpScript, PSC_SetVM.ToString, selbeTixUser.GetUserIdentity.FullName)
 
-                        vcCentralDB.SetSetting(Sources.TreenodeItemID, VirtualEnvironmentType.eMicrosoftHostServer, VESettings.eMSHVMPropertySetAfterStart, String.Empty, selbeTixUser.GetUserIdentity.FullName)
+                        vcCentralDB.SetSetting(Sources.TreenodeItemID, VirtualEnvironmentType.Microsoft, VESettings.ClientServerCreateTaskFollowUpID, String.Empty, selbeTixUser.GetUserIdentity.FullName)
 
                     Finally
                         If Not vcCentralDB Is Nothing Then
@@ -663,18 +663,18 @@ Namespace vVE.vMSH
                 If VEConnector.s_bSendEvents Then
                     EventCloneVMTaskIdentifier(CloneTaskIdentifier)
 
-                    Dim SuccessEvent As TaskSuccessEvent = TaskSuccessEvent.eReadNewMachineAfterCloneTemplate
+                    Dim SuccessEvent As TaskSuccessEvent = TaskSuccessEvent.SendVMPropertiesAfterClone
                     If IsHypervisor Then
-                        SuccessEvent = TaskSuccessEvent.eDelayedSetOptionsAftercloneTemplate
+                        SuccessEvent = TaskSuccessEvent.StartFollowUp
                     End If
 
                     StartMonitoringJob(New TaskEntry(CloneTaskIdentifier, Sources.TreenodeItemID.ToString, Sources.VMName, Sources.TreenodeItemID, m_clsEnvironment, SuccessEvent))
                 End If
 
-                Return CloneCreateResults.eProcessing
+                Return CloneCreateResults.Complete
             Else
                 ' the task failed or timed out
-                Return CloneCreateResults.eInternalError
+                Return CloneCreateResults.ErrorOccurred
             End If
         End Function
 
@@ -791,7 +791,7 @@ Namespace vVE.vMSH
 
             Dim PSC_DeleteVM As New System.Text.StringBuilder
             Select Case vmToDelete.PowerStatus
-                Case PowerState.ePoweredOn
+                Case PowerState.PowerOn
                     PSC_DeleteVM.AppendFormat(My.Resources.PSSC_Get_VM_ByID, vmToDelete.Identifier)
                     PSC_DeleteVM.Append("|")
                     PSC_DeleteVM.AppendLine("Stop-VM -ErrorAction Stop -RunAsynchronously -jobvariable job")
@@ -810,7 +810,7 @@ Namespace vVE.vMSH
             If VEConnector.s_bSendEvents AndAlso Not taskObjects Is Nothing AndAlso taskObjects.Count > 0 AndAlso Not taskObjects.Item(taskObjects.Count() - 1).Properties.Item("ID") Is Nothing Then
                 Dim CloneIdentifier As String = taskObjects.Item(taskObjects.Count() - 1).Properties.Item("ID").Value.ToString()
                 VEConnector.EventCloneVMTaskIdentifier(CloneIdentifier)
-                StartMonitoringJob(New TaskEntry(CloneIdentifier, VMObject.Identifier, VMObject.Name, VMObject.DBIndex, m_clsEnvironment, TaskSuccessEvent.eRefreshObjectAfterDelete))
+                StartMonitoringJob(New TaskEntry(CloneIdentifier, VMObject.Identifier, VMObject.Name, VMObject.DBIndex, m_clsEnvironment, TaskSuccessEvent.NotifyDeleted))
             End If
 
             Return True
@@ -840,7 +840,7 @@ Namespace vVE.vMSH
             Dim PSVirtualMachineTemplateCollection As Collection(Of PSObject) = Nothing
             Dim strVMCommand As String
 
-            If ChildType = ObjectTypes.eAllTypes Or ChildType = ObjectTypes.eVirtualMachine Then
+            If ChildType = ObjectTypes.All Or ChildType = ObjectTypes.VirtualMachines Then
                 If AllInfos Then
                     strVMCommand = String.Format(My.Resources.PSSC_Get_VM_Select, String.Join(",", [Enum].GetNames(GetType(VMProperties))))
                 Else
@@ -850,7 +850,7 @@ Namespace vVE.vMSH
                 PSVirtualMachineCollection = m_PowerShellHelper.ExecuteCommand(strVMCommand, False)
             End If
 
-            If ChildType = ObjectTypes.eAllTypes Or ChildType = ObjectTypes.eVirtualMachineTemplate Then
+            If ChildType = ObjectTypes.All Or ChildType = ObjectTypes.Templates Then
                 If AllInfos Then
                     strVMCommand = String.Format(My.Resources.PSSC_Get_Template_Select, String.Join(",", [Enum].GetNames(GetType(VMProperties))))
                 Else
@@ -889,7 +889,7 @@ Namespace vVE.vMSH
                 For Each PSItem As PSObject In PSVirtualMachineCollection
                     EventStepReadObjectChilds()
 
-                    vm = SetVMProperties(PSItem, ObjectTypes.eVirtualMachine, m_PowerShellHelper, AllInfos)
+                    vm = SetVMProperties(PSItem, ObjectTypes.VirtualMachines, m_PowerShellHelper, AllInfos)
 
                     If vm IsNot Nothing Then
                         lstChildObjects.Add(vm.Identifier, vm)
@@ -901,7 +901,7 @@ Namespace vVE.vMSH
                 For Each PSItem As PSObject In PSVirtualMachineTemplateCollection
                     EventStepReadObjectChilds()
 
-                    vm = SetVMProperties(PSItem, ObjectTypes.eVirtualMachineTemplate, m_PowerShellHelper, AllInfos)
+                    vm = SetVMProperties(PSItem, ObjectTypes.Templates, m_PowerShellHelper, AllInfos)
 
                     If vm IsNot Nothing Then
                         lstChildObjects.Add(vm.Identifier, vm)
@@ -976,7 +976,7 @@ Namespace vVE.vMSH
             End Try
 
             If Not VmSCVMM Is Nothing Then
-                Return SetVMProperties(VmSCVMM, ObjectTypes.eVirtualMachine, p_PowershellHelper, p_AllProperties)
+                Return SetVMProperties(VmSCVMM, ObjectTypes.VirtualMachines, p_PowershellHelper, p_AllProperties)
             End If
 
             'If no VirtualMachine was found, search for a Template:
@@ -1008,7 +1008,7 @@ Namespace vVE.vMSH
             End Try
 
             If Not VmSCVMM Is Nothing Then
-                Return SetVMProperties(VmSCVMM, ObjectTypes.eVirtualMachineTemplate, p_PowershellHelper, False)
+                Return SetVMProperties(VmSCVMM, ObjectTypes.Templates, p_PowershellHelper, False)
             End If
 
             Return Nothing
@@ -1030,7 +1030,7 @@ Namespace vVE.vMSH
                 End If
                 VmSCVMM = GetFirstPSObject(CommandString, p_PowershellHelper)
                 If Not VmSCVMM Is Nothing Then
-                    Return SetVMProperties(VmSCVMM, ObjectTypes.eVirtualMachine, p_PowershellHelper)
+                    Return SetVMProperties(VmSCVMM, ObjectTypes.VirtualMachines, p_PowershellHelper)
                 End If
 
                 If AllProperties Then
@@ -1040,7 +1040,7 @@ Namespace vVE.vMSH
                 End If
                 VmSCVMM = GetFirstPSObject(CommandString, p_PowershellHelper)
                 If Not VmSCVMM Is Nothing Then
-                    Return SetVMProperties(VmSCVMM, ObjectTypes.eVirtualMachineTemplate, p_PowershellHelper)
+                    Return SetVMProperties(VmSCVMM, ObjectTypes.Templates, p_PowershellHelper)
                 End If
 
                 Return Nothing
@@ -1131,7 +1131,7 @@ Namespace vVE.vMSH
 
             For Each task As TaskEntry In m_lstTasks
                 Select Case task.SuccessEvent
-                    Case TaskSuccessEvent.eDelayedSetOptionsAftercloneTemplate
+                    Case TaskSuccessEvent.StartFollowUp
                         sbTaskListReadable.AppendLine(task.VMName & ": " & MSHResources.GetString("TaskDescriptionStartFollowUp"))
                 End Select
             Next
@@ -1203,7 +1203,7 @@ Namespace vVE.vMSH
         Public Overrides Function RepairVM(ByVal VMObject As VirtualMachine) As VEFunctionsResult
             If m_PowerShellHelper Is Nothing OrElse Not m_PowerShellHelper.IsPowerShellAvailable Then
                 If Not ConnectEnvironment() Then
-                    Return VEFunctionsResult.ePoweredOff
+                    Return VEFunctionsResult.ConnectionFailed
                 End If
             End If
 
@@ -1220,7 +1220,7 @@ Namespace vVE.vMSH
                 strVMIdentifier = VMObject.Name
                 CommandLine = String.Format(My.Resources.PSSC_Get_VM_ByName, VMObject.Name)
             Else
-                Return VEFunctionsResult.eVMNotFound
+                Return VEFunctionsResult.ErrorOccurred
             End If
 
             strCommandArray = {CommandLine, My.Resources.PSSC_Repair_VM_Asynchron}
@@ -1238,17 +1238,17 @@ Namespace vVE.vMSH
                         If VEConnector.s_bSendEvents Then
                             EventCloneVMTaskIdentifier(VMName)
 
-                            StartMonitoringJob(New TaskEntry(VMName, VMObject.Identifier, VMObject.Name, VMObject.DBIndex, m_clsEnvironment, TaskSuccessEvent.eRefreshVMPowerStatus))
+                            StartMonitoringJob(New TaskEntry(VMName, VMObject.Identifier, VMObject.Name, VMObject.DBIndex, m_clsEnvironment, TaskSuccessEvent.PowerStateRefresh))
                         End If
                     End If
                 End If
 
             Catch ex As Exception
                 LastErrorDescription = ex.Message
-                Return VEFunctionsResult.eInternFailure
+                Return VEFunctionsResult.ErrorOccurred
             End Try
 
-            Return VEFunctionsResult.eSuccess
+            Return VEFunctionsResult.Complete
         End Function
 
         Private Shared Function SetVMProperties(ByVal VMObject As PSObject, ByVal ChildType As ObjectTypes, p_PowerShellHelper As CPowershellHelper, Optional ByVal AllProperties As Boolean = False) As VirtualMachine
@@ -1260,7 +1260,7 @@ Namespace vVE.vMSH
                 vmSource.VEObject = VMObject
 
                 Dim psProperties As PSMemberInfoCollection(Of PSPropertyInfo) = VMObject.Properties
-                vmSource.IsTemplate = ChildType = ObjectTypes.eVirtualMachineTemplate
+                vmSource.IsTemplate = ChildType = ObjectTypes.Templates
                 vmSource.FolderPath = TryCast(psProperties(VMPropertyNames.Location).Value, String)
                 vmSource.Name = TryCast(psProperties(VMPropertyNames.Name).Value, String)
 
@@ -1286,28 +1286,28 @@ Namespace vVE.vMSH
                     Try
                         Select Case psProperties(VMPropertyNames.Status).Value.ToString.ToLower
                             Case "running"
-                                vmSource.PowerStatus = PowerState.ePoweredOn
+                                vmSource.PowerStatus = PowerState.PowerOn
 
                             Case "poweroff"
-                                vmSource.PowerStatus = PowerState.ePoweredOff
+                                vmSource.PowerStatus = PowerState.PowerOff
 
                             Case "saved"
-                                vmSource.PowerStatus = PowerState.eSuspended
+                                vmSource.PowerStatus = PowerState.Suspended
 
                             Case "paused"
-                                vmSource.PowerStatus = PowerState.ePaused
+                                vmSource.PowerStatus = PowerState.Paused
 
                             Case "resuming"
-                                vmSource.PowerStatus = PowerState.eResuming
+                                vmSource.PowerStatus = PowerState.Resuming
 
                             Case "creationfailed", "migrationfailed", "updatefailed", "deletionfailed"
-                                vmSource.PowerStatus = PowerState.eDisposable
+                                vmSource.PowerStatus = PowerState.Failed
 
                             Case Else
-                                vmSource.PowerStatus = PowerState.eUnknown
+                                vmSource.PowerStatus = PowerState.Unknown
                         End Select
                     Catch ex As Exception
-                        vmSource.PowerStatus = PowerState.eUnknown
+                        vmSource.PowerStatus = PowerState.Unknown
 
                     End Try
                 End If
@@ -1336,9 +1336,9 @@ Namespace vVE.vMSH
 
                 'VMTools Installed
                 If Convert.ToBoolean(psProperties(VMPropertyNames.HasVMAdditions).Value) Then
-                    vmSource.ToolsStatus = VMToolsStatus.eVMToolsFullyInstalled
+                    vmSource.ToolsStatus = VMToolsStatus.ToolsOk
                 Else
-                    vmSource.ToolsStatus = VMToolsStatus.eVMToolsNotInstalled
+                    vmSource.ToolsStatus = VMToolsStatus.NotInstalled
                 End If
 
                 If Not psProperties(VMPropertyNames.VirtualNetworkAdapters) Is Nothing AndAlso
@@ -1393,11 +1393,11 @@ Namespace vVE.vMSH
                                     Dim strAdapterType As String = NICProperties(NetworkAdapterPropertyNames.VirtualNetworkAdapterType).Value.ToString
                                     Select Case strAdapterType
                                         Case "Synthetic"
-                                            objVMNicAdapter.NetWorkControllerType = NetworkControllerTypes.eNetWorkAdapter
+                                            objVMNicAdapter.NetWorkControllerType = NetworkControllerTypes.HyperV
                                         Case "Emulated"
-                                            objVMNicAdapter.NetWorkControllerType = NetworkControllerTypes.eLegacyAdapter
+                                            objVMNicAdapter.NetWorkControllerType = NetworkControllerTypes.HyperVLegacy
                                         Case Else
-                                            objVMNicAdapter.NetWorkControllerType = NetworkControllerTypes.eNone
+                                            objVMNicAdapter.NetWorkControllerType = NetworkControllerTypes.None
                                     End Select
                                 End If
 
@@ -1532,7 +1532,7 @@ Namespace vVE.vMSH
         Private Function RequestStateChange(ByVal VMObject As VirtualMachine, ByVal RequestedChange As VMRequestedStateChange, Optional ByVal Asynchron As Boolean = True) As VEFunctionsResult
             If m_PowerShellHelper Is Nothing OrElse Not m_PowerShellHelper.IsPowerShellAvailable Then
                 If Not ConnectEnvironment() Then
-                    Return VEFunctionsResult.ePoweredOff
+                    Return VEFunctionsResult.ConnectionFailed
                 End If
             End If
 
@@ -1549,7 +1549,7 @@ Namespace vVE.vMSH
             Dim requestedPowerStatus As PowerState
 
             If p_PowershellHelper Is Nothing Then
-                Return VEFunctionsResult.ePoweredOff
+                Return VEFunctionsResult.ConnectionFailed
             End If
 
             If Not String.IsNullOrEmpty(VMObject.Identifier) Then
@@ -1561,7 +1561,7 @@ Namespace vVE.vMSH
                 CommandLine = String.Format(My.Resources.PSSC_Get_VM_ByName, VMObject.Name)
                 CommandLineAsync = My.Resources.PSSC_Reboot_VM_ByName_Asynchron.Replace("{0}", VMObject.Name)
             Else
-                Return VEFunctionsResult.eVMNotFound
+                Return VEFunctionsResult.ErrorOccurred
             End If
 
             Select Case RequestedChange
@@ -1578,83 +1578,83 @@ Namespace vVE.vMSH
                         VMObject.ToolsStatus = vmRefreshed.ToolsStatus
 
                         Select Case vmRefreshed.ToolsStatus
-                            Case VMToolsStatus.eVMToolsFullyInstalled, VMToolsStatus.eVMToolsNewerVersionInstalled
+                            Case VMToolsStatus.ToolsOk, VMToolsStatus.ToolsOk
                                 'OK
                             Case Else
-                                Return VEFunctionsResult.eToolsNotInstalled
+                                Return VEFunctionsResult.VMToolsFailed
                         End Select
                     Else
-                        Return VEFunctionsResult.eVMNotFound
+                        Return VEFunctionsResult.ErrorOccurred
                     End If
             End Select
 
             Select Case RequestedChange
                 Case VMRequestedStateChange.RebootVM
-                    If Not VMObject.PowerStatus = PowerState.ePoweredOn Then
-                        Return VEFunctionsResult.eInvalidStateChange
+                    If Not VMObject.PowerStatus = PowerState.PowerOn Then
+                        Return VEFunctionsResult.PowerStateFailed
                     End If
 
                     strCommandArray = {CommandLineAsync}
-                    requestedPowerStatus = PowerState.ePoweredOn 'the power state stays on after a restart
+                    requestedPowerStatus = PowerState.PowerOn 'the power state stays on after a restart
 
                 Case VMRequestedStateChange.ShutdownVM
-                    If Not VMObject.PowerStatus = PowerState.ePoweredOn Then
-                        Return VEFunctionsResult.eInvalidStateChange
+                    If Not VMObject.PowerStatus = PowerState.PowerOn Then
+                        Return VEFunctionsResult.PowerStateFailed
                     End If
 
                     strCommandArray = {CommandLine, My.Resources.PSSC_Shutdown_VM_Asynchron}
-                    requestedPowerStatus = PowerState.ePoweredOff
+                    requestedPowerStatus = PowerState.PowerOff
 
                 Case VMRequestedStateChange.PowerOnVM, VMRequestedStateChange.ResumeVM
                     Select Case VMObject.PowerStatus
-                        Case PowerState.ePaused
+                        Case PowerState.Paused
                             strCommandArray = {CommandLine, My.Resources.PSSC_Resume_VM_Asynchron}
 
-                        Case PowerState.ePoweredOff, PowerState.eSuspended
+                        Case PowerState.PowerOff, PowerState.Suspended
                             strCommandArray = {CommandLine, My.Resources.PSSC_Start_VM_Asynchron}
 
                         Case Else
                             'VM is on => no state change needed
-                            Return VEFunctionsResult.eInvalidStateChange
+                            Return VEFunctionsResult.PowerStateFailed
                     End Select
 
-                    requestedPowerStatus = PowerState.ePoweredOn
+                    requestedPowerStatus = PowerState.PowerOn
 
                 Case VMRequestedStateChange.PowerOffVM
-                    If Not VMObject.PowerStatus = PowerState.ePoweredOn Then
-                        Return VEFunctionsResult.eInvalidStateChange
+                    If Not VMObject.PowerStatus = PowerState.PowerOn Then
+                        Return VEFunctionsResult.PowerStateFailed
                     End If
 
                     strCommandArray = {CommandLine, My.Resources.PSSC_Stop_VM_Asynchron}
-                    requestedPowerStatus = PowerState.ePoweredOff
+                    requestedPowerStatus = PowerState.PowerOff
 
                 Case VMRequestedStateChange.PauseVM
-                    If Not VMObject.PowerStatus = PowerState.ePoweredOn Then
-                        Return VEFunctionsResult.eInvalidStateChange
+                    If Not VMObject.PowerStatus = PowerState.PowerOn Then
+                        Return VEFunctionsResult.PowerStateFailed
                     End If
 
                     strCommandArray = {CommandLine, My.Resources.PSSC_Suspend_VM_Asynchron}
-                    requestedPowerStatus = PowerState.eSuspended
+                    requestedPowerStatus = PowerState.Paused
 
                 Case VMRequestedStateChange.ResetVM
-                    If Not VMObject.PowerStatus = PowerState.ePoweredOn Then
-                        Return VEFunctionsResult.eInvalidStateChange
+                    If Not VMObject.PowerStatus = PowerState.PowerOn Then
+                        Return VEFunctionsResult.PowerStateFailed
                     End If
 
                     strCommandArray = {CommandLine, My.Resources.PSSC_Reset_VM_Asynchron}
-                    requestedPowerStatus = PowerState.ePoweredOn
+                    requestedPowerStatus = PowerState.PowerOn
 
                 Case VMRequestedStateChange.SaveStateVM
-                    If Not VMObject.PowerStatus = PowerState.ePoweredOn Then
-                        Return VEFunctionsResult.eInvalidStateChange
+                    If Not VMObject.PowerStatus = PowerState.PowerOn Then
+                        Return VEFunctionsResult.PowerStateFailed
                     End If
 
                     strCommandArray = {CommandLine, My.Resources.PSSC_SaveState_VM_Asynchron}
-                    requestedPowerStatus = PowerState.eSuspended
+                    requestedPowerStatus = PowerState.Suspended
 
                 Case VMRequestedStateChange.DiscardSavedStateVM
                     strCommandArray = {CommandLine, My.Resources.PSSC_DiscardSavedState_VM_Asynchron}
-                    requestedPowerStatus = PowerState.ePoweredOff
+                    requestedPowerStatus = PowerState.PowerOff
 
             End Select
 
@@ -1671,18 +1671,18 @@ Namespace vVE.vMSH
                             If VEConnector.s_bSendEvents Then
                                 EventCloneVMTaskIdentifier(asyncID)
 
-                                StartMonitoringJob(New TaskEntry(asyncID, VMObject.Identifier, VMObject.Name, VMObject.DBIndex, p_PowershellHelper.VirtualEnvironment, TaskSuccessEvent.eRefreshVMPowerStatus))
+                                StartMonitoringJob(New TaskEntry(asyncID, VMObject.Identifier, VMObject.Name, VMObject.DBIndex, p_PowershellHelper.VirtualEnvironment, TaskSuccessEvent.PowerStateRefresh))
                             End If
                         End If
                     End If
                 End If
             Catch ex As Exception
                 LastErrorDescription = ex.Message
-                Return VEFunctionsResult.eInternFailure
+                Return VEFunctionsResult.ErrorOccurred
             End Try
 
             ' Don't wait to switch off the machine!
-            If Asynchron Then Return VEFunctionsResult.eSuccess
+            If Asynchron Then Return VEFunctionsResult.Complete
 
             Dim retryCount As Integer
 
@@ -1697,18 +1697,18 @@ Namespace vVE.vMSH
                     End If
 
                     If (True) = (Not vm Is Nothing AndAlso vm.PowerStatus = requestedPowerStatus) Then
-                        Return VEFunctionsResult.eSuccess
+                        Return VEFunctionsResult.Complete
                     Else
                         Thread.Sleep(1000)
                         retryCount += 1
 
                         If retryCount > 30 Then
-                            Return VEFunctionsResult.eVMNotFound
+                            Return VEFunctionsResult.ErrorOccurred
                         End If
                     End If
 
                 Catch ex As Exception
-                    Return VEFunctionsResult.eVMNotFound
+                    Return VEFunctionsResult.ErrorOccurred
                 End Try
             Loop
         End Function
@@ -1786,7 +1786,7 @@ Namespace vVE.vMSH
 
                         bgwm.ReportProgress(1)
 
-                        Dim TaskEndState As TaskItemComplete = DirectCast(GetTaskStatusViaPSHelper(m_PowerShellHelper, CurrentTaskEntry.TaskIdentifier, CurrentTaskEntry.VMIdentifier, VEStructureTypes.eObject), TaskItemComplete)
+                        Dim TaskEndState As TaskItemComplete = DirectCast(GetTaskStatusViaPSHelper(m_PowerShellHelper, CurrentTaskEntry.TaskIdentifier, CurrentTaskEntry.VMIdentifier, VEStructureTypes.InfrastructureObject), TaskItemComplete)
                         bgwm.ReportProgress(1)
 
                         If TaskEndState Is Nothing OrElse String.IsNullOrEmpty(TaskEndState.TaskIdentifier) Then
@@ -1794,7 +1794,7 @@ Namespace vVE.vMSH
                         Else
                             Dim Clone As VirtualMachine = Nothing
 
-                            If TaskEndState.State = TaskStatus.eError OrElse TaskEndState.State = TaskStatus.eCanceled Then
+                            If TaskEndState.State = TaskStatus.ErrorOccurred OrElse TaskEndState.State = TaskStatus.Cancelled Then
                                 VEConnector.EventTaskErrorOccurred(CurrentTaskEntry.VMName & ":" & TaskEndState.EntityName, TaskEndState.ErrorMessage, CurrentTaskEntry.VMIdentifier, Nothing, CurrentTaskEntry.VirtualEnvironment.ServerAddress)
 
                                 bgwm.ReportProgress(1)
@@ -1812,17 +1812,17 @@ Namespace vVE.vMSH
                                 Clone.DBIndex = CurrentTaskEntry.VMDBIndex
                                 bLoopFinished = True
                                 e.Result = New KeyValuePair(Of TaskSuccessEvent, VirtualMachine)(CurrentTaskEntry.SuccessEvent, Clone)
-                            ElseIf TaskEndState.State = TaskStatus.eQueued Then
+                            ElseIf TaskEndState.State = TaskStatus.Queued Then
                                 If ((CurrentTaskEntry.TimeStamp > 0) AndAlso (CurrentTaskEntry.TimeStamp < (Environment.TickCount - 10 * 60 * 1000))) Then
                                     VEConnector.EventTaskErrorOccurred(CurrentTaskEntry.VMName, TaskEndState.ErrorMessage, CurrentTaskEntry.VMName, Nothing, String.Empty)
 
                                     ' stop because the 10-minute timeout was reached
                                     bLoopFinished = True
                                 End If
-                            ElseIf TaskEndState.State = TaskStatus.eComplete Then
+                            ElseIf TaskEndState.State = TaskStatus.Success Then
                                 'end read - task = completed
                                 Select Case CurrentTaskEntry.SuccessEvent
-                                    Case TaskSuccessEvent.eReadNewMachineAfterCloneTemplate, TaskSuccessEvent.eReadNewMachineAfterClone, TaskSuccessEvent.eDelayedSetOptionsAftercloneTemplate
+                                    Case TaskSuccessEvent.SendVMPropertiesAfterClone, TaskSuccessEvent.SendVMPropertiesAfterCreate, TaskSuccessEvent.StartFollowUp
                                         'Cloned VM boot event!
                                         If Not TaskEndState.EntityIdentifier Is Nothing Then
                                             Clone = GetVirtualMachineOrTemplateViaPSHelper(m_PowerShellHelper, TaskEndState.EntityIdentifier, True)
@@ -1831,10 +1831,10 @@ Namespace vVE.vMSH
                                             Clone = GetVirtualMachineOrTemplateByNameViaPSHelper(m_PowerShellHelper, CurrentTaskEntry.VMName, True)
                                         End If
                                         bLoopFinished = True
-                                    Case TaskSuccessEvent.eTaskProcessedSuccessfullyOneObject
+                                    Case TaskSuccessEvent.PowerOnAndRefreshProperties
                                         Clone = GetVirtualMachineOrTemplateByNameViaPSHelper(m_PowerShellHelper, CurrentTaskEntry.VMName, True)
                                         bLoopFinished = True
-                                    Case TaskSuccessEvent.eRefreshObjectAfterDelete
+                                    Case TaskSuccessEvent.NotifyDeleted
                                         'Nothing to expect here!
                                         Clone = New VirtualMachine(CurrentTaskEntry.VMName, False)
                                         Clone.Identifier = CurrentTaskEntry.VMIdentifier
@@ -1898,7 +1898,7 @@ Namespace vVE.vMSH
                         Dim vmNewItem As VirtualMachine = DirectCast(TaskCompleteResults.Value.Clone, VirtualMachine)
                         Dim StartEvent As TaskSuccessEvent = TaskCompleteResults.Key
                         Select Case StartEvent
-                            Case TaskSuccessEvent.eDelayedSetOptionsAftercloneTemplate
+                            Case TaskSuccessEvent.StartFollowUp
                                 'start set properties after Clone Template to VM
 
                                 Dim vCentralDB As IDataAccess
@@ -1912,17 +1912,17 @@ Namespace vVE.vMSH
                                 vCentralDB = VEDataAccessFactorySQL.GetInstance.GetDataAccess
 
                                 Try
-                                    dictVESettings = vCentralDB.GetSettingsDictionary(vmNewItem.DBIndex, VirtualEnvironmentType.eMicrosoftHostServer)
-                                    dictVESettings.TryGetValue(VESettings.eMSHVMPropertySetAfterStart, strSetVMTaskIdentifier)
+                                    dictVESettings = vCentralDB.GetSettingsDictionary(vmNewItem.DBIndex, VirtualEnvironmentType.Microsoft)
+                                    dictVESettings.TryGetValue(VESettings.ClientServerCreateTaskFollowUpID, strSetVMTaskIdentifier)
                                     If String.IsNullOrEmpty(strSetVMTaskIdentifier) Then
-                                        dictVESettings.TryGetValue(VESettings.eMSHVMPropertySetBeforeStart, strCommand)
-                                        If String.IsNullOrEmpty(strCommand) OrElse vmNewItem.PowerStatus = PowerState.eDisposable OrElse String.IsNullOrEmpty(vmNewItem.Identifier) Then
+                                        dictVESettings.TryGetValue(VESettings.ClientServerCreateTaskFollowUpScript, strCommand)
+                                        If String.IsNullOrEmpty(strCommand) OrElse vmNewItem.PowerStatus = PowerState.Failed OrElse String.IsNullOrEmpty(vmNewItem.Identifier) Then
                                             'no set, so add read relieve 
-                                            dictVESettings.TryGetValue(VESettings.eCloneVMTaskIdentifier, strCreateTaskIdentifier)
+                                            dictVESettings.TryGetValue(VESettings.ClientServerCreateTaskID, strCreateTaskIdentifier)
                                             If String.IsNullOrEmpty(strCreateTaskIdentifier) Then
                                                 Return
                                             Else
-                                                taskEntryClone = New TaskEntry(strCreateTaskIdentifier, vmNewItem.DBIndex.ToString, vmNewItem.Name, vmNewItem.DBIndex, vmNewItem.VMVirtualEnvironment, TaskSuccessEvent.eReadNewMachineAfterCloneTemplate)
+                                                taskEntryClone = New TaskEntry(strCreateTaskIdentifier, vmNewItem.DBIndex.ToString, vmNewItem.Name, vmNewItem.DBIndex, vmNewItem.VMVirtualEnvironment, TaskSuccessEvent.SendVMPropertiesAfterClone)
 
                                                 m_lstTasks.Add(taskEntryClone)
                                             End If
@@ -1952,14 +1952,14 @@ Namespace vVE.vMSH
                                                     strCreateTaskIdentifier = jobnbr.Item(jobnbr.Count() - 1).Properties.Item("ID").Value.ToString()
                                                     If Not String.IsNullOrEmpty(strCreateTaskIdentifier) Then
                                                         'start First read relieve after creating machine
-                                                        vCentralDB.SetSetting(vmNewItem.DBIndex, VirtualEnvironmentType.eMicrosoftHostServer, VESettings.eMSHVMPropertySetAfterStart, strCreateTaskIdentifier, selbeTixUser.GetUserIdentity.FullName)
-                                                        vCentralDB.SetSetting(vmNewItem.DBIndex, VirtualEnvironmentType.eMicrosoftHostServer, VESettings.eCloneVMTaskIdentifier, strCreateTaskIdentifier, selbeTixUser.GetUserIdentity.FullName)
+                                                        vCentralDB.SetSetting(vmNewItem.DBIndex, VirtualEnvironmentType.Microsoft, VESettings.ClientServerCreateTaskFollowUpID, strCreateTaskIdentifier, selbeTixUser.GetUserIdentity.FullName)
+                                                        vCentralDB.SetSetting(vmNewItem.DBIndex, VirtualEnvironmentType.Microsoft, VESettings.ClientServerCreateTaskID, strCreateTaskIdentifier, selbeTixUser.GetUserIdentity.FullName)
 
 
                                                         EventCloneVMTaskIdentifier(strCreateTaskIdentifier)
 
                                                         Dim Value As String = String.Empty
-                                                        dictVESettings.TryGetValue(VESettings.eMSHStartVMAfterCloneVMTemplate, Value)
+                                                        dictVESettings.TryGetValue(VESettings.TemplatePowerOnByCreate, Value)
                                                         If String.Compare(Value, "1") = 0 Then
                                                             'Start VM when PowerOn is defined
 
@@ -1974,7 +1974,7 @@ Namespace vVE.vMSH
                                                             End Try
                                                         End If
 
-                                                        taskEntryClone = New TaskEntry(strCreateTaskIdentifier, vmNewItem.DBIndex.ToString, vmNewItem.Name, vmNewItem.DBIndex, vmNewItem.VMVirtualEnvironment, TaskSuccessEvent.eReadNewMachineAfterCloneTemplate)
+                                                        taskEntryClone = New TaskEntry(strCreateTaskIdentifier, vmNewItem.DBIndex.ToString, vmNewItem.Name, vmNewItem.DBIndex, vmNewItem.VMVirtualEnvironment, TaskSuccessEvent.SendVMPropertiesAfterClone)
                                                         m_lstTasks.Add(taskEntryClone)
                                                     End If
                                                 Catch ex As Exception
@@ -1984,7 +1984,7 @@ Namespace vVE.vMSH
                                         End If
                                     Else
                                         EventCloneVMTaskIdentifier(strSetVMTaskIdentifier)
-                                        taskEntryClone = New TaskEntry(strSetVMTaskIdentifier, vmNewItem.DBIndex.ToString, vmNewItem.Name, vmNewItem.DBIndex, vmNewItem.VMVirtualEnvironment, TaskSuccessEvent.eReadNewMachineAfterCloneTemplate)
+                                        taskEntryClone = New TaskEntry(strSetVMTaskIdentifier, vmNewItem.DBIndex.ToString, vmNewItem.Name, vmNewItem.DBIndex, vmNewItem.VMVirtualEnvironment, TaskSuccessEvent.SendVMPropertiesAfterClone)
                                         m_lstTasks.Add(taskEntryClone)
                                     End If
                                 Finally
@@ -1993,13 +1993,13 @@ Namespace vVE.vMSH
                                     End If
                                 End Try
 
-                            Case TaskSuccessEvent.eReadNewMachineAfterCloneTemplate, TaskSuccessEvent.eReadNewMachineAfterClone
-                                If TaskCompleteResults.Key = TaskSuccessEvent.eReadNewMachineAfterClone Then
+                            Case TaskSuccessEvent.SendVMPropertiesAfterClone, TaskSuccessEvent.SendVMPropertiesAfterCreate
+                                If TaskCompleteResults.Key = TaskSuccessEvent.SendVMPropertiesAfterCreate Then
                                     EventCreateVMTaskComplete(vmNewItem)
                                 Else
                                     EventCloneVMTaskComplete(vmNewItem)
                                 End If
-                            Case TaskSuccessEvent.eTaskProcessedSuccessfullyOneObject
+                            Case TaskSuccessEvent.PowerOnAndRefreshProperties
                                 ' start the VM
                                 Dim newVmHelper As New CPowershellHelper(vmNewItem.VMVirtualEnvironment)
                                 Try
@@ -2011,13 +2011,13 @@ Namespace vVE.vMSH
                                     End If
                                 End Try
 
-                            Case TaskSuccessEvent.eRefreshVMPowerStatus
+                            Case TaskSuccessEvent.PowerStateRefresh
                                 EventRefreshVMPowerStatus(vmNewItem)
 
-                            Case TaskSuccessEvent.eRefreshVM
+                            Case TaskSuccessEvent.RefreshVMProperties
                                 EventRefreshChildProperties(vmNewItem)
 
-                            Case TaskSuccessEvent.eRefreshObjectAfterDelete
+                            Case TaskSuccessEvent.NotifyDeleted
                                 EventObjectChildDeleted(vmNewItem.Identifier)
 
                             Case Else
@@ -2062,7 +2062,7 @@ Namespace vVE.vMSH
                 If Not ConnectEnvironment() Then
                     returnItem.ErrorMessage = String.Format(MainResources.GetString("ErrorConnectEnvironment"), Me.MyType.ToString(), m_clsEnvironment.ServerAddress)
 
-                    returnItem.State = TaskStatus.eError
+                    returnItem.State = TaskStatus.ErrorOccurred
                     Return returnItem
                 End If
             End If
@@ -2085,14 +2085,14 @@ Namespace vVE.vMSH
 
                 If p_PowershellHelper Is Nothing Then
                     returnItem.ErrorMessage = String.Format(MainResources.GetString("ErrorConnectEnvironment"), String.Empty)
-                    returnItem.State = TaskStatus.eError
+                    returnItem.State = TaskStatus.ErrorOccurred
                     Return returnItem
                 End If
 
                 Dim taskObjects As Collection(Of PSObject) = p_PowershellHelper.ExecuteCommand(CommandBuilder.ToString, False)
                 If taskObjects Is Nothing OrElse taskObjects.Count = 0 OrElse taskObjects.Item(taskObjects.Count() - 1) Is Nothing Then
                     'no job found (yet) --> maybe a timeout or failure.
-                    returnItem.State = TaskStatus.eQueued
+                    returnItem.State = TaskStatus.Queued
                     Return returnItem
                 End If
 
@@ -2124,19 +2124,19 @@ Namespace vVE.vMSH
                                 Case "Status"
                                     Select Case psProperty.Value.ToString()
                                         Case "Completed", "SucceedWithInfo"
-                                            returnItem.State = TaskStatus.eComplete
+                                            returnItem.State = TaskStatus.Success
 
                                         Case "Failed"
-                                            returnItem.State = TaskStatus.eError
+                                            returnItem.State = TaskStatus.ErrorOccurred
 
                                         Case "Running"
-                                            returnItem.State = TaskStatus.eRunning
+                                            returnItem.State = TaskStatus.Running
 
                                         Case "Canceled"
-                                            returnItem.State = TaskStatus.eCanceled
+                                            returnItem.State = TaskStatus.Cancelled
 
                                         Case Else
-                                            returnItem.State = TaskStatus.eUnknown
+                                            returnItem.State = TaskStatus.Unknown
                                     End Select
 
                                 Case "ProgressValue"
@@ -2156,7 +2156,7 @@ Namespace vVE.vMSH
 
             Catch ex As Exception
                 returnItem.ErrorMessage = ex.Message
-                returnItem.State = TaskStatus.eError
+                returnItem.State = TaskStatus.ErrorOccurred
             End Try
 
             Return returnItem
@@ -2189,8 +2189,8 @@ Namespace vVE.vMSH
 
             If Not colLHostList Is Nothing AndAlso colLHostList.Count > 0 Then
                 For Each LibraryShare As PSObject In colLHostList
-                    VehostItem = New VEStructureItem(LibraryShare.Properties(HostProperties.Name.ToString).Value.ToString(), LibraryShare.Properties(HostProperties.ID.ToString).Value.ToString(), VEStructureTypes.eHost)
-                    VehostItem.VEType = VirtualEnvironmentType.eMicrosoftHostServer
+                    VehostItem = New VEStructureItem(LibraryShare.Properties(HostProperties.Name.ToString).Value.ToString(), LibraryShare.Properties(HostProperties.ID.ToString).Value.ToString(), VEStructureTypes.HostSystem)
+                    VehostItem.VEType = VirtualEnvironmentType.Microsoft
 
                     VehostItem.CapacityTotal = Convert.ToDecimal(LibraryShare.Properties(HostProperties.TotalStorageCapacity.ToString).Value)
                     ' Check if DisplayCapacity is 0, because of the performing divison by 0.
@@ -2211,8 +2211,8 @@ Namespace vVE.vMSH
                     'Get Disks of Hosts
                     Dim ChildItem As VEStructureItem
                     For Each LibraryDisk As PSObject In DirectCast(CType(LibraryShare.Properties(HostProperties.DiskVolumes.ToString).Value, PSObject).BaseObject, ArrayList)
-                        ChildItem = New VEStructureItem(LibraryDisk.Properties(DiskVolumeProperties.Name.ToString).Value.ToString(), LibraryDisk.Properties(DiskVolumeProperties.ID.ToString).Value.ToString(), VEStructureTypes.eDatastore)
-                        ChildItem.VEType = VirtualEnvironmentType.eMicrosoftHostServer
+                        ChildItem = New VEStructureItem(LibraryDisk.Properties(DiskVolumeProperties.Name.ToString).Value.ToString(), LibraryDisk.Properties(DiskVolumeProperties.ID.ToString).Value.ToString(), VEStructureTypes.Datastore)
+                        ChildItem.VEType = VirtualEnvironmentType.Microsoft
 
 
                         ChildItem.CapacityTotal = (Convert.ToDecimal(LibraryDisk.Properties(DiskVolumeProperties.Capacity.ToString).Value))
@@ -2615,8 +2615,8 @@ Namespace vVE.vMSH
                     If Not LogicalNetworksOfHost Is Nothing Then
                         Dim childLogicalNetwork As VEStructureItem
                         For Each LibraryNetwork As PSObject In LogicalNetworksOfHost
-                            childLogicalNetwork = New VEStructureItem(LibraryNetwork.Properties("Name").Value.ToString(), LibraryNetwork.Properties("ID").Value.ToString(), VEStructureTypes.eNetwork)
-                            childLogicalNetwork.VEType = VirtualEnvironmentType.eMicrosoftHostServer
+                            childLogicalNetwork = New VEStructureItem(LibraryNetwork.Properties("Name").Value.ToString(), LibraryNetwork.Properties("ID").Value.ToString(), VEStructureTypes.Network)
+                            childLogicalNetwork.VEType = VirtualEnvironmentType.Microsoft
                             childLogicalNetwork.DisplayName = childLogicalNetwork.Name
 
                             If VehostItem.Networks Is Nothing Then
@@ -2634,8 +2634,8 @@ Namespace vVE.vMSH
             If Not colLLibraryServes Is Nothing AndAlso colLLibraryServes.Count > 0 Then
                 Dim childLibraryServer As VEStructureItem
                 For Each item As PSObject In colLLibraryServes
-                    childLibraryServer = New VEStructureItem(item.Properties(LibraryServerProperties.Name.ToString).Value.ToString(), item.Properties(LibraryServerProperties.ID.ToString).Value.ToString(), VEStructureTypes.eLibraryServer)
-                    childLibraryServer.VEType = VirtualEnvironmentType.eMicrosoftHostServer
+                    childLibraryServer = New VEStructureItem(item.Properties(LibraryServerProperties.Name.ToString).Value.ToString(), item.Properties(LibraryServerProperties.ID.ToString).Value.ToString(), VEStructureTypes.LibraryServer)
+                    childLibraryServer.VEType = VirtualEnvironmentType.Microsoft
                     childLibraryServer.DisplayName = childLibraryServer.Name
                     lstInfrastructure.Add(childLibraryServer.Identifier, childLibraryServer)
 
@@ -2649,8 +2649,8 @@ Namespace vVE.vMSH
             If Not colLibrarShares Is Nothing AndAlso colLibrarShares.Count > 0 Then
                 Dim childLibraryShare As VEStructureItem
                 For Each LibraryShare As PSObject In colLibrarShares
-                    childLibraryShare = New VEStructureItem(LibraryShare.Properties(LibraryShareProperties.Name.ToString).Value.ToString(), LibraryShare.Properties(LibraryShareProperties.ID.ToString).Value.ToString(), VEStructureTypes.eDatastore)
-                    childLibraryShare.VEType = VirtualEnvironmentType.eMicrosoftHostServer
+                    childLibraryShare = New VEStructureItem(LibraryShare.Properties(LibraryShareProperties.Name.ToString).Value.ToString(), LibraryShare.Properties(LibraryShareProperties.ID.ToString).Value.ToString(), VEStructureTypes.Datastore)
+                    childLibraryShare.VEType = VirtualEnvironmentType.Microsoft
                     childLibraryShare.DisplayName = childLibraryShare.Name & " (" & LibraryShare.Properties(LibraryShareProperties.Path.ToString).Value.ToString() & ")"
 
                     sLibraryServerPath = LibraryShare.Properties(LibraryShareProperties.LibraryServer.ToString).Value.ToString
@@ -2696,7 +2696,7 @@ Namespace vVE.vMSH
         End Function
 
         Public Overrides Function CloneToTemplate(ByVal Sources As PropertiesToCommit, ByVal NameOfTemplate As String) As CloneCreateResults
-            Return CloneCreateResults.eUnknown
+            Return CloneCreateResults.UnKnown
         End Function
 
         Public Overrides Function MigrateVM(ByVal VMObject As VirtualMachine, ByVal Target As PropertiesToCommit) As Boolean
@@ -2725,7 +2725,7 @@ Namespace vVE.vMSH
             Dim jobResults As Collection(Of PSObject)
 
             Dim MaxReadItems As Integer
-            Select Case Convert.ToInt32(Filter(SearchOptions.eTopRows))
+            Select Case Convert.ToInt32(Filter(SearchOptions.Numbers))
                 Case 22
                     MaxReadItems = 200
                 Case 21
@@ -2734,12 +2734,12 @@ Namespace vVE.vMSH
                     MaxReadItems = 20
             End Select
 
-            Dim FirstDate As Date = Date.FromFileTime(Convert.ToInt64(Filter(SearchOptions.eFirstDate)))
+            Dim FirstDate As Date = Date.FromFileTime(Convert.ToInt64(Filter(SearchOptions.TimeRangeStart)))
 
             Dim CommandString As String = "get-scjob -newest (24*"
             Dim JobCommand As String = CommandString & CStr(DateTime.Today.Subtract(FirstDate.Date).Days + 1) & ") "
-            If Filter.ContainsKey(SearchOptions.eObjectID) AndAlso Not String.IsNullOrEmpty(Filter(SearchOptions.eObjectID)) Then
-                JobCommand = JobCommand & String.Format("|where-object{{$_.starttime -gt (get-date ""{0}"") -and $_.TargetObjectID -eq '{1}'}}", FirstDate.ToString, EscapePSSingleQuoted(Filter(SearchOptions.eObjectID)))
+            If Filter.ContainsKey(SearchOptions.ItemIdentifier) AndAlso Not String.IsNullOrEmpty(Filter(SearchOptions.ItemIdentifier)) Then
+                JobCommand = JobCommand & String.Format("|where-object{{$_.starttime -gt (get-date ""{0}"") -and $_.TargetObjectID -eq '{1}'}}", FirstDate.ToString, EscapePSSingleQuoted(Filter(SearchOptions.ItemIdentifier)))
             Else
                 JobCommand = JobCommand & String.Format("|where-object{{$_.starttime -gt (get-date ""{0}"")}}", FirstDate.ToString)
             End If
@@ -2796,19 +2796,19 @@ Namespace vVE.vMSH
                             Case "Status"
                                 Select Case dataProperty.Value.ToString()
                                     Case "Completed", "SucceedWithInfo"
-                                        ChildItem.State = TaskStatus.eComplete
+                                        ChildItem.State = TaskStatus.Success
 
                                     Case "Failed"
-                                        ChildItem.State = TaskStatus.eError
+                                        ChildItem.State = TaskStatus.ErrorOccurred
 
                                     Case "Running"
-                                        ChildItem.State = TaskStatus.eRunning
+                                        ChildItem.State = TaskStatus.Running
 
                                     Case "Canceled"
-                                        ChildItem.State = TaskStatus.eCanceled
+                                        ChildItem.State = TaskStatus.Cancelled
 
                                     Case Else
-                                        ChildItem.State = TaskStatus.eUnknown
+                                        ChildItem.State = TaskStatus.Unknown
                                 End Select
 
                         End Select
@@ -2839,12 +2839,12 @@ Namespace vVE.vMSH
 
         Public Overrides Function CancelTask(ByVal TaskIdentifier As String, ByVal TaskOwnerObject As VEStructureItem) As VEFunctionsResult
             Dim taskObjects As Collection(Of PSObject)
-            Dim returnValue As VEFunctionsResult = VEFunctionsResult.eInternFailure
+            Dim returnValue As VEFunctionsResult = VEFunctionsResult.ErrorOccurred
             Dim lstTasks As New SortedList(Of Integer, TaskItemComplete)
 
             If m_PowerShellHelper Is Nothing OrElse Not m_PowerShellHelper.IsPowerShellAvailable Then
                 If Not ConnectEnvironment() Then
-                    Return VEFunctionsResult.ePoweredOff
+                    Return VEFunctionsResult.ConnectionFailed
                 End If
             End If
 
@@ -2852,7 +2852,7 @@ Namespace vVE.vMSH
 
             taskObjects = m_PowerShellHelper.ExecuteCommand(Commandstring, False)
 
-            Return VEFunctionsResult.eSuccess
+            Return VEFunctionsResult.Complete
         End Function
 
         Public Overrides Sub StopThreads()
@@ -2869,14 +2869,14 @@ Namespace vVE.vMSH
 
 
             If String.IsNullOrEmpty(SourceIdentifier) Then
-                returnValue.Result = CloneCreateResults.eObjectToCloneNotExists
+                returnValue.Result = CloneCreateResults.SourceVMMissing
                 Return returnValue
             End If
 
             returnValue.SourceMachine = GetVirtualMachineOrTemplate(SourceIdentifier, True)
 
             'Get SourceProperty list
-            copyProperties = New PropertiesToCommit(VirtualEnvironmentType.eMicrosoftHostServer)
+            copyProperties = New PropertiesToCommit(VirtualEnvironmentType.Microsoft)
 
 
             With copyProperties
@@ -2884,10 +2884,10 @@ Namespace vVE.vMSH
                 .VMDescription = NewDescription
 
 
-                .VirtualMachineItem = New VEStructureItem(returnValue.SourceMachine.Name, returnValue.SourceMachine.Identifier, VEStructureTypes.eVirtualMachine)
-                .Datastore = New VEStructureItem(String.Empty, returnValue.SourceMachine.DatastoreIdentifier, VEStructureTypes.eDatastore)
-                .ResourcePool = New VEStructureItem(String.Empty, returnValue.SourceMachine.ResourcePoolIdentifier, VEStructureTypes.eResourcePool)
-                .VMFolder = New VEStructureItem(String.Empty, returnValue.SourceMachine.ParentFolderIdentifier, VEStructureTypes.eVMFolder)
+                .VirtualMachineItem = New VEStructureItem(returnValue.SourceMachine.Name, returnValue.SourceMachine.Identifier, VEStructureTypes.VirtualMachine)
+                .Datastore = New VEStructureItem(String.Empty, returnValue.SourceMachine.DatastoreIdentifier, VEStructureTypes.Datastore)
+                .ResourcePool = New VEStructureItem(String.Empty, returnValue.SourceMachine.ResourcePoolIdentifier, VEStructureTypes.ResourcePool)
+                .VMFolder = New VEStructureItem(String.Empty, returnValue.SourceMachine.ParentFolderIdentifier, VEStructureTypes.VMFolder)
                 .PowerOn = False
                 .HardDiskFormat = 0
 
@@ -2901,7 +2901,7 @@ Namespace vVE.vMSH
 
             Catch ex As Exception
                 returnValue.ErrorDescription = ex.Message
-                returnValue.Result = CloneCreateResults.eInternalError
+                returnValue.Result = CloneCreateResults.ErrorOccurred
             End Try
 
             If Asynchron Then
@@ -2932,18 +2932,18 @@ Namespace vVE.vMSH
             Dim bJobFinished As Boolean
 
             While Not bJobFinished
-                Dim tState As TaskItemComplete = DirectCast(GetTaskStatus(strJobID, Nothing, VEStructureTypes.eObject), TaskItemComplete)
+                Dim tState As TaskItemComplete = DirectCast(GetTaskStatus(strJobID, Nothing, VEStructureTypes.InfrastructureObject), TaskItemComplete)
 
                 If Not tState Is Nothing Then
 
                     Select Case tState.State
-                        Case TaskStatus.eError
+                        Case TaskStatus.ErrorOccurred
                             clsResult.ErrorDescription = tState.ErrorMessage
                             bJobFinished = True
-                            clsResult.Result = CloneCreateResults.eInternalError
+                            clsResult.Result = CloneCreateResults.ErrorOccurred
 
-                        Case TaskStatus.eComplete
-                            clsResult.Result = CloneCreateResults.eProcessing
+                        Case TaskStatus.Success
+                            clsResult.Result = CloneCreateResults.Complete
                             clsResult.TargetMachine = GetVirtualMachineOrTemplate(tState.EntityIdentifier, True)
                             bJobFinished = True
 

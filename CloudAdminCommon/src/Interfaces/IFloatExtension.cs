@@ -1,6 +1,6 @@
 using System.Drawing;
 
-namespace CloudAdminUI.DockControls
+namespace CloudAdminCommon.Interfaces
 {
     /// <summary>
     /// Interface for Extension if

@@ -4,7 +4,7 @@ using System.Windows.Forms;
 
 #endregion
 
-namespace CloudAdminUI.DockControls
+namespace CloudAdminCommon.Interfaces
 {
     /// <summary>
     /// Interface for DockControls with extra ContextMenuStrip

@@ -1,0 +1,10 @@
+using CloudAdminAPI.DataObjects;
+
+namespace CloudAdminCommon.DataObjects
+{
+    public class CredentialsParameter
+    {
+        public BaseItem BaseItem;
+        public CredentialsProperties CredentialsProperties;
+    }
+}

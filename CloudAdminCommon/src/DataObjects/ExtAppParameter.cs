@@ -1,0 +1,10 @@
+using CloudAdminAPI.DataObjects;
+
+namespace CloudAdminCommon.DataObjects
+{
+    public class ExtAppParameter
+    {
+        public BaseItem BaseItem;
+        public ExtAppProperties ExtAppProperties;
+    }
+}

@@ -1,0 +1,9 @@
+using CloudAdminAPI.DataObjects;
+
+namespace CloudAdminCommon.DataObjects
+{
+    public class FolderParameter
+    {
+        public BaseItem BaseItem;
+    }
+}

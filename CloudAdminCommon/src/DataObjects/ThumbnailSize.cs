@@ -1,0 +1,12 @@
+namespace CloudAdminCommon.DataObjects
+{
+    /// <summary>
+    /// Size of the overview thumbnails.
+    /// </summary>
+    public enum ThumbnailSize
+    {
+        Small,
+        Medium,
+        Large
+    }
+}

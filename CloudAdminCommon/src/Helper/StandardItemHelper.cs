@@ -1,0 +1,55 @@
+using System;
+using CloudAdminAPI;
+using CloudAdminAPI.DataObjects;
+using CloudAdminCommon.Access;
+using CloudAdminCommon.DataObjects;
+using CommonHelper.Helper;
+
+namespace CloudAdminCommon.Helper
+{
+    /// <summary>
+    /// Builds the runtime parameters of stored connections and credentials.
+    /// </summary>
+    public static class StandardItemHelper
+    {
+        /// <summary>
+        /// A connection with all its property objects; a property the connection does not store
+        /// itself is taken from the default connection.
+        /// </summary>
+        public static ConnectionParameter GetConnection(Guid itemId)
+        {
+            ConnectionParameter param = new ConnectionParameter();
+            param.BaseItem = (BaseItem)DataAccessor.BaseItemGet(itemId);
+            param.Properties = DataAccessor.PropertiesItemGet(itemId, BaseIds.NodeTypeIds.Connection);
+            param.ConnectionProperties = (ConnectionProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.ConnectionProperties, typeof(ConnectionProperties));
+            param.DisplayProperties = (DisplayProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.BaseDisplay, typeof(DisplayProperties));
+            param.ConnectionCredentialsProperties = (AssignedCredentialsProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.CredAssignment, typeof(AssignedCredentialsProperties));
+            param.ConnectionExtAppProperties = (ConnectionExtAppProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.ExtAppAssignment, typeof(ConnectionExtAppProperties));
+            param.Protocol = param.ConnectionProperties.Protocol;
+            if (param.ConnectionCredentialsProperties.CredentialsId != Guid.Empty)
+                param.CredentialsParameter = GetCredentials(param.ConnectionCredentialsProperties.CredentialsId);
+            return param;
+        }
+
+        /// <summary>
+        /// A credentials item with its properties; BaseItem stays null when the item is gone.
+        /// </summary>
+        public static CredentialsParameter GetCredentials(Guid itemId)
+        {
+            CredentialsParameter param = new CredentialsParameter();
+            param.BaseItem = (BaseItem)DataAccessor.BaseItemGet(itemId);
+            if (param.BaseItem != null)
+                param.CredentialsProperties = (CredentialsProperties)SerializerFunctions.GetObjectFromXmlString(typeof(CredentialsProperties),
+                    DataAccessor.PropertiesGet(itemId, BaseIds.NodeTypeIds.Credential, BaseIds.NodeRolePropertyIds.CredentialProperties));
+            return param;
+        }
+
+        private static object GetProperty(Guid itemId, Guid propertyId, Type type)
+        {
+            string xml = DataAccessor.PropertiesGet(itemId, BaseIds.NodeTypeIds.Connection, propertyId);
+            if (string.IsNullOrEmpty(xml))
+                xml = DataAccessor.PropertiesGet(DataAccessor.ID_DEFAULT_CONNECTION, BaseIds.NodeTypeIds.Connection, propertyId);
+            return SerializerFunctions.GetObjectFromXmlString(type, xml);
+        }
+    }
+}

@@ -1,0 +1,119 @@
+using System;
+using System.IO;
+using CloudAdminCommon.Helper;
+using Xunit;
+
+namespace CloudAdminCommon.Tests
+{
+    public class CmdLineArgumentsTests
+    {
+        [Fact]
+        public void EnvironmentSwitchesAreRead()
+        {
+            CmdLineArguments args = new CmdLineArguments();
+
+            Assert.True(args.ReadArguments(new[] { "/instance:Main office", "/SettingsFile:env.roCCenv", "/ConfigFile:list.xml",
+                "/profilefile:p.xml", "/DCS:Data Source=tcp:db1;Initial Catalog=ca", "/NoEnvironmentSwitch" }));
+
+            Assert.Equal("Main office", args.StartInstance);
+            Assert.Equal("env.roCCenv", args.SettingsFile);
+            Assert.Equal("list.xml", args.ConfigFile);
+            Assert.Equal("p.xml", args.ProfileFile);
+            // only the first colon separates the switch from its value
+            Assert.Equal("Data Source=tcp:db1;Initial Catalog=ca", args.DCS);
+            Assert.True(args.NoEnvironmentSwitch);
+        }
+
+        [Fact]
+        public void LoginSwitchesAreRead()
+        {
+            CmdLineArguments args = new CmdLineArguments();
+
+            Assert.True(args.ReadArguments(new[] { "/LoginSubmit", "/LoginUsername:admin", "/LoginPassword:secret",
+                "/LoginDomain:corp.local", "/LoginMethod:1", "/LoginIntegrated:false", "/PassThrough:true" }));
+
+            Assert.True(args.LoginSubmit);
+            Assert.Equal("admin", args.LoginUsername);
+            Assert.Equal("secret", args.LoginPassword);
+            Assert.Equal("corp.local", args.LoginDomain);
+            Assert.Equal("1", args.LoginMethod);
+            Assert.False(args.LoginIntegrated);
+            Assert.True(args.LoginIntegratedSet);
+            Assert.Equal("true", args.PassThrough);
+        }
+
+        [Fact]
+        public void JobSwitchesAreRead()
+        {
+            Guid id = Guid.NewGuid();
+            CmdLineArguments args = new CmdLineArguments();
+
+            Assert.True(args.ReadArguments(new[] { "/SyncAction:CSV", "/SyncId:" + id, "/SyncOutputFile:sync.log",
+                "/ExportAction:ConnectionsCsv", "/ExportId:" + id.ToString("B"), "/ExportStartDate:2015-01-01", "/ExportOutputFile:export.csv",
+                "/ImportAction:ConnectionsCsv", "/ImportId:" + id, "/ImportSourceFile:in.csv", "/ImportOutputFile:import.log" }));
+
+            Assert.Equal("CSV", args.SyncAction);
+            Assert.Equal(id, args.SyncId);
+            Assert.Equal("sync.log", args.SyncOutputFile);
+            Assert.Equal(id, args.ExportId);
+            Assert.Equal(new DateTime(2015, 1, 1), args.ExportStartDate);
+            // a date not given leaves the range open
+            Assert.Equal(DateTime.MaxValue, args.ExportEndDate);
+            Assert.Equal("export.csv", args.ExportOutputFile);
+            Assert.Equal("ConnectionsCsv", args.ImportAction);
+            Assert.Equal(id, args.ImportId);
+            Assert.Equal("in.csv", args.ImportSourceFile);
+            Assert.Equal("import.log", args.ImportOutputFile);
+        }
+
+        [Fact]
+        public void RunFlagsAreRead()
+        {
+            CmdLineArguments args = new CmdLineArguments();
+
+            Assert.True(args.ReadArguments(new[] { "-novideorecording", "/OnlyOneInstance", "/UpgradeSilent:true", "/UpgradeCheckShowError", "/ResetLayout" }));
+
+            Assert.True(args.NoVideoRecording);
+            Assert.True(args.OnlyOneInstance);
+            Assert.True(args.UpgradeSilent);
+            Assert.True(args.UpgradeCheckShowError);
+            Assert.True(args.ResetLayout);
+        }
+
+        [Fact]
+        public void UnknownSwitchEndsTheProgramWithTheUsage()
+        {
+            string output = Path.GetTempFileName();
+            try
+            {
+                CmdLineArguments args = new CmdLineArguments();
+
+                // the output file named after the bad switch still receives the usage
+                Assert.False(args.ReadArguments(new[] { "/OnlyOneInstance", "/Bogus:1", "/SyncOutputFile:" + output }));
+
+                string text = File.ReadAllText(output);
+                Assert.Contains("/Bogus:1", text);
+                Assert.Contains(CmdLineArguments.Usage, text);
+            }
+            finally
+            {
+                File.Delete(output);
+            }
+        }
+
+        [Fact]
+        public void IdThatIsNoGuidIsRejected()
+        {
+            string output = Path.GetTempFileName();
+            try
+            {
+                Assert.False(new CmdLineArguments().ReadArguments(new[] { "/ExportOutputFile:" + output, "/ExportId:12" }));
+                Assert.Contains("/ExportId:12", File.ReadAllText(output));
+            }
+            finally
+            {
+                File.Delete(output);
+            }
+        }
+    }
+}

@@ -1,0 +1,120 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Net;
+using System.Net.Sockets;
+using CloudAdminAPI.DataObjects;
+using CloudAdminCommon.DataObjects;
+using CloudAdminCommon.Interfaces;
+using PlugInRDP.DataObjects;
+using PlugInRDP.Helper;
+using PlugInTests;
+using Xunit;
+
+namespace PlugInRDP.Tests
+{
+    public class PlugInRdpTests : IDisposable
+    {
+        private readonly PlugInTestHost m_Host = new PlugInTestHost();
+        private readonly PlugInRdp.PlugInRdp m_PlugIn = new PlugInRdp.PlugInRdp();
+
+        public void Dispose()
+        {
+            m_Host.Dispose();
+        }
+
+        [Fact]
+        public void PagesSaveAndReloadTheirProperties()
+        {
+            Guid gatewayCredentials = m_Host.AddCredentials("gateway account");
+            m_Host.PagesGiveBackTheirProperties(m_PlugIn, new Dictionary<Type, object>
+            {
+                { typeof(RDPConnectionProperties), new RDPConnectionProperties { Port = 3390, ConnectToConsole = true, Compression = true, ReconnectIfConnectionDroped = false,
+                    ClientProtocolSpec = RDPConnectionProperties.ClientSpec.ThinClientMode, Authentication = RDPConnectionProperties.AuthenticationLevel.RequireAuth, UseMultiMonitor = true, DisableCredSSP = true, PluginsEnabled = true } },
+                { typeof(RDPExperienceProperties), new RDPExperienceProperties { ColorDepth = RDPExperienceProperties.RDPColorDepthTypes._24bit, SmartSizing = false, FontSmoothing = false, ShowContentsWhileDraging = true } },
+                { typeof(RDPLocalResourcesProperties), new RDPLocalResourcesProperties { ClipBoard = false, Printer = true, SmartCard = true,
+                    KeyboardMode = RDPLocalResourcesProperties.RDPKeyboardMode.ApplyRemote, RemoteAudioRecording = RDPLocalResourcesProperties.RDPRemoteAudioRecording.RecordFromThisComputer } },
+                { typeof(RDPStartProgramProperties), new RDPStartProgramProperties { StartProgram = true, ExecutablePath = @"C:\tools\app.exe", StartFolder = @"C:\tools" } },
+                { typeof(RDPGatewayProperties), new RDPGatewayProperties { UsageType = RDPGatewayProperties.RDGatewayUsageTypes.UseThese, Servername = "gw.example.org",
+                    LogonType = RDGatewayLogonTypes.SmartCard, BypassRDG = true, CredentialsId = gatewayCredentials } },
+            });
+        }
+
+        private IClientControl Connect(int port, List<string> events)
+        {
+            IClientControl client = m_PlugIn.GetClientControl(ConnectionProtocols.RDP);
+            client.OnConnected += () => events.Add("connected");
+            client.OnDisconnected += () => events.Add("disconnected");
+            m_Host.Form.Controls.Add((System.Windows.Forms.Control)client);
+            ConnectionParameter param = new ConnectionParameter
+            {
+                BaseItem = new BaseItem { ItemId = Guid.NewGuid(), Text = "server" },
+                ConnectionProperties = new ConnectionProperties { Destination = "127.0.0.1" },
+                DisplayProperties = new DisplayProperties(),
+                Properties = new List<object> { new RDPConnectionProperties { Port = port }, new RDPExperienceProperties(), new RDPGatewayProperties(),
+                    new RDPLocalResourcesProperties(), new RDPStartProgramProperties() },
+            };
+            Assert.True(client.Connect(param, null));
+            return client;
+        }
+
+        [Fact]
+        public void ConnectionRaisesConnectedThenDisconnectedWhenTheServerCloses()
+        {
+            TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            List<string> events = new List<string>();
+            Connect(((IPEndPoint)listener.LocalEndpoint).Port, events);
+            PlugInTestHost.WaitFor(() => events.Count > 0);
+            Assert.Equal(new[] { "connected" }, events);
+
+            listener.AcceptTcpClient().Close();
+            listener.Stop();
+            PlugInTestHost.WaitFor(() => events.Count > 1);
+            Assert.Equal(new[] { "connected", "disconnected" }, events);
+            // A server that ends the session is a normal end: nothing is reported.
+            Assert.Empty(PlugInTestHost.Messages.Texts);
+        }
+
+        [Fact]
+        public void RefusedPortReportsItsReason()
+        {
+            List<string> events = new List<string>();
+            Connect(PlugInTestHost.FreePort(), events);
+            PlugInTestHost.WaitFor(() => events.Count > 0);
+            Assert.Equal(new[] { "disconnected" }, events);
+            string message = Assert.Single(PlugInTestHost.Messages.Texts);
+            Assert.Contains("127.0.0.1", message);
+            Assert.Contains("516", message);
+        }
+
+        [Fact]
+        public void RdpFileSettingsAreReadIntoTheConnectionProperties()
+        {
+            string file = Path.GetTempFileName();
+            File.WriteAllLines(file, new[] { "server port:i:3390", "connect to console:i:1", "redirectclipboard:i:0", "redirectprinters:i:1",
+                "smart sizing:i:0", "gatewayhostname:s:gw.example.org", "full address:s:ignored" });
+            ConnectionParameter param = new ConnectionParameter
+            {
+                Properties = new List<object> { new RDPConnectionProperties(), new RDPExperienceProperties(), new RDPGatewayProperties(),
+                    new RDPLocalResourcesProperties(), new RDPStartProgramProperties() },
+            };
+            try
+            {
+                Assert.True(new ReadRdpFile().ReadFile(file, param));
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+            RDPConnectionProperties conn = (RDPConnectionProperties)param.Properties[0];
+            Assert.Equal(3390, conn.Port);
+            Assert.True(conn.ConnectToConsole);
+            Assert.False(((RDPExperienceProperties)param.Properties[1]).SmartSizing);
+            Assert.Equal("gw.example.org", ((RDPGatewayProperties)param.Properties[2]).Servername);
+            RDPLocalResourcesProperties res = (RDPLocalResourcesProperties)param.Properties[3];
+            Assert.False(res.ClipBoard);
+            Assert.True(res.Printer);
+        }
+    }
+}

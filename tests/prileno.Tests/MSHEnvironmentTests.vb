@@ -1,0 +1,80 @@
+Imports System.Management.Automation
+Imports prileno.vVE
+Imports prileno.vVE.vMSH
+Imports ScvmmStandIn
+
+' The SCVMM server is the stand-in's in-memory model, reached through MSHEnvironment's own PowerShell scripts.
+Public Class MSHEnvironmentTests
+
+    Private ReadOnly m_Server As ScvmmServer
+    Private ReadOnly m_Environment As MSHEnvironment
+
+    Public Sub New()
+        Dim name As String = "vmm" & Guid.NewGuid().ToString("N").Substring(0, 8)
+        m_Server = ScvmmServer.Add(name, "LAB\admin", "secret")
+        m_Server.AddHost("hv01")
+        m_Server.AddVM("hv01", "web01", "Running")
+        m_Server.AddVM("hv01", "db01", "PowerOff")
+        m_Server.AddTemplate("w2019")
+        Dim ve As New VirtualEnvironment With {.ServerAddress = name, .Username = "LAB\admin", .Password = "secret"}
+        m_Environment = New MSHEnvironment(ve)
+        m_Environment.ConnectEnvironment4Job(ve)
+    End Sub
+
+    Private Function Status(vmName As String) As String
+        Return m_Server.Find("VM", vmName).Properties("Status").Value.ToString()
+    End Function
+
+    Private Function Machine(vmName As String) As VirtualMachine
+        Return m_Environment.GetVirtualMachineOrTemplate(m_Server.Find("VM", vmName).Properties("ID").Value.ToString(), False)
+    End Function
+
+    <Fact>
+    Public Sub ConnectsAndListsTheVirtualMachines()
+        Dim vms = m_Environment.GetVirtualMachines(True)
+
+        Assert.Equal({"db01", "web01"}, vms.Values.Select(Function(vm) vm.Name).OrderBy(Function(n) n).ToArray())
+        Assert.Equal(PowerState.PowerOn, vms.Values.Single(Function(vm) vm.Name = "web01").PowerStatus)
+        Assert.Equal("hv01", vms.Values.Single(Function(vm) vm.Name = "db01").VMHost.Name)
+    End Sub
+
+    <Fact>
+    Public Sub StartPauseResetAndStopChangeTheState()
+        Assert.Equal(VEFunctionsResult.Complete, m_Environment.StartVM(Machine("db01"), False))
+        Assert.Equal("Running", Status("db01"))
+
+        Assert.Equal(VEFunctionsResult.Complete, m_Environment.ResetVM(Machine("db01"), False))
+        Assert.Contains(m_Server.Objects("Job"), Function(job) job.ToString() = "Reset virtual machine" AndAlso job.Properties("Status").Value.ToString() = "Completed")
+
+        Assert.Equal(VEFunctionsResult.Complete, m_Environment.PauseVM(Machine("db01"), False))
+        Assert.Equal("Paused", Status("db01"))
+
+        ' Starting a paused machine resumes it.
+        Assert.Equal(VEFunctionsResult.Complete, m_Environment.StartVM(Machine("db01"), False))
+        Assert.Equal("Running", Status("db01"))
+
+        Assert.Equal(VEFunctionsResult.Complete, m_Environment.StopVM(Machine("db01"), False))
+        Assert.Equal("PowerOff", Status("db01"))
+    End Sub
+
+    <Fact>
+    Public Sub StoppingAStoppedMachineSendsNoJob()
+        Assert.Equal(VEFunctionsResult.PowerStateFailed, m_Environment.StopVM(Machine("db01"), False))
+        Assert.Empty(m_Server.Objects("Job"))
+    End Sub
+
+    <Fact>
+    Public Sub ARefusedScriptReportsTheReadableSCVMMError()
+        Dim template As VirtualMachine = m_Environment.GetVirtualMachineOrTemplateByName("w2019", False)
+        Dim sources As New PropertiesToCommit(VirtualEnvironmentType.Microsoft)
+        sources.VirtualMachineItem = New VEStructureItem(template.Name, template.Identifier, VEStructureTypes.Template)
+        sources.Host = New VEStructureItem("no-such-host", String.Empty, VEStructureTypes.HostSystem)
+        sources.VMName = "web02"
+
+        Dim ex = Assert.ThrowsAny(Of Exception)(Function() m_Environment.CloneVM(sources, Nothing))
+
+        Assert.Equal(MSHEnvironment.MSHResources.GetString("_SCVMMErrorCode_406"), ex.Message)
+        Assert.IsType(Of RemoteException)(ex.InnerException)
+    End Sub
+
+End Class
