@@ -136,7 +136,7 @@ namespace UpgradeHelper2012.OldClasses
             string filePath = string.Empty;
 
             // License to ProfileData
-            if (configKey == PreferencesTypes.License)
+            if (configKey == PreferencesTypes.CoreLicense)
             {
                 ProfileData.SetValue(ProfileKeys.License, configValue);
                 return;

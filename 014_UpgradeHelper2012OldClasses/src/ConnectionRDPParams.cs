@@ -32,7 +32,7 @@ namespace UpgradeHelper2012.OldClasses
         public bool SmartSizing = true;
         public bool DisplayConnectionBar = true;
         public bool EnableFontSmoothing = false;
-        public RDPRemoteAudioPlayback RemoteAudioPlayback = RDPRemoteAudioPlayback.PlayOnClient;
+        public RDPRemoteAudioPlayback RemoteAudioPlayback = RDPRemoteAudioPlayback.Redirect;
         public RDPRemoteAudioRecording RemoteAudioRecording = RDPRemoteAudioRecording.DoNotRecord;
         public RDPKeyboardMode KeyboardMode = RDPKeyboardMode.OnlyInFullScreen;
         public RDPColorDepth ColorDepth = RDPColorDepth.ColorDepth16bpp;

@@ -26,7 +26,7 @@ namespace UpgradeHelper2012.OldClasses
             public bool Enable8BitColor = false;
             public bool Emulate3Button = false;
             public bool SwapButtons = false;
-            public VNCProxyType ProxyType = VNCProxyType.NoProxy;
+            public VNCProxyType ProxyType = VNCProxyType.None;
             public string ProxyIP = string.Empty;
             public int ProxyPort;
             public int ProxyCredentialsId = -1;

@@ -8,7 +8,7 @@ using System.ComponentModel;
 using System.Security.Principal;
 
 using CloudAdminDataAccess;
-using CloudAdminCommon.Dialogs;
+using CommonHelper.Dialogs;
 
 namespace UpgradeHelper2012.OldClasses
 {

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using CloudAdmin.PlugIns;
 using System.Configuration;
 using System.IO;
 using System.Collections;
@@ -8,7 +7,6 @@ using System.Xml;
 using System.Windows.Forms;
 using Microsoft.Win32;
 using UpgradeHelper2012.OldClasses;
-using CloudAdmin;
 
 namespace UpgradeHelper2012.OldClasses
 {

@@ -3,15 +3,11 @@ using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.Xml.Serialization;
-using CloudAdminAPI.ServerLog;
 using CloudAdminAPI.User;
-using CloudAdminCommon.ServerLog;
 using CloudAdminCommon.User;
 using CommonHelper.Helper;
 using prileno.vSIT2;
 using prileno.vSIT;
-using CloudAdminAPI.Preferences;
-using CloudAdminCommon.Preferences;
 
 namespace UpgradeHelper2012.OldClasses
 {
@@ -60,7 +56,7 @@ namespace UpgradeHelper2012.OldClasses
             m_ConnectionString = connectionString;
             // Azure AD users keep the full name as given and use it for both fields. Other users
             // get a lowercased full name plus a separate NT4-style name.
-            if (selbeTixUser.GetUserIdentity().selbeTixAuthType == selbeTixAuthType.AzureAD)
+            if (((selbeTixIdentity)selbeTixUser.GetUserIdentity()).selbeTixAuthType == selbeTixAuthType.AzureAD)
             {
                 m_UserFullName = selbeTixUser.GetUserIdentity().FullName;
                 m_UserFullNameNT4 = m_UserFullName;
@@ -416,7 +412,7 @@ namespace UpgradeHelper2012.OldClasses
             // Walks up the parent chain while a folder's tab colour is Disabled. The walk stops at
             // a folder that has a colour or style, at a missing folder, or at a folder whose Id
             // and ParentId are both 0, which keeps the root from looping onto itself.
-            while ((folderParams != null) && (folderParams.TabColorStyle == TabColorStyle.Disabled) &&
+            while ((folderParams != null) && (folderParams.TabColorStyle == TabColorStyle.Inherit) &&
                    ((folderParams.ParentId != 0) || (folderParams.Id != 0)))
             {
                 folderParams = this.GetFolder(folderParams.ParentId);
@@ -1047,7 +1043,7 @@ namespace UpgradeHelper2012.OldClasses
 
             // check config
             // check credentials of the connection
-            if (credUsage == CredentialsUsage.NoCredentials)
+            if (credUsage == CredentialsUsage.Personal)
             {
                 return credId;
             }
@@ -1091,7 +1087,7 @@ namespace UpgradeHelper2012.OldClasses
 
             // check config
             // check credentials of the connection
-            if (credUsage == CredentialsUsage.NoCredentials)
+            if (credUsage == CredentialsUsage.Personal)
             {
                 return credId;
             }
@@ -1157,7 +1153,7 @@ namespace UpgradeHelper2012.OldClasses
             }
             // check config
             // check credentials of the connection
-            if (credUsage == CredentialsUsage.NoCredentials)
+            if (credUsage == CredentialsUsage.Personal)
             {
                 return credId;
             }

@@ -7,7 +7,6 @@ using System.Security.Cryptography;
 using System.Text;
 using System.Windows.Forms;
 
-using CloudAdmin;
 using CloudAdminAPI.User;
 using prileno.vSIT;
 using prileno.vSIT2;
@@ -64,6 +63,17 @@ namespace UpgradeHelper2012.OldClasses
 
             // Stored lower-cased as LastUpdateBy in the root folders created by CreateRootFolders.
             m_UserFullName = selbeTixUser.GetUserIdentity().FullName.ToLower();
+        }
+
+        /// <summary>
+        /// exportImport: an exported file, read without upgrade prompt and never written back;
+        /// encrypt: the file is encrypted with a password that the user is asked for on open.
+        /// </summary>
+        public XMLStoreProvider2012(string settingsFile, bool exportImport, bool encrypt)
+            : this(settingsFile)
+        {
+            m_ExportImport = exportImport;
+            m_Encrypt = encrypt;
         }
 
         private void AddNewAttribute(XmlNode parent, string attribName, string value)
@@ -508,12 +518,12 @@ namespace UpgradeHelper2012.OldClasses
                 // Same defaults as CreateRootFolders uses for the root desktop folder, so upgraded
                 // and new folders read back the same way.
                 AddNewElement(xmlnodeFolder, "SynchType", XmlConvert.ToString((int)FolderSyncType.None));
-                AddNewElement(xmlnodeFolder, "SynchMethod", XmlConvert.ToString((int)FolderSyncMethod.Manually));
+                AddNewElement(xmlnodeFolder, "SynchMethod", XmlConvert.ToString((int)FolderSyncMethod.Manual));
                 AddNewElement(xmlnodeFolder, "SynchCredId", XmlConvert.ToString((int)0));
                 AddNewElement(xmlnodeFolder, "SynchField", string.Empty);
                 AddNewElement(xmlnodeFolder, "SynchSource", string.Empty);
                 AddNewElement(xmlnodeFolder, "SynchExcludes", string.Empty);
-                AddNewElement(xmlnodeFolder, "SynchDeleteOption", XmlConvert.ToString((int)FolderSyncDeleteOptions.DeleteAll));
+                AddNewElement(xmlnodeFolder, "SynchDeleteOption", XmlConvert.ToString((int)FolderSyncDeleteOptions.Delete));
                 AddNewElement(xmlnodeFolder, "SynchStructure", XmlConvert.ToString((int)0));
                 AddNewElement(xmlnodeFolder, "ExternalIdent", string.Empty);
             }
@@ -596,19 +606,19 @@ namespace UpgradeHelper2012.OldClasses
                 AddNewElement(rootElem, "Description", rootFolderParams.Description);
                 AddNewElement(rootElem, "Sorted", XmlConvert.ToString(rootFolderParams.SortAlpha));
                 AddNewElement(rootElem, "ImageId", string.Empty);
-                AddNewElement(rootElem, "TabColorStyle", XmlConvert.ToString((int)TabColorStyle.Default));
+                AddNewElement(rootElem, "TabColorStyle", XmlConvert.ToString((int)TabColorStyle.Inherit));
                 AddNewElement(rootElem, "TabColor", string.Empty);
                 AddNewElement(rootElem, "CredId", XmlConvert.ToString(0));
-                AddNewElement(rootElem, "CredsUsage", XmlConvert.ToString((int)CredentialsUsage.Use));
+                AddNewElement(rootElem, "CredsUsage", XmlConvert.ToString((int)CredentialsUsage.Personal));
 
                 //Synchronisierung
                 AddNewElement(rootElem, "SynchType", XmlConvert.ToString((int)FolderSyncType.None));
-                AddNewElement(rootElem, "SynchMethod", XmlConvert.ToString((int)FolderSyncMethod.Manually));
+                AddNewElement(rootElem, "SynchMethod", XmlConvert.ToString((int)FolderSyncMethod.Manual));
                 AddNewElement(rootElem, "SynchCredId", XmlConvert.ToString((int)0));
                 AddNewElement(rootElem, "SynchField", string.Empty);
                 AddNewElement(rootElem, "SynchSource", string.Empty);
                 AddNewElement(rootElem, "SynchExcludes", string.Empty);
-                AddNewElement(rootElem, "SynchDeleteOption", XmlConvert.ToString((int)FolderSyncDeleteOptions.DeleteAll));
+                AddNewElement(rootElem, "SynchDeleteOption", XmlConvert.ToString((int)FolderSyncDeleteOptions.Delete));
                 AddNewElement(rootElem, "SynchStructure", XmlConvert.ToString((int)0));
                 AddNewElement(rootElem, "ExternalIdent", string.Empty);
 
@@ -630,7 +640,7 @@ namespace UpgradeHelper2012.OldClasses
                 AddNewElement(rootElem, "Description", rootCredFolderParams.Description);
                 AddNewElement(rootElem, "Sorted", XmlConvert.ToString(rootCredFolderParams.SortAlpha));
                 AddNewElement(rootElem, "ImageId", string.Empty);
-                AddNewElement(rootElem, "TabColorStyle", XmlConvert.ToString((int)TabColorStyle.Default));
+                AddNewElement(rootElem, "TabColorStyle", XmlConvert.ToString((int)TabColorStyle.Inherit));
                 AddNewElement(rootElem, "TabColor", string.Empty);
 
                 m_XmlDoc.DocumentElement["Folders"].AppendChild(rootElem);
@@ -649,7 +659,7 @@ namespace UpgradeHelper2012.OldClasses
                 AddNewElement(rootElem, "Description", rootAppFolderParams.Description);
                 AddNewElement(rootElem, "Sorted", XmlConvert.ToString(rootAppFolderParams.SortAlpha));
                 AddNewElement(rootElem, "ImageId", string.Empty);
-                AddNewElement(rootElem, "TabColorStyle", XmlConvert.ToString((int)TabColorStyle.Default));
+                AddNewElement(rootElem, "TabColorStyle", XmlConvert.ToString((int)TabColorStyle.Inherit));
                 AddNewElement(rootElem, "TabColor", string.Empty);
 
                 m_XmlDoc.DocumentElement["Folders"].AppendChild(rootElem);
@@ -1423,7 +1433,7 @@ namespace UpgradeHelper2012.OldClasses
                 credsUsage = (CredentialsUsage)XmlConvert.ToInt32(xmlnode.Attributes["CredsUsage"].Value);
                 connId = XmlConvert.ToInt32(xmlnode.Attributes["Id"].Value);
 
-                if (credsUsage == CredentialsUsage.Use)
+                if (credsUsage == CredentialsUsage.Personal)
                 {
                     connList.Add(connId);
                 }
@@ -1438,7 +1448,7 @@ namespace UpgradeHelper2012.OldClasses
                 credsUsage = (CredentialsUsage)XmlConvert.ToInt32(xmlnode.Attributes["CredsUsage"].Value);
                 int folderId = XmlConvert.ToInt32(xmlnode.Attributes["Id"].Value);
 
-                if (credsUsage == CredentialsUsage.Use)
+                if (credsUsage == CredentialsUsage.Personal)
                 {
                     connList.AddRange(GetInheritedSubConnections(folderId));
                 }
@@ -1514,7 +1524,7 @@ namespace UpgradeHelper2012.OldClasses
                 {
                     connParams = GetConnection(parentItemId);
 
-                    if (connParams.CredentialsParams.CredentialsUsage == CredentialsUsage.Use)
+                    if (connParams.CredentialsParams.CredentialsUsage == CredentialsUsage.Personal)
                     {
                         return connParams.CredentialsParams.CredentialsId;
                     }
@@ -1527,7 +1537,7 @@ namespace UpgradeHelper2012.OldClasses
                 {
                     folderParams = GetFolder(parentItemId);
 
-                    if ((folderParams != null) && (folderParams.CredentialsUsage == CredentialsUsage.Use))
+                    if ((folderParams != null) && (folderParams.CredentialsUsage == CredentialsUsage.Personal))
                     {
                         return folderParams.CredentialsId;
                     }

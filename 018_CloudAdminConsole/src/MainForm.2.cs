@@ -14,7 +14,6 @@ using TD.SandDock;
 
 using CloudAdminAPI;
 using CloudAdminAPI.Access;
-using CloudAdminAPI.Helper;
 using CloudAdminAPI.Interfaces;
 using CloudAdminCommon;
 using CloudAdminCommon.Access;
@@ -28,8 +27,6 @@ using Microsoft.Win32;
 using System.ComponentModel;
 
 using CloudAdminConsole.Properties;
-using SessionType = PlugInSync.SessionType;
-using DisplayLayout = vSIT2.Classes.DisplayLayout;
 using ToolTipIcon = System.Windows.Forms.ToolTipIcon;
 using SortOrder = System.Windows.Forms.SortOrder;
 using BaseItem = CloudAdminAPI.DataObjects.BaseItem;

@@ -9,12 +9,8 @@ using System.Windows.Forms;
 using CloudAdminAPI;
 using CloudAdminAPI.Access;
 using CloudAdminAPI.BaseIds;
-using CloudAdminAPI.Common;
-using CloudAdminAPI.Connection;
 using CloudAdminAPI.DataObjects;
-using CloudAdminAPI.Exceptions;
 using CloudAdminAPI.Interfaces;
-using CloudAdminAPI.Rdp;
 using CloudAdminAPI.User;
 using CloudAdminCommon;
 using CloudAdminCommon.Access;
@@ -24,19 +20,12 @@ using CloudAdminCommon.Helper;
 using CloudAdminCommon.Interfaces;
 using CloudAdminCommon.Security;
 using CloudAdminConsole.Properties;
-using CloudAdminUI.Design;
 using CloudAdminUI.Dialogs;
-using CloudAdmin_DataAccess;
-using CommonHelper.Controls;
-using CommonHelper.Security;
-using CommonHelper.Strings;
 using CommonUIHelper;
 using DevComponents.AdvTree;
 using DevComponents.DotNetBar;
 using TD.SandDock;
-using vSIT2;
 using Node = DevComponents.AdvTree.Node;
-using WaitDialog = CloudAdminUI.Dialogs.WaitDialog;
 
 namespace CloudAdminConsole
 {
@@ -60,7 +49,7 @@ namespace CloudAdminConsole
                         if (!DataAccessor.SecurityItemIsAllowedForIdent(item.ItemId, SecurityIdents.ChangeOfRoles))
                         {
                             // No access - delete property usage
-                            usage.UsageType = PropertiesUsageTypes.NotUsed;
+                            usage.UsageType = PropertiesUsageTypes.Default;
                             // The usage object was marked NotUsed above, but the call passes null
                             // rather than that object, so the change to UsageType is not handed to
                             // the setter here.
@@ -73,7 +62,7 @@ namespace CloudAdminConsole
                         if (!DataAccessor.SecurityItemIsAllowedForIdent(item.ItemId, SecurityIdents.ChangeOfCreds))
                         {
                             // No access - delete property usage
-                            usage.UsageType = PropertiesUsageTypes.NotUsed;
+                            usage.UsageType = PropertiesUsageTypes.Default;
                             DataAccessor.PropertiesUsageSet((IPropertiesItemUsage)null);
                         }
                     }
@@ -83,14 +72,14 @@ namespace CloudAdminConsole
                         if (!DataAccessor.SecurityItemIsAllowedForIdent(item.ItemId, SecurityIdents.SecurityItemAdmin))
                         {
                             // No access - delete property usage
-                            usage.UsageType = PropertiesUsageTypes.NotUsed;
+                            usage.UsageType = PropertiesUsageTypes.Default;
                             DataAccessor.PropertiesUsageSet((IPropertiesItemUsage)null);
                         }
                     }
-                    else if ((usage.UsageType == PropertiesUsageTypes.Share) && (!DataAccessor.SecurityItemIsAllowedForIdent(item.ItemId, "_EditPer_")))
+                    else if ((usage.UsageType == PropertiesUsageTypes.Personal) && (!DataAccessor.SecurityItemIsAllowedForIdent(item.ItemId, "_EditPer_")))
                     {
                         // No access - delete property usage
-                        usage.UsageType = PropertiesUsageTypes.NotUsed;
+                        usage.UsageType = PropertiesUsageTypes.Default;
                         DataAccessor.PropertiesUsageSet((IPropertiesItemUsage)null);
                     }
                 }
@@ -295,6 +284,11 @@ namespace CloudAdminConsole
         }
 
         private void MainForm_KeyDown(object sender, KeyEventArgs e)
+        {
+        }
+
+        // timer1 is never given an interval nor started, and no caller says what a tick does.
+        private void timer1_Tick(object sender, EventArgs e)
         {
         }
 

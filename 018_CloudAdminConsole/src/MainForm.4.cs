@@ -11,8 +11,6 @@ using CloudAdminCommon;
 using CloudAdminCommon.Config;
 using CloudAdminCommon.Helper;
 using CloudAdminCommon.Interfaces;
-using CloudAdminCommon.Logging;
-using CloudAdminCommon.SSH;
 using CloudAdminUI;
 using CloudAdminUI.Dialogs;
 using CloudAdminUI.DockControls;
@@ -22,9 +20,6 @@ using CloudAdminAPI.Interfaces;
 using CloudAdminAPI.DataObjects;
 using CloudAdminCommon.Security;
 using CloudAdminAPI.BaseIds;
-using CloudAdminAPI.Lang;
-using CloudAdminAPI.WebServices.Access;
-using CloudAdminAPI.WebServices.Datacontract;
 using CloudAdminConsole.Helper;
 using CloudAdminConsole.Properties;
 using CloudAdminAPI.Access;
@@ -256,7 +251,8 @@ namespace CloudAdminConsole
                 IDataObject iData = Clipboard.GetDataObject();
                 // Paste needs clipboard data of type NodesCopyData; for any other content it is
                 // disabled and the rest of the checks are skipped.
-                if (!iData.GetDataPresent(typeof(NodesCopyData)))
+                // Mono returns no data object for an empty clipboard.
+                if (iData == null || !iData.GetDataPresent(typeof(NodesCopyData)))
                 {
                     commandPaste.Enabled = false;
                     return;

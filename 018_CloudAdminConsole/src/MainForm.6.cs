@@ -11,31 +11,22 @@ using System.Windows.Forms;
 using System.Threading;
 using System.Xml.Serialization;
 
-using CloudAPIConnector.DataContracts.CloudAdmin;
 
-using CloudAdminResources = CloudAdminResources.Resources;
 
-using vSIT2;
 
 using DevComponents.AdvTree;
 using DevComponents.DotNetBar;
 
 using TD.SandDock;
 
-using vSITConstants = vSIT2.Constants;
 
-using NetworkHelper = CloudAdminCommon.Helper.NetworkHelper;
-using StringHelper = CloudAdminCommon.Helper.StringHelper;
-using SecurityHelper = CloudAdminCommon.Helper.SecurityHelper;
 using TreeHelper = CloudAdminCommon.Helper.TreeHelper;
 
 using DataAccessor = CloudAdminCommon.Access.DataAccessor;
 using ConnectionManager = CloudAdminCommon.Access.ConnectionManager;
-using ComputerLogAccessor = CloudAdminCommon.Access.ComputerLogAccessor;
 using ConfigDataAccessor = CloudAdminCommon.Access.ConfigDataAccessor;
 using DocumentManager = CloudAdminCommon.Access.DocumentsManager;
 using MessagesAccessor = CloudAdminAPI.Access.MessagesAccessor;
-using LoggingAccessor = CloudAdminCommon.Access.LoggingAccessor;
 using ConnectionParameter = CloudAdminCommon.DataObjects.ConnectionParameter;
 using InternalSettings = CloudAdminCommon.DataObjects.InternalSettings;
 using LayoutSettings = CloudAdminCommon.DataObjects.LayoutSettings;
@@ -44,11 +35,8 @@ using ImagesAccessor = CloudAdminCommon.Access.ImagesAccessor;
 using ServerErrorMessage = CloudAdminCommon.DataObjects.ServerMessage; 
 
 using BaseItem = CloudAdminAPI.DataObjects.BaseItem;
-using Computer = CloudAdminAPI.DataObjects.Computer;
-using IImageExtAndCopy = CloudAdminAPI.Interfaces.IImageExtAndCopy;
 using IExtAppDocument = CloudAdminCommon.Interfaces.IExtAppDocument;
 using IBaseItem = CloudAdminAPI.Interfaces.IBaseItem;
-using IComputer = CloudAdminAPI.Interfaces.IComputer;
 using IConnectionDocument = CloudAdminCommon.Interfaces.IConnectionDocument;
 using IConnectionPanel = CloudAdminCommon.Interfaces.IConnectionPanel;
 using IDesktop = CloudAdminAPI.Interfaces.IDesktop;
@@ -129,7 +117,7 @@ namespace CloudAdminConsole
                 return;
             }
             if (TaskDialog.Show(this, new TaskDialogInfo(
-                                                            CloudAdminResources.Warning,
+                                                            CloudAdminResources.Resources.Warning,
                                                             eTaskDialogIcon.Exclamation,
                                                             Properties.Resources.Delete_Header,
                                                             Properties.Resources.Delete_Question,
@@ -332,7 +320,7 @@ namespace CloudAdminConsole
             IDataObject dota = System.Windows.Forms.Clipboard.GetDataObject();
             // Nothing happens unless the clipboard holds data of type NodesCopyData placed by cut
             // or copy.
-            if (!dota.GetDataPresent(typeof(NodesCopyData)))
+            if (dota == null || !dota.GetDataPresent(typeof(NodesCopyData)))
             {
                 return;
             }

@@ -11,7 +11,6 @@ using CloudAdminAPI.Interfaces;
 using CloudAdminCommon;
 using CloudAdminCommon.Access;
 using CloudAdminCommon.DataObjects;
-using CloudAdminCommon.Enums;
 using CloudAdminCommon.Helper;
 using CloudAdminCommon.Interfaces;
 

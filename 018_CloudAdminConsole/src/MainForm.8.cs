@@ -8,7 +8,6 @@ using System.Threading;
 using System.Windows.Forms;
 using CloudAdminAPI;
 using CloudAdminAPI.Access;
-using CloudAdminAPI.CustomControls;
 using CloudAdminAPI.DataObjects;
 using CloudAdminAPI.Interfaces;
 using CloudAdminAPI.User;
@@ -18,8 +17,8 @@ using CloudAdminCommon.Config;
 using CloudAdminCommon.DataObjects;
 using CloudAdminCommon.Helper;
 using CloudAdminCommon.Interfaces;
-using CloudAdminCommon.Structures;
 using CloudAdminCommon.User;
+using CloudAdminCommon.Dialogs;
 using CloudAdminConsole.Properties;
 using CloudAdminUI;
 using CloudAdminUI.Dialogs;
@@ -27,12 +26,9 @@ using CommonHelper;
 using CommonHelper.Helper;
 using CommonHelper.Win32API;
 using CommonUIHelper;
-using CommonUIHelper.Access;
 using DevComponents.AdvTree;
 using DevComponents.DotNetBar;
 using prileno.vSIT2;
-using Hyper.ComponentModel;
-using CloudAdminUI.UserControls;
 
 namespace CloudAdminConsole
 {

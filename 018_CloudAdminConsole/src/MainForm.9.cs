@@ -1,17 +1,10 @@
 using CloudAdminAPI;
-using CloudAdminAPI.Classes;
-using CloudAdminAPI.Helpers;
 using CloudAdminAPI.Interfaces;
 using CloudAdminCommon;
 using CloudAdminCommon.Interfaces;
-using CloudAdminConsole.Helpers;
-using CloudAdminConsole.UserControls;
 using CloudAdminDataAccess;
-using CloudAdminDataAccess.DataContention;
-using CloudAdminDataAccess.Entities;
 using CloudAdminResources;
 using CommonUIHelper;
-using CommonUIHelper.Helpers;
 using DevComponents.AdvTree;
 using DevComponents.DotNetBar;
 using Microsoft.Win32;
@@ -21,7 +14,6 @@ using System.Drawing;
 using System.Resources;
 using System.Security.Principal;
 using System.Windows.Forms;
-using vSIT.Classes;
 
 namespace CloudAdminConsole
 {

@@ -1,6 +1,5 @@
 using System;
 using System.Windows.Forms;
-using CloudAdminAPI.General;
 namespace CloudAdminConsole
 {
     public partial class MainForm : System.Windows.Forms.Form, CloudAdminCommon.Interfaces.IConnectionPanel, CloudAdminAPI.Interfaces.IDesktop 
@@ -704,27 +703,27 @@ namespace CloudAdminConsole
         {
             add
             {
-                EventHandler handler = a;
+                EventHandler handler = m_FirstEventHandler;
                 EventHandler current;
 
                 do
                 {
                     current = handler;
                     EventHandler update = (EventHandler)System.Delegate.Combine(current, value);
-                    handler = System.Threading.Interlocked.CompareExchange(ref a, update, current);
+                    handler = System.Threading.Interlocked.CompareExchange(ref m_FirstEventHandler, update, current);
                 } while (handler != current);
             }
 
             remove
             {
-                EventHandler handler = a;
+                EventHandler handler = m_FirstEventHandler;
                 EventHandler current;
 
                 do
                 {
                     current = handler;
                     EventHandler update = (EventHandler)System.Delegate.Remove(current, value);
-                    handler = System.Threading.Interlocked.CompareExchange(ref a, update, current);
+                    handler = System.Threading.Interlocked.CompareExchange(ref m_FirstEventHandler, update, current);
                 } while (handler != current);
             }
         }
@@ -733,26 +732,26 @@ namespace CloudAdminConsole
         {
             add
             {
-                EventHandler handler = b;
+                EventHandler handler = m_SecondEventHandler;
                 EventHandler current;
 
                 do
                 {
                     current = handler;
                     EventHandler update = (EventHandler)System.Delegate.Combine(current, value);
-                    handler = System.Threading.Interlocked.CompareExchange(ref b, update, current);
+                    handler = System.Threading.Interlocked.CompareExchange(ref m_SecondEventHandler, update, current);
                 } while (handler != current);
             }
             remove
             {
-                EventHandler handler = b;
+                EventHandler handler = m_SecondEventHandler;
                 EventHandler current;
 
                 do
                 {
                     current = handler;
                     EventHandler update = (EventHandler)System.Delegate.Remove(current, value);
-                    handler = System.Threading.Interlocked.CompareExchange(ref b, update, current);
+                    handler = System.Threading.Interlocked.CompareExchange(ref m_SecondEventHandler, update, current);
                 } while (handler != current);
             }
         }
@@ -766,7 +765,7 @@ namespace CloudAdminConsole
         /// </summary>
         protected virtual void OnApplicationActivated(EventArgs e)
         {
-            EventHandler handler = a;
+            EventHandler handler = m_FirstEventHandler;
             if (handler != null)
             {
                 handler(this, e);
@@ -775,7 +774,7 @@ namespace CloudAdminConsole
 
         protected virtual void OnApplicationDeactivated(EventArgs e)
         {
-            EventHandler handler = b;
+            EventHandler handler = m_SecondEventHandler;
             if (handler != null)
             {
                 handler(this, e);

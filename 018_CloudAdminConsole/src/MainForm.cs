@@ -11,7 +11,6 @@ using CloudAdminConsole.Properties;
 using CloudAdminAPI;
 using CloudAdminAPI.Access;
 using CloudAdminAPI.BaseIds;
-using CloudAdminAPI.Helper;
 using CloudAdminAPI.Interfaces;
 
 using CloudAdminCommon.Access;
@@ -31,7 +30,6 @@ using Microsoft.Win32;
 
 using TD.SandDock;
 
-using DotNetBarController = CommonUIHelper.DotNetBarController;
 
 namespace CloudAdminConsole
 {

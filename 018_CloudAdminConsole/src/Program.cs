@@ -171,6 +171,22 @@ namespace CloudAdminConsole
                 // exit code.
                 if (retVal < 0)
                     return retVal;
+                return RunUnattended(cmdArgs);
+            }
+            else if (EnvironmentLogin.Login(startOffline, cmdArgs))
+            {
+                DataAccessor.StartEnvironment = string.Empty;
+                Application.Run(new MainForm());
+            }
+            return 0;
+        }
+
+        /// <summary>
+        /// The unattended job after a successful silent login: sync, export or import, else the
+        /// main window (auto-login). Returns the exit code.
+        /// </summary>
+        internal static int RunUnattended(CloudAdminCommon.Helper.CmdLineArguments cmdArgs)
+        {
                 if (!string.IsNullOrEmpty(cmdArgs.SyncAction))
                 {
                     // init log file accessors
@@ -322,12 +338,6 @@ namespace CloudAdminConsole
                     DataAccessor.StartEnvironment = string.Empty;
                     Application.Run(new MainForm());
                 }
-            }
-            else if (EnvironmentLogin.Login(startOffline, cmdArgs))
-            {
-                DataAccessor.StartEnvironment = string.Empty;
-                Application.Run(new MainForm());
-            }
             return 0;
         }
         static void Application_ThreadException(object sender, ThreadExceptionEventArgs e)

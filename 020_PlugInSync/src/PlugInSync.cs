@@ -44,7 +44,7 @@ namespace PlugInSync
             nrp.NodeRoleId = BaseIds.NodeRoleIds.Sync_ActiveDirectory;
             nrp.PropertyControlFullname = "PlugInSync.Controls.ActiveDirectorySync";
             nrp.PropertyDataObject = new ActiveDirectoryProperties();
-            nrp.AllowedUsageType = PropertiesAllowedUsageTypes.Normal;
+            nrp.AllowedUsageType = PropertiesAllowedUsageTypes.Default;
             // The AD source page is hidden under a parent with the AD sync role, and the next page
             // is shown only there. The two settings form a pair, so change both together.
             nrp.DoNotShowOnParentNodeRoleId = CloudAdminAPI.BaseIds.NodeRoleIds.Sync_ActiveDirectory;
@@ -62,7 +62,7 @@ namespace PlugInSync
             nrp.NodeRoleId = BaseIds.NodeRoleIds.Sync_ActiveDirectory;
             nrp.PropertyControlFullname = "PlugInSync.Controls.ActiveDirectoryObject";
             nrp.PropertyDataObject = new ActiveDirectoryObjectProperties();
-            nrp.AllowedUsageType = PropertiesAllowedUsageTypes.Normal;
+            nrp.AllowedUsageType = PropertiesAllowedUsageTypes.Default;
             nrp.ShowOnParentNodeRoleId = CloudAdminAPI.BaseIds.NodeRoleIds.Sync_ActiveDirectory;
             nrp.HelpTopicId = 7201;
             nrp.NotSelectable = true;
@@ -76,7 +76,7 @@ namespace PlugInSync
             nrp.NodeRoleId = BaseIds.NodeRoleIds.Sync_Csv;
             nrp.PropertyControlFullname = "PlugInSync.Controls.CsvSync";
             nrp.PropertyDataObject = new CsvProperties();
-            nrp.AllowedUsageType = PropertiesAllowedUsageTypes.Normal;
+            nrp.AllowedUsageType = PropertiesAllowedUsageTypes.Default;
             nrp.HelpTopicId = 7301;
             list.Add(nrp);
 

@@ -189,7 +189,7 @@ namespace PlugInVMware
             // Control
             props.PropertyControlFullname = "PlugInVMware.Controls.EsxSyncPropertiesControl";
             props.PropertyDataObject = new EsxSyncProperties();
-            props.AllowedUsageType = PropertiesAllowedUsageTypes.Global;
+            props.AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit;
             props.HelpTopicId = 7002;
             // Hidden under a parent that already has the VMware role, so nested folders do not
             // each get their own sync settings.
@@ -210,7 +210,7 @@ namespace PlugInVMware
             // Control
             props.PropertyControlFullname = "PlugInVMware.Controls.EsxMachinePropertiesControl";
             props.PropertyDataObject = new EsxMachineProperties();
-            props.AllowedUsageType = PropertiesAllowedUsageTypes.Global;
+            props.AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit;
             // Cannot be chosen by the user. It is shown only under a parent with the VMware role,
             // which is where synced machines are placed.
             props.NotSelectable = true;
@@ -230,7 +230,7 @@ namespace PlugInVMware
             // Control
             props.PropertyControlFullname = "PlugInVMware.Controls.HyperVSyncPropertiesControl";
             props.PropertyDataObject = new HyperVSyncProperties();
-            props.AllowedUsageType = PropertiesAllowedUsageTypes.Global;
+            props.AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit;
             props.HelpTopicId = 7102;
             // Hidden under a parent that already has the Hyper-V role, in the same way as the
             // VMware sync page.
@@ -251,7 +251,7 @@ namespace PlugInVMware
             // Control
             props.PropertyControlFullname = "PlugInVMware.Controls.HyperVMachinePropertiesControl";
             props.PropertyDataObject = new HyperVMachineProperties();
-            props.AllowedUsageType = PropertiesAllowedUsageTypes.Global;
+            props.AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit;
             // Cannot be chosen by the user. It is shown only under a parent with the Hyper-V role.
             props.NotSelectable = true;
             props.HelpTopicId = 7101;

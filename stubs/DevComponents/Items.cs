@@ -26,6 +26,8 @@ namespace DevComponents.DotNetBar
 
         public string Name { get; set; }
         public object Tag { get; set; }
+        /// <summary>The item whose sub items hold this one, or null.</summary>
+        public BaseItem Parent { get { return Owner?.OwnerItem; } }
         public SubItemsCollection SubItems { get; }
         public event EventHandler Click;
 

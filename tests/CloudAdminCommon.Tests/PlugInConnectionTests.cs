@@ -158,7 +158,7 @@ namespace CloudAdminCommon.Tests
             LoadSamplePlugIn();
 
             Assert.Equal("Sample", NodeTypesAccessor.GetNodeType(SamplePlugIn.NodeTypeId).Text);
-            Assert.Equal("PlugInSample.dll", NodeRolePropertiesAccessor.GetNodeTypeProperty(SamplePlugIn.PageId).PropertyControlAssemblyName);
+            Assert.Equal(typeof(SamplePlugIn).Assembly.Location, NodeRolePropertiesAccessor.GetNodeTypeProperty(SamplePlugIn.PageId).PropertyControlAssemblyName);
             List<MessageData> messages = MessagesAccessor.Messages.GetAllMessages();
             Assert.Contains(messages, m => (m.Header + m.Content).Contains("PlugInBroken.dll"));
             Assert.Contains(messages, m => (m.Header + m.Content).Contains("PlugInMissing.dll"));

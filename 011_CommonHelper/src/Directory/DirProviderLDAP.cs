@@ -1094,13 +1094,13 @@ namespace CommonHelper.Directory
         {
             if (m_objSearchResult != null && m_objSearchResult[m_currentSearchResultIndex - 1].Properties.Contains(propName))
             {
-                return (int)m_objSearchResult[m_currentSearchResultIndex - 1].Properties[propName][0];
+                return Convert.ToInt32(m_objSearchResult[m_currentSearchResultIndex - 1].Properties[propName][0]);
             }
             else
             {
                 if (m_objSearchResultOne != null && m_objSearchResultOne.Properties.Contains(propName))
                 {
-                    return (int)m_objSearchResultOne.Properties[propName][0];
+                    return Convert.ToInt32(m_objSearchResultOne.Properties[propName][0]);
                 }
                 else
                 {
@@ -1118,13 +1118,15 @@ namespace CommonHelper.Directory
         {
             if (m_objSearchResult != null && m_objSearchResult[m_currentSearchResultIndex - 1].Properties.Contains(propName))
             {
-                return (byte[])m_objSearchResult[m_currentSearchResultIndex - 1].Properties[propName][0];
+                // Mono's DirectorySearcher hands back every value as a string (the bytes read as UTF-8)
+                object value = m_objSearchResult[m_currentSearchResultIndex - 1].Properties[propName][0];
+                return value as byte[] ?? System.Text.Encoding.UTF8.GetBytes(value.ToString());
             }
             else
             {
                 if (m_objSearchResultOne != null && m_objSearchResultOne.Properties.Contains(propName))
                 {
-                    return (byte[])m_objSearchResultOne.Properties[propName][0];
+                    return m_objSearchResultOne.Properties[propName][0] as byte[] ?? System.Text.Encoding.UTF8.GetBytes(m_objSearchResultOne.Properties[propName][0].ToString());
                 }
                 else
                 {
@@ -2072,7 +2074,7 @@ namespace CommonHelper.Directory
                     }
 
                     // wichtig ist die Überprüfung der NativeProperties, bei kaputten DirPath Exception
-                    string tmpGuid = tmpEntry.NativeGuid;
+                    string tmpGuid = tmpEntry.Name;
                     dirEntry = tmpEntry;
 
                     return true;

@@ -128,9 +128,9 @@ namespace UpgradeHelper2012
             // A gateway credential id of 0 gives Guid.Empty, meaning no credential.
             props.CredentialsId = GetCredentialsId(conn.RDPAdvancedParams.TSGCredentialsId);
             props.BypassRDG = conn.RDPAdvancedParams.TSGBypass;
-            props.LogonType = conn.RDPAdvancedParams.TSGCredMode;
+            props.LogonType = (PlugInRDP.DataObjects.RDGatewayLogonTypes)conn.RDPAdvancedParams.TSGCredMode;
             props.Servername = conn.RDPAdvancedParams.TSGServerName;
-            props.UsageType = conn.RDPAdvancedParams.TSGUsageMethod;
+            props.UsageType = (PlugInRDP.DataObjects.RDPGatewayProperties.RDGatewayUsageTypes)conn.RDPAdvancedParams.TSGUsageMethod;
             ret.XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(PlugInRDP.DataObjects.RDPGatewayProperties), props);
             ret.PropertiesId = CloudAdminAPI.BaseIds.NodeRolePropertyIds.RDP_Gateway;
             ret.ItemId = GetConnectionId(conn.Id);
@@ -164,7 +164,7 @@ namespace UpgradeHelper2012
         {
             CloudAdminAPI.DataObjects.PropertiesItemData ret = new CloudAdminAPI.DataObjects.PropertiesItemData();
             PlugInRDP.DataObjects.RDPConnectionProperties props = new PlugInRDP.DataObjects.RDPConnectionProperties();
-            props.Authentication = conn.RDPAdvancedParams.AuthenticationLevel;
+            props.Authentication = (PlugInRDP.DataObjects.RDPConnectionProperties.AuthenticationLevel)conn.RDPAdvancedParams.AuthenticationLevel;
             props.Compression = conn.RDPParams.Compression;
             props.ConnectToConsole = conn.RDPParams.Console;
             props.DisableCredSSP = conn.RDPParams.DisableCredSspSupport;
@@ -195,7 +195,7 @@ namespace UpgradeHelper2012
             CloudAdminAPI.DataObjects.PropertiesItemData ret = new CloudAdminAPI.DataObjects.PropertiesItemData();
             PlugInRDP.DataObjects.RDPExperienceProperties props = new PlugInRDP.DataObjects.RDPExperienceProperties();
             props.BitmapCaching = conn.RDPParams.BitmapCaching;
-            props.ColorDepth = conn.RDPParams.ColorDepth;
+            props.ColorDepth = (PlugInRDP.DataObjects.RDPExperienceProperties.RDPColorDepthTypes)conn.RDPParams.ColorDepth;
             props.DesktopBackground = conn.RDPParams.DesktopBackground;
             props.DesktopComposition = conn.RDPParams.EnableDesktopComposition;
             props.DirectX = conn.RDPParams.DirectX;
@@ -219,12 +219,12 @@ namespace UpgradeHelper2012
             CloudAdminAPI.DataObjects.PropertiesItemData ret = new CloudAdminAPI.DataObjects.PropertiesItemData();
             PlugInRDP.DataObjects.RDPLocalResourcesProperties props = new PlugInRDP.DataObjects.RDPLocalResourcesProperties();
             props.ClipBoard = conn.RDPParams.ClipBoard;
-            props.KeyboardMode = conn.RDPParams.KeyboardMode;
+            props.KeyboardMode = (PlugInRDP.DataObjects.RDPLocalResourcesProperties.RDPKeyboardMode)conn.RDPParams.KeyboardMode;
             props.LocalDrives = conn.RDPParams.LocalDrives;
             props.PlugAndPlayDevices = conn.RDPParams.PlugAndPlayDevices;
             props.Printer = conn.RDPParams.Printer;
-            props.RemoteAudioPlayback = conn.RDPParams.RemoteAudioPlayback;
-            props.RemoteAudioRecording = conn.RDPParams.RemoteAudioRecording;
+            props.RemoteAudioPlayback = (PlugInRDP.DataObjects.RDPLocalResourcesProperties.RDPRemoteAudioPlayback)conn.RDPParams.RemoteAudioPlayback;
+            props.RemoteAudioRecording = (PlugInRDP.DataObjects.RDPLocalResourcesProperties.RDPRemoteAudioRecording)conn.RDPParams.RemoteAudioRecording;
             props.Serial = conn.RDPParams.Serial;
             props.SmartCard = conn.RDPParams.SmartCard;
             ret.XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(PlugInRDP.DataObjects.RDPLocalResourcesProperties), props);
@@ -241,14 +241,14 @@ namespace UpgradeHelper2012
         {
             CloudAdminAPI.DataObjects.PropertiesItemData ret = new CloudAdminAPI.DataObjects.PropertiesItemData();
             PlugInVNC.DataObjects.VNCConnectionProperties props = new PlugInVNC.DataObjects.VNCConnectionProperties();
-            props.AuthenticationMode = conn.VNCParams.Authentication;
+            props.AuthenticationMode = (PlugInVNC.DataObjects.VNCAuthenticationTypes)conn.VNCParams.Authentication;
             props.CopyRect = conn.VNCParams.CopyRect;
-            props.Encoding = conn.VNCParams.Encoding;
+            props.Encoding = (PlugInVNC.DataObjects.VNCEncodingTypes)conn.VNCParams.Encoding;
             props.Port = conn.VNCParams.Port;
             props.ProxyCredentialsId = GetCredentialsId(conn.VNCParams.ProxyCredentialsId);
             props.ProxyIP = conn.VNCParams.ProxyIP;
             props.ProxyPort = conn.VNCParams.ProxyPort;
-            props.ProxyType = conn.VNCParams.ProxyType;
+            props.ProxyType = (PlugInVNC.DataObjects.VNCProxyTypes)conn.VNCParams.ProxyType;
             props.SharedConnection = conn.VNCParams.SharedConnection;
             ret.XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(PlugInVNC.DataObjects.VNCConnectionProperties), props);
             ret.PropertiesId = CloudAdminAPI.BaseIds.NodeRolePropertyIds.VNC_Connection;
@@ -265,8 +265,8 @@ namespace UpgradeHelper2012
             CloudAdminAPI.DataObjects.PropertiesItemData ret = new CloudAdminAPI.DataObjects.PropertiesItemData();
             PlugInVNC.DataObjects.VNCResourcesProperties props = new PlugInVNC.DataObjects.VNCResourcesProperties();
             props.Clipboard = conn.VNCParams.Clipboard;
-            props.CursorShapeType = conn.VNCParams.CursorShape;
-            props.CursorType = conn.VNCParams.Cursor;
+            props.CursorShapeType = (PlugInVNC.DataObjects.VNCCursorShapeTypes)conn.VNCParams.CursorShape;
+            props.CursorType = (PlugInVNC.DataObjects.VNCCursorTypes)conn.VNCParams.Cursor;
             props.MouseButtonEmulation = conn.VNCParams.Emulate3Button;
             props.SwapMouseButtons = conn.VNCParams.SwapButtons;
             ret.XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(PlugInVNC.DataObjects.VNCResourcesProperties), props);
@@ -284,7 +284,7 @@ namespace UpgradeHelper2012
         {
             CloudAdminAPI.DataObjects.PropertiesItemData ret = new CloudAdminAPI.DataObjects.PropertiesItemData();
             PlugInVNC.DataObjects.VNCExperienceProperties props = new PlugInVNC.DataObjects.VNCExperienceProperties();
-            props.AutoSizeMode = conn.VNCParams.AutoSizeMode;
+            props.AutoSizeMode = (PlugInVNC.DataObjects.VNCAutoSizeTypes)conn.VNCParams.AutoSizeMode;
             props.ColorMode8Bit = conn.VNCParams.Enable8BitColor;
             props.CustomCompression = conn.VNCParams.CustomCompression;
             props.CustomCompressionValue = conn.VNCParams.CustomCompressionValue;
@@ -295,7 +295,7 @@ namespace UpgradeHelper2012
             // storage mode becomes None.
             props.DSMPlugin = PlugInVNC.DataObjects.VNCDSMPlugin.None;
             if (conn.VNCParams.DSMKeyStorage == OldClasses.VNCDSMKeyStorage.File)
-                props.DSMPlugin = PlugInVNC.DataObjects.VNCDSMPlugin.File;
+                props.DSMPlugin = PlugInVNC.DataObjects.VNCDSMPlugin.MSRC4;
             props.ViewOnly = conn.VNCParams.ViewOnly;
             ret.XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(PlugInVNC.DataObjects.VNCExperienceProperties), props);
             ret.PropertiesId = CloudAdminAPI.BaseIds.NodeRolePropertyIds.VNC_Experience;
@@ -347,8 +347,8 @@ namespace UpgradeHelper2012
         {
             CloudAdminAPI.DataObjects.PropertiesItemData ret = new CloudAdminAPI.DataObjects.PropertiesItemData();
             PlugInICA.DataObjects.ICAConnectionProperties props = new PlugInICA.DataObjects.ICAConnectionProperties();
-            props.ColorDepth = conn.ICAParams.ColorDepth;
-            props.Encryption = conn.ICAParams.Encryption;
+            props.ColorDepth = (PlugInICA.DataObjects.ICAColorDepthTypes)conn.ICAParams.ColorDepth;
+            props.Encryption = (PlugInICA.DataObjects.ICAEncryptionTypes)conn.ICAParams.Encryption;
             props.Port = conn.ICAParams.Port;
             props.SmartSizing = conn.ICAParams.SmartSizing;
             ret.XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(PlugInICA.DataObjects.ICAConnectionProperties), props);
@@ -366,7 +366,7 @@ namespace UpgradeHelper2012
         {
             CloudAdminAPI.DataObjects.PropertiesItemData ret = new CloudAdminAPI.DataObjects.PropertiesItemData();
             PlugInICA.DataObjects.ICAResourcesProperties props = new PlugInICA.DataObjects.ICAResourcesProperties();
-            props.Audio = conn.ICAParams.RemoteAudio;
+            props.Audio = (PlugInICA.DataObjects.ICAAudioTypes)conn.ICAParams.RemoteAudio;
             props.COMPort = conn.ICAParams.COMPort;
             props.LocalDrives = conn.ICAParams.LocalDrives;
             props.LPTPort = conn.ICAParams.LPTPort;
@@ -433,7 +433,7 @@ namespace UpgradeHelper2012
 
             item.DisplayProperties = new CloudAdminCommon.DataObjects.DisplayProperties();
             item.DisplayProperties.AutoSize = oldParams.GeneralParams.AutoSize;
-            item.DisplayProperties.ConnectionPlace = oldParams.GeneralParams.ConnectionPlace;
+            item.DisplayProperties.ConnectionPlace = (CloudAdminCommon.DataObjects.ConnectionPlace)oldParams.GeneralParams.ConnectionPlace;
             item.DisplayProperties.Monitor = oldParams.GeneralParams.Monitor;
             item.DisplayProperties.ResolutionX = oldParams.GeneralParams.ResolutionX;
             item.DisplayProperties.ResolutionY = oldParams.GeneralParams.ResolutionY;
@@ -460,13 +460,13 @@ namespace UpgradeHelper2012
             item.Properties.Add(props);
             //ICA
             PlugInICA.DataObjects.ICAConnectionProperties icapr = new PlugInICA.DataObjects.ICAConnectionProperties();
-            icapr.ColorDepth = oldParams.ICAParams.ColorDepth;
-            icapr.Encryption = oldParams.ICAParams.Encryption;
+            icapr.ColorDepth = (PlugInICA.DataObjects.ICAColorDepthTypes)oldParams.ICAParams.ColorDepth;
+            icapr.Encryption = (PlugInICA.DataObjects.ICAEncryptionTypes)oldParams.ICAParams.Encryption;
             icapr.Port = oldParams.ICAParams.Port;
             icapr.SmartSizing = oldParams.ICAParams.SmartSizing;
             item.Properties.Add(icapr);
             PlugInICA.DataObjects.ICAResourcesProperties icares = new PlugInICA.DataObjects.ICAResourcesProperties();
-            icares.Audio = oldParams.ICAParams.RemoteAudio;
+            icares.Audio = (PlugInICA.DataObjects.ICAAudioTypes)oldParams.ICAParams.RemoteAudio;
             icares.COMPort = oldParams.ICAParams.COMPort;
             icares.LocalDrives = oldParams.ICAParams.LocalDrives;
             icares.LPTPort = oldParams.ICAParams.LPTPort;
@@ -474,7 +474,7 @@ namespace UpgradeHelper2012
             item.Properties.Add(icares);
             //RDP
             PlugInRDP.DataObjects.RDPConnectionProperties rdpCon = new PlugInRDP.DataObjects.RDPConnectionProperties();
-            rdpCon.Authentication = oldParams.RDPAdvancedParams.AuthenticationLevel;
+            rdpCon.Authentication = (PlugInRDP.DataObjects.RDPConnectionProperties.AuthenticationLevel)oldParams.RDPAdvancedParams.AuthenticationLevel;
             rdpCon.Compression = oldParams.RDPParams.Compression;
             rdpCon.ConnectToConsole = oldParams.RDPParams.Console;
             rdpCon.DisableCredSSP = oldParams.RDPParams.DisableCredSspSupport;
@@ -491,7 +491,7 @@ namespace UpgradeHelper2012
             item.Properties.Add(rdpCon);
             PlugInRDP.DataObjects.RDPExperienceProperties rdpExp = new PlugInRDP.DataObjects.RDPExperienceProperties();
             rdpExp.BitmapCaching = oldParams.RDPParams.BitmapCaching;
-            rdpExp.ColorDepth = oldParams.RDPParams.ColorDepth;
+            rdpExp.ColorDepth = (PlugInRDP.DataObjects.RDPExperienceProperties.RDPColorDepthTypes)oldParams.RDPParams.ColorDepth;
             rdpExp.DesktopBackground = oldParams.RDPParams.DesktopBackground;
             rdpExp.DesktopComposition = oldParams.RDPParams.EnableDesktopComposition;
             rdpExp.DirectX = oldParams.RDPParams.DirectX;
@@ -503,18 +503,18 @@ namespace UpgradeHelper2012
             PlugInRDP.DataObjects.RDPGatewayProperties rdpGW = new PlugInRDP.DataObjects.RDPGatewayProperties();
             rdpGW.BypassRDG = oldParams.RDPAdvancedParams.TSGBypass;
             rdpGW.CredentialsId = GetCredentialsId(oldParams.RDPAdvancedParams.TSGCredentialsId);
-            rdpGW.LogonType = oldParams.RDPAdvancedParams.TSGCredMode;
+            rdpGW.LogonType = (PlugInRDP.DataObjects.RDGatewayLogonTypes)oldParams.RDPAdvancedParams.TSGCredMode;
             rdpGW.Servername = oldParams.RDPAdvancedParams.TSGServerName;
-            rdpGW.UsageType = oldParams.RDPAdvancedParams.TSGUsageMethod;
+            rdpGW.UsageType = (PlugInRDP.DataObjects.RDPGatewayProperties.RDGatewayUsageTypes)oldParams.RDPAdvancedParams.TSGUsageMethod;
             item.Properties.Add(rdpGW);
             PlugInRDP.DataObjects.RDPLocalResourcesProperties rdpLoc = new PlugInRDP.DataObjects.RDPLocalResourcesProperties();
             rdpLoc.ClipBoard = oldParams.RDPParams.ClipBoard;
-            rdpLoc.KeyboardMode = oldParams.RDPParams.KeyboardMode;
+            rdpLoc.KeyboardMode = (PlugInRDP.DataObjects.RDPLocalResourcesProperties.RDPKeyboardMode)oldParams.RDPParams.KeyboardMode;
             rdpLoc.LocalDrives = oldParams.RDPParams.LocalDrives;
             rdpLoc.PlugAndPlayDevices = oldParams.RDPParams.PlugAndPlayDevices;
             rdpLoc.Printer = oldParams.RDPParams.Printer;
-            rdpLoc.RemoteAudioPlayback = oldParams.RDPParams.RemoteAudioPlayback;
-            rdpLoc.RemoteAudioRecording = oldParams.RDPParams.RemoteAudioRecording;
+            rdpLoc.RemoteAudioPlayback = (PlugInRDP.DataObjects.RDPLocalResourcesProperties.RDPRemoteAudioPlayback)oldParams.RDPParams.RemoteAudioPlayback;
+            rdpLoc.RemoteAudioRecording = (PlugInRDP.DataObjects.RDPLocalResourcesProperties.RDPRemoteAudioRecording)oldParams.RDPParams.RemoteAudioRecording;
             rdpLoc.Serial = oldParams.RDPParams.Serial;
             rdpLoc.SmartCard = oldParams.RDPParams.SmartCard;
             item.Properties.Add(rdpLoc);
@@ -536,18 +536,18 @@ namespace UpgradeHelper2012
             item.Properties.Add(teln);
             //VNC
             PlugInVNC.DataObjects.VNCConnectionProperties vncCp = new PlugInVNC.DataObjects.VNCConnectionProperties();
-            vncCp.AuthenticationMode = oldParams.VNCParams.Authentication;
+            vncCp.AuthenticationMode = (PlugInVNC.DataObjects.VNCAuthenticationTypes)oldParams.VNCParams.Authentication;
             vncCp.CopyRect = oldParams.VNCParams.CopyRect;
-            vncCp.Encoding = oldParams.VNCParams.Encoding;
+            vncCp.Encoding = (PlugInVNC.DataObjects.VNCEncodingTypes)oldParams.VNCParams.Encoding;
             vncCp.Port = oldParams.VNCParams.Port;
             vncCp.ProxyCredentialsId = GetCredentialsId(oldParams.VNCParams.ProxyCredentialsId);
             vncCp.ProxyIP = oldParams.VNCParams.ProxyIP;
             vncCp.ProxyPort = oldParams.VNCParams.ProxyPort;
-            vncCp.ProxyType = oldParams.VNCParams.ProxyType;
+            vncCp.ProxyType = (PlugInVNC.DataObjects.VNCProxyTypes)oldParams.VNCParams.ProxyType;
             vncCp.SharedConnection = oldParams.VNCParams.SharedConnection;
             item.Properties.Add(vncCp);
             PlugInVNC.DataObjects.VNCExperienceProperties vncEx = new PlugInVNC.DataObjects.VNCExperienceProperties();
-            vncEx.AutoSizeMode = oldParams.VNCParams.AutoSizeMode;
+            vncEx.AutoSizeMode = (PlugInVNC.DataObjects.VNCAutoSizeTypes)oldParams.VNCParams.AutoSizeMode;
             vncEx.ColorMode8Bit = oldParams.VNCParams.Enable8BitColor;
             vncEx.CustomCompression = oldParams.VNCParams.CustomCompression;
             vncEx.CustomCompressionValue = oldParams.VNCParams.CustomCompressionValue;
@@ -558,13 +558,13 @@ namespace UpgradeHelper2012
             // default of VNCExperienceProperties, whereas TransformVNCExperience sets None
             // explicitly.
             if (oldParams.VNCParams.DSMKeyStorage == OldClasses.VNCDSMKeyStorage.File)
-                vncEx.DSMPlugin = PlugInVNC.DataObjects.VNCDSMPlugin.File;
+                vncEx.DSMPlugin = PlugInVNC.DataObjects.VNCDSMPlugin.MSRC4;
             vncEx.ViewOnly = oldParams.VNCParams.ViewOnly;
             item.Properties.Add(vncEx);
             PlugInVNC.DataObjects.VNCResourcesProperties vncRes = new PlugInVNC.DataObjects.VNCResourcesProperties();
             vncRes.Clipboard = oldParams.VNCParams.Clipboard;
-            vncRes.CursorShapeType = oldParams.VNCParams.CursorShape;
-            vncRes.CursorType = oldParams.VNCParams.Cursor;
+            vncRes.CursorShapeType = (PlugInVNC.DataObjects.VNCCursorShapeTypes)oldParams.VNCParams.CursorShape;
+            vncRes.CursorType = (PlugInVNC.DataObjects.VNCCursorTypes)oldParams.VNCParams.Cursor;
             vncRes.MouseButtonEmulation = oldParams.VNCParams.Emulate3Button;
             vncRes.SwapMouseButtons = oldParams.VNCParams.SwapButtons;
             item.Properties.Add(vncRes);
@@ -694,7 +694,7 @@ namespace UpgradeHelper2012
             CloudAdminAPI.DataObjects.PropertiesItemData ret = new CloudAdminAPI.DataObjects.PropertiesItemData();
             PlugInVMware.DataObjects.EsxSyncProperties props = new PlugInVMware.DataObjects.EsxSyncProperties();
             // ESXi sync always compares by display name.
-            props.CompareField = PlugInVMware.DataObjects.SyncField.DisplayName;
+            props.CompareField = PlugInVMware.DataObjects.SyncField.moID;
             props.CredId = GetCredentialsId(syncParams.CredId);
             props.DeleteOption = GetSyncDeleteOption(syncParams.DeleteOption);
             props.EsxHost = syncParams.Source;
@@ -712,13 +712,13 @@ namespace UpgradeHelper2012
         private PlugInSync.DataObjects.ActiveDirectoryProperties.SyncNameMapping GetSyncNameMapping(OldClasses.FolderADSyncNameMapping oldMapping)
         {
             if (oldMapping == OldClasses.FolderADSyncNameMapping.FQDNFQDN)
-                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncNameMapping.FQDN;
+                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncNameMapping.FQDNFQDN;
             else if (oldMapping == OldClasses.FolderADSyncNameMapping.NameFQDN)
-                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncNameMapping.Name;
+                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncNameMapping.NameFQDN;
             else if (oldMapping == OldClasses.FolderADSyncNameMapping.FQDNFQDN)
-                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncNameMapping.Default;
+                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncNameMapping.NameName;
             else
-                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncNameMapping.Default;
+                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncNameMapping.NameName;
         }
 
         /// <summary>
@@ -729,11 +729,11 @@ namespace UpgradeHelper2012
         private PlugInSync.DataObjects.ActiveDirectoryProperties.SyncField GetSyncCompareField(string oldField)
         {
             if (oldField == OldClasses.FolderADSyncField.objectSid.ToString())
-                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncField.Sid;
+                return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncField.objectSid;
             else if (oldField == OldClasses.FolderADSyncField.Name.ToString())
                 return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncField.Name;
 
-            return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncField.Sid;
+            return PlugInSync.DataObjects.ActiveDirectoryProperties.SyncField.objectSid;
         }
 
         /// <summary>
@@ -743,7 +743,7 @@ namespace UpgradeHelper2012
         /// <returns></returns>
         private CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions GetSyncDeleteOption(OldClasses.FolderSyncDeleteOptions oldOption)
         {
-            if (oldOption == OldClasses.FolderSyncDeleteOptions.DropCompletely)
+            if (oldOption == OldClasses.FolderSyncDeleteOptions.Delete)
                 return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.Delete;
             else if (oldOption == OldClasses.FolderSyncDeleteOptions.Ignore)
                 return CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.Ignore;
@@ -1040,7 +1040,7 @@ namespace UpgradeHelper2012
                 newUser.Id = GetSecurityUserId(user.Id);
                 newUser.SID = user.SID;
                 newUser.Username = user.Username;
-                newUser.UserType = user.UserType;
+                newUser.UserType = (CloudAdminAPI.Security.SecurityGroupUserTypes)user.UserType;
 
                 newUsers.Add(newUser);
             }
@@ -1091,7 +1091,7 @@ namespace UpgradeHelper2012
             if (assignments.ObjectType == OldClasses.ObjectTypes.vRD_ExternalApplications)
                 newAssignment.ItemId = GetExtAppId(assignments.DataId);
             // The old global root has no item in the new model and is represented by Guid.Empty.
-            if (assignments.ObjectType == OldClasses.ObjectTypes.vRD_Root)
+            if (assignments.ObjectType == OldClasses.ObjectTypes.VirtualRootItem)
                 newAssignment.ItemId = Guid.Empty;
 
             newAssignment.SecurityIdents = new List<string>();

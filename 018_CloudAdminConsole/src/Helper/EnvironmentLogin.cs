@@ -116,7 +116,7 @@ namespace CloudAdminConsole.Helper
                 CloudAdminDataAccess.VersionCheck checkVersions;
                 // Offline data is not version-checked, so it always proceeds to the licence check.
                 if (CloudAdminCommon.Access.DataAccessor.Offline)
-                    checkVersions = CloudAdminDataAccess.VersionCheck.ok;
+                    checkVersions = CloudAdminDataAccess.VersionCheck.Valid;
                 else
 	                checkVersions = CloudAdminCommon.Access.DataAccessor.CheckDataSourceAndVersion(ref ex, ref version);
 
@@ -124,7 +124,7 @@ namespace CloudAdminConsole.Helper
 
                 // An unreachable store or unsupported version leaves run true and sets
                 // checkConfig, so the loop returns to environment selection.
-                if (checkVersions == CloudAdminDataAccess.VersionCheck.notAvailable)
+                if (checkVersions == CloudAdminDataAccess.VersionCheck.NotAvailable)
                 {
                     TaskDialog.Show(new TaskDialogInfo(
                         CloudAdminCommon.Access.ProgramName.Fullname,
@@ -136,7 +136,7 @@ namespace CloudAdminConsole.Helper
                         run = true;
                         checkConfig = true;
                 }
-                else if (checkVersions == CloudAdminDataAccess.VersionCheck.fail)
+                else if (checkVersions == CloudAdminDataAccess.VersionCheck.NotSupported)
                 {
                     TaskDialog.Show(new TaskDialogInfo(
                         CloudAdminCommon.Access.ProgramName.Fullname,
@@ -163,7 +163,7 @@ namespace CloudAdminConsole.Helper
                         return ImportLicense();
                     }
 
-                    if (checkVersions == CloudAdminDataAccess.VersionCheck.needdatabasemigration)
+                    if (checkVersions == CloudAdminDataAccess.VersionCheck.UpdateNeeded)
                     {
                         // A migration is refused when this release is newer than the licence's
                         // maintenance end, since the licence does not cover it.
@@ -241,19 +241,19 @@ namespace CloudAdminConsole.Helper
             int version = 0;
             CloudAdminDataAccess.VersionCheck checkVersions;
             if (CloudAdminCommon.Access.DataAccessor.Offline)
-                checkVersions = CloudAdminDataAccess.VersionCheck.ok;
+                checkVersions = CloudAdminDataAccess.VersionCheck.Valid;
             else
                 checkVersions = CloudAdminCommon.Access.DataAccessor.CheckDataSourceAndVersion(ref ex, ref version);
 
-            if (checkVersions == CloudAdminDataAccess.VersionCheck.notAvailable)
+            if (checkVersions == CloudAdminDataAccess.VersionCheck.NotAvailable)
             {
                 return -11;
             }
-            else if (checkVersions == CloudAdminDataAccess.VersionCheck.fail)
+            else if (checkVersions == CloudAdminDataAccess.VersionCheck.NotSupported)
             {
                 return -12;
             }
-            else if (checkVersions == CloudAdminDataAccess.VersionCheck.needdatabasemigration)
+            else if (checkVersions == CloudAdminDataAccess.VersionCheck.UpdateNeeded)
             {
                 // Silent mode never migrates a database; that needs an interactive run.
                 return -13;

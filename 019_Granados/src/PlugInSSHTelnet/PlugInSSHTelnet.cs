@@ -98,7 +98,7 @@ namespace PlugInSSHTelnet
             // class breaks this without a compile error.
             properties.PropertyControlFullname = "PlugInSSHTelnet.Controls.SSHConnectionPropertiesControl";
             properties.PropertyDataObject = new SSHConnectionProperties();
-			properties.AllowedUsageType = PropertiesAllowedUsageTypes.ConnectionsAndFavorites;
+			properties.AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit;
             // The SSH and Telnet pages differ only in ids, texts, control, data object and help
             // topic; keep them in step.
             properties.HelpTopicId = 2401;
@@ -113,7 +113,7 @@ namespace PlugInSSHTelnet
             properties.NodeRoleId = BaseIds.NodeRoleIds.RemoteAccessTelnet;
             properties.PropertyControlFullname = "PlugInSSHTelnet.Controls.TelnetConnectionPropertiesControl";
             properties.PropertyDataObject = new TelnetConnectionProperties();
-			properties.AllowedUsageType = PropertiesAllowedUsageTypes.ConnectionsAndFavorites;
+			properties.AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit;
             properties.HelpTopicId = 2501;
 
             retVal.Add(properties);
@@ -221,7 +221,7 @@ namespace PlugInSSHTelnet
                 else
                 {
                     data.Result = ComponentCheckResult.Successful;
-                    data.Text = string.Format(Properties.Resources.VersionCorrect_Internal_Info);
+                    data.Text = string.Format(Properties.Resources.VersionCorrect_Internal_Info, retVal);
                 }
             }
             else

@@ -37,7 +37,7 @@ namespace PlugInSync.Controls
 
         private void LocalizeControls()
         {
-            labelIdentifier.Text = PlugInSync.Properties.Resources.Properties_Identifier;
+            labelIdentifier.Text = global::PlugInSync.Properties.Resources.Properties_Identifier;
         }
         #endregion
 

@@ -41,7 +41,7 @@ namespace PlugInSync.Controls
             InitializeComponent();
             LocalizeControls();
 
-            openFileDialog1.Filter = PlugInSync.Properties.Resources.SyncCsv_OpenFileFilter;
+            openFileDialog1.Filter = global::PlugInSync.Properties.Resources.SyncCsv_OpenFileFilter;
             openFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData);
             openFileDialog1.RestoreDirectory = true;
 
@@ -72,12 +72,12 @@ namespace PlugInSync.Controls
 
         private void LocalizeControls()
         {
-            labelCompareField.Text = PlugInSync.Properties.Resources.Properties_SynchField;
+            labelCompareField.Text = global::PlugInSync.Properties.Resources.Properties_SynchField;
             labelDeleteObjects.Text = CloudAdminResources.Resources.Sync_DeleteOptions;
-            labelFilename.Text = PlugInSync.Properties.Resources.Properties_Filename;
+            labelFilename.Text = global::PlugInSync.Properties.Resources.Properties_Filename;
 
-            labelXOptions.Text = PlugInSync.Properties.Resources.Properties_Options;
-            labelXSource.Text = PlugInSync.Properties.Resources.Properties_Source;
+            labelXOptions.Text = global::PlugInSync.Properties.Resources.Properties_Options;
+            labelXSource.Text = global::PlugInSync.Properties.Resources.Properties_Source;
 
             buttonXSync.Text = CloudAdminResources.Resources.Sync_SynchNow;
 
@@ -200,8 +200,8 @@ namespace PlugInSync.Controls
             }
 
             if (TaskDialog.Show(this, new TaskDialogInfo("JALVOTRO-RemoteDesktop 2015", eTaskDialogIcon.Exclamation,
-                PlugInSync.Properties.Resources.RunSyncTitle,
-                PlugInSync.Properties.Resources.RunSyncAreYouSure, eTaskDialogButton.Yes | eTaskDialogButton.No)) != eTaskDialogResult.Yes)
+                global::PlugInSync.Properties.Resources.RunSyncTitle,
+                global::PlugInSync.Properties.Resources.RunSyncAreYouSure, eTaskDialogButton.Yes | eTaskDialogButton.No)) != eTaskDialogResult.Yes)
             {
                 return;
             }
@@ -211,8 +211,8 @@ namespace PlugInSync.Controls
             {
                 TaskDialog.Show(this, new TaskDialogInfo("JALVOTRO-RemoteDesktop 2015",
                     eTaskDialogIcon.Exclamation,
-                    PlugInSync.Properties.Resources.Sync_SaveFailedTitle,
-                    PlugInSync.Properties.Resources.Sync_SaveFailedDetails, eTaskDialogButton.Ok));
+                    global::PlugInSync.Properties.Resources.Sync_SaveFailedTitle,
+                    global::PlugInSync.Properties.Resources.Sync_SaveFailedDetails, eTaskDialogButton.Ok));
 
                 return;
             }

@@ -14,7 +14,6 @@ using CloudAdminCommon.Config;
 using CloudAdminAPI.BaseIds;
 using CloudAdminAPI.DataObjects;
 using CloudAdminAPI.Access;
-using PlugAdminCommon.DataObjects;
 using CloudAdminAPI.Interfaces;
 using System.ComponentModel;
 using Microsoft.Win32;
@@ -413,7 +412,7 @@ namespace PlugInSync.Helper
             AD = GetDirProvider.GetProvider(dirServer);
 
           // Get Container
-          int count = AD.SearchDirObject("(|(objectClass=organizationalUnit)(objectClass=Container)(objectClass=builtInDomain))", props.OU, DirSearchType.OnlyOneOrgLevel, new string[] { "Name", "objectGuid", "Description", "objectClass" }, true);
+          int count = AD.SearchDirObject("(|(objectClass=organizationalUnit)(objectClass=Container)(objectClass=builtInDomain))", props.OU, DirSearchType.OneLevel, new string[] { "Name", "objectGuid", "Description", "objectClass" }, true);
           if (count > 0)
           {
             do
@@ -504,7 +503,7 @@ namespace PlugInSync.Helper
           else
             AD = GetDirProvider.GetProvider(dirServer);
 
-          int count = AD.SearchDirObject("objectCategory=computer", props.OU, DirSearchType.OnlyOneOrgLevel, new string[] { "Name", "dNSHostName", "objectSid", "Description", "userAccountControl" }, true);
+          int count = AD.SearchDirObject("objectCategory=computer", props.OU, DirSearchType.OneLevel, new string[] { "Name", "dNSHostName", "objectSid", "Description", "userAccountControl" }, true);
           if (count > 0)
           {
             do
@@ -526,7 +525,7 @@ namespace PlugInSync.Helper
               // A NameMapping value not listed here leaves Name and ComputerName unset.
               switch (props.NameMapping)
               {
-                case ActiveDirectoryProperties.SyncNameMapping.NameNull:
+                case ActiveDirectoryProperties.SyncNameMapping.NameName:
                   sp.Name = AD.GetStringForSearchObject("Name");
                   sp.ComputerName = sp.Name;
                   break;
@@ -594,7 +593,7 @@ namespace PlugInSync.Helper
           else
             AD = GetDirProvider.GetProvider(dirServer);
 
-          int count = AD.SearchDirObject("objectCategory=computer", props.OU, DirSearchType.OnlyOneOrgLevel, new string[] { "Name", "dNSHostName", "objectSid", "Description" }, true);
+          int count = AD.SearchDirObject("objectCategory=computer", props.OU, DirSearchType.OneLevel, new string[] { "Name", "dNSHostName", "objectSid", "Description" }, true);
           if (count > 0)
           {
             do
@@ -611,7 +610,7 @@ namespace PlugInSync.Helper
 
               switch (props.NameMapping)
               {
-                case ActiveDirectoryProperties.SyncNameMapping.NameNull:
+                case ActiveDirectoryProperties.SyncNameMapping.NameName:
                   sp.Name = AD.GetStringForSearchObject("Name");
                   sp.ComputerName = sp.Name;
                   break;
@@ -674,7 +673,7 @@ namespace PlugInSync.Helper
               AD = GetDirProvider.GetProvider(dirServer);
 
             // Get Container
-            int count = AD.SearchDirObject("(|(objectClass=organizationalUnit)(objectClass=Container)(objectClass=builtInDomain))", props.OU, DirSearchType.OnlyOneOrgLevel, new string[] { "Name", "objectGuid", "Description", "objectClass" }, true);
+            int count = AD.SearchDirObject("(|(objectClass=organizationalUnit)(objectClass=Container)(objectClass=builtInDomain))", props.OU, DirSearchType.OneLevel, new string[] { "Name", "objectGuid", "Description", "objectClass" }, true);
             if (count > 0)
             {
               do
@@ -703,7 +702,7 @@ namespace PlugInSync.Helper
 
                 if (!OUInExcludes(prefix + AD.GetStringForSearchObject("Name").Replace(",", "\\,") + "," + props.OU, props.ExcludeOU))
                 {
-                  if (props.CompareField == ActiveDirectoryProperties.SyncCompareField.ExternalObjectId)
+                  if (props.CompareField == ActiveDirectoryProperties.SyncField.objectSid)
                     foundOus.Add(guidString, props);
                   else
                     foundOus.Add(sp.Name, props);

@@ -7,17 +7,14 @@ using System.Windows.Forms;
 using prileno.vVE.vVM;
 using prileno.vVE.vVM.Frontend;
 using prileno.vVE;
-using CloudAdmin.UXC;
-using CloudAdminCommon.Entities;
 using CloudAdminCommon.DataObjects;
-using CloudAdminCommon.Entities.HostsVMs;
 using CloudAdminCommon.Interfaces;
 using PlugInVMware.Properties;
 using PlugInVMware.Helper;
 
 namespace PlugInVMware.Controls
 {
-    public class EsxConsoleControl : UserControl, IClientControl
+    public partial class EsxConsoleControl : UserControl, IClientControl
     {
         #region Fields
 

@@ -556,11 +556,11 @@ namespace PlugInVMware.Controls
             comboBoxExDeleteObjects.Items.Add(new KeyValueIntString((int)SyncOptions.SyncDeleteOptions.ShowDeleteIcon, CloudAdminResources.Resources.Sync_DeleteOptionShowDeleteIcon));
             comboBoxExDeleteObjects.Items.Add(new KeyValueIntString((int)SyncOptions.SyncDeleteOptions.Ignore, CloudAdminResources.Resources.Sync_DeleteOptionIgnore));
 
-            comboBoxExSyncType.Items.Add(new KeyValueIntString((int)SyncType.HostAndCluster, Resources.SyncType_HostAndClusters));
+            comboBoxExSyncType.Items.Add(new KeyValueIntString((int)SyncType.HostAndClusters, Resources.SyncType_HostAndClusters));
             comboBoxExSyncType.Items.Add(new KeyValueIntString((int)SyncType.VMsAndTemplates, Resources.SyncType_VMsAndTemplates));
 
             comboBoxExMapping.Items.Add(new KeyValueIntString((int)SyncMapping.NameName, Resources.SyncMapping_NameName));
-            comboBoxExMapping.Items.Add(new KeyValueIntString((int)SyncMapping.IPv4Name, Resources.SyncMapping_IPv4Name));
+            comboBoxExMapping.Items.Add(new KeyValueIntString((int)SyncMapping.NameIPv4, Resources.SyncMapping_IPv4Name));
         }
 
         private EsxSyncProperties GetProperties()

@@ -59,9 +59,9 @@ namespace PlugInVMware.Controls
 
         private void LocalizeControls()
         {
-            labelEnvironment.Text = PlugInVMware.Properties.Resources.Properties_HyperVHost;
-            labelIdentifier.Text = PlugInVMware.Properties.Resources.Properties_Identifier;
-            labelConsoleIdentifier.Text = PlugInVMware.Properties.Resources.Properties_ConsoleIdentifier;
+            labelEnvironment.Text = global::PlugInVMware.Properties.Resources.Properties_HyperVHost;
+            labelIdentifier.Text = global::PlugInVMware.Properties.Resources.Properties_Identifier;
+            labelConsoleIdentifier.Text = global::PlugInVMware.Properties.Resources.Properties_ConsoleIdentifier;
         }
 
         private HyperVMachineProperties GetProperties()
@@ -76,7 +76,7 @@ namespace PlugInVMware.Controls
             if (hostItem != null)
                 textBoxEsxHost.Text = hostItem.Text;
             else
-                textBoxEsxHost.Text = PlugInVMware.Properties.Resources.Host_Unknown;
+                textBoxEsxHost.Text = global::PlugInVMware.Properties.Resources.Host_Unknown;
 
             // BaseItem must be set before Properties, because the setter reads its ExternalId
             // here.

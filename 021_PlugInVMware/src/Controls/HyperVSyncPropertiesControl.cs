@@ -11,7 +11,6 @@ using CloudAdminCommon.Interfaces;
 using CloudAdminCommon.Security;
 using CloudAdminResources;
 using CommonHelper;
-using CommonHelper.ControlHelper;
 using CommonUIHelper;
 using DevComponents.DotNetBar;
 using PlugInVMware.DataObjects;
@@ -66,15 +65,15 @@ namespace PlugInVMware.Controls
 
         private void LocalizeControls()
         {
-            this.labelHost.Text = PlugInVMware.Properties.Resources.Properties_HyperVHost;
-            this.labelCredentials.Text = PlugInVMware.Properties.Resources.Properties_Credentials;
+            this.labelHost.Text = global::PlugInVMware.Properties.Resources.Properties_HyperVHost;
+            this.labelCredentials.Text = global::PlugInVMware.Properties.Resources.Properties_Credentials;
             this.labelDeleteObjects.Text = Resources.Sync_DeleteOptions;
-            this.labelCompareField.Text = PlugInVMware.Properties.Resources.Properties_CompareField;
+            this.labelCompareField.Text = global::PlugInVMware.Properties.Resources.Properties_CompareField;
             this.buttonXSync.Text = Resources.Sync_SynchNow;
             this.checkBoxStructure.Text = Resources.Sync_SynchSubFolders;
-            this.labelXGeneral.Text = PlugInVMware.Properties.Resources.Properties_General;
-            this.labelXOptions.Text = PlugInVMware.Properties.Resources.Properties_Options;
-            this.labelSyncType.Text = PlugInVMware.Properties.Resources.Properties_SyncType;
+            this.labelXGeneral.Text = global::PlugInVMware.Properties.Resources.Properties_General;
+            this.labelXOptions.Text = global::PlugInVMware.Properties.Resources.Properties_Options;
+            this.labelSyncType.Text = global::PlugInVMware.Properties.Resources.Properties_SyncType;
             this.buttonXCommandLine.Text = Resources.Button_CommandLineSync;
 
             // Each item's Key is the enum value cast to int; GetProperties casts it back and
@@ -89,7 +88,7 @@ namespace PlugInVMware.Controls
 
             // Only one sync type is offered, so the scope combo has a single possible selection.
             comboBoxExSyncType.Items.Add(new KeyValueIntString((int)SyncType.HostAndClusters,
-                                                                     PlugInVMware.Properties.Resources.SyncType_HostAndClusters));
+                                                                     global::PlugInVMware.Properties.Resources.SyncType_HostAndClusters));
         }
 
         private HyperVSyncProperties GetProperties()
@@ -201,9 +200,9 @@ namespace PlugInVMware.Controls
                 if ((this.m_SaveOperator == null || !this.m_SaveOperator.Save(false, false)))
                 {
                     TaskDialog.Show(this, new TaskDialogInfo("JALVOTRO-RemoteDesktop 2015", eTaskDialogIcon.Exclamation,
-                                                             PlugInVMware.Properties.Resources.
+                                                             global::PlugInVMware.Properties.Resources.
                                                                  Sync_SaveFailedTitle,
-                                                             PlugInVMware.Properties.Resources.
+                                                             global::PlugInVMware.Properties.Resources.
                                                                  Sync_SaveFailedDetails,
                                                              eTaskDialogButton.Ok));
                     return;
@@ -212,8 +211,8 @@ namespace PlugInVMware.Controls
 
 
             if (TaskDialog.Show(this, new TaskDialogInfo("JALVOTRO-RemoteDesktop 2015", eTaskDialogIcon.Exclamation,
-                                                       PlugInVMware.Properties.Resources.RunSyncTitle,
-                                                         PlugInVMware.Properties.Resources.RunSyncAreYouSure,
+                                                       global::PlugInVMware.Properties.Resources.RunSyncTitle,
+                                                         global::PlugInVMware.Properties.Resources.RunSyncAreYouSure,
                                                        eTaskDialogButton.Yes | eTaskDialogButton.No)) ==
             eTaskDialogResult.Yes)
             {

@@ -4,15 +4,12 @@ using System.Windows.Forms;
 using CloudAdminAPI;
 using CloudAdminAPI.Access;
 using CloudAdminAPI.BaseIds;
-using CloudAdminAPI.Highlevel;
-using CloudAdminAPI.Helper;
 using CloudAdminCommon.Access;
 using DevComponents.DotNetBar;
 using PlugInVMware.DataObjects;
 using PlugInVMware.Properties;
 using prileno.vVE;
 using prileno.vVE.vMSH;
-using prileno.vVE.vMSH.Classes;
 
 
 namespace PlugInVMware.Helper
@@ -101,7 +98,7 @@ namespace PlugInVMware.Helper
                      
                     // Only a NoError reply reaches the change log; any other reply is shown by its
                     // enum name.
-                    if (reply != VEFunctionsResult.NoError)
+                    if (reply != VEFunctionsResult.Complete)
                     {
                         MessagesAccessor.Messages.AddMessage(null, MessageTypes.Error,                                                             
                                                              string.Format(Resources.HyperVActionFailed, reply.ToString()));

@@ -9,6 +9,7 @@ namespace PlugInVMware.Helper
         StopVM,
         PauseVM,
         ResetVM,
-        ShutdownVM
+        ShutdownVM,
+        Console
     }
 }

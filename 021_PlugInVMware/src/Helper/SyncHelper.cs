@@ -180,7 +180,7 @@ namespace PlugInVMware.Helper
 
                     // Host sync reads a flat machine list. Every other sync type reads the
                     // VM-and-templates folder tree instead.
-                    if (esxProps.SyncType == SyncType.Host)
+                    if (esxProps.SyncType == SyncType.HostAndClusters)
                         machines = vEnv.GetVirtualMachines();
                     else
                         vmAndTemplateFolder = vEnv.GetVmAndTemplatesView(null, false);
@@ -198,11 +198,11 @@ namespace PlugInVMware.Helper
                     MSHEnvironment hyperEnv = new MSHEnvironment(ve);
                     hyperEnv.ConnectEnvironment4Job(ve);
 
-                    if (hyperProps.SyncType == SyncType.Host)
+                    if (hyperProps.SyncType == SyncType.HostAndClusters)
                         machines = hyperEnv.GetVirtualMachines(true);
                 }
 
-                if (syncType == SyncType.Host)
+                if (syncType == SyncType.HostAndClusters)
                 {
                     // A null result is reported as an invalid server. An empty dictionary still
                     // proceeds and syncs no machines.
@@ -249,7 +249,7 @@ namespace PlugInVMware.Helper
                                 foreach (prileno.WinCommonLib.Networking.NetworkAdapter adapter in machine.NetworkAdapter.Values)
                                 {
                                     machineChild.MACAddress = adapter.MACAddress;
-                                    if (syncMapping == PlugInVMware.DataObjects.SyncMapping.NameIPv4 && !string.IsNullOrEmpty(adapter.IP_v4))
+                                    if (syncMapping == global::PlugInVMware.DataObjects.SyncMapping.NameIPv4 && !string.IsNullOrEmpty(adapter.IP_v4))
                                         machineChild.ComputerName = adapter.IP_v4;
                                     machineChild.IPv4 = adapter.IP_v4;
                                     break;
@@ -331,7 +331,7 @@ namespace PlugInVMware.Helper
         /// </summary>
         private static void AddSyncObjectToList(List<SyncParameter> sourceFolders, VEStructureItem child, SyncParameter folderToAdd, SyncMapping mapping)
         {
-            if (child.MyType == VEStructureTypes.Datacenter || child.MyType == VEStructureTypes.Cluster || child.MyType == VEStructureTypes.ESXHost || child.MyType == VEStructureTypes.Template || child.MyType == VEStructureTypes.Folder)
+            if (child.MyType == VEStructureTypes.Datacenter || child.MyType == VEStructureTypes.Cluster || child.MyType == VEStructureTypes.HostSystem || child.MyType == VEStructureTypes.Template || child.MyType == VEStructureTypes.VMFolder || child.MyType == VEStructureTypes.DataCenterFolder)
             {
                 // Only the top-level list is searched, so a nested node is created anew unless its
                 // identifier matches a top-level folder.
@@ -373,7 +373,7 @@ namespace PlugInVMware.Helper
                                     foreach(prileno.WinCommonLib.Networking.NetworkAdapter adapter in machine.NetworkAdapter.Values)
                                     {
                                         newConnection.MACAddress = adapter.MACAddress;
-                                        if (mapping == PlugInVMware.DataObjects.SyncMapping.NameIPv4 && !string.IsNullOrEmpty(adapter.IP_v4))
+                                        if (mapping == global::PlugInVMware.DataObjects.SyncMapping.NameIPv4 && !string.IsNullOrEmpty(adapter.IP_v4))
                                             newConnection.ComputerName = adapter.IP_v4;
                                         newConnection.IPv4 = adapter.IP_v4;
                                         break;

@@ -1031,6 +1031,119 @@ namespace CloudAdminCommon.Access
 
         #endregion
 
+        #region Properties dialog and security groups
+
+        /// <summary>
+        /// The roles assigned to an item (an empty list when it has none).
+        /// </summary>
+        public static List<Guid> BaseItemRolesGet(Guid itemId)
+        {
+            LoadProperties();
+            IBaseItemRoleAssignments roles = m_Cache.BaseItemRolesGet(itemId);
+            return roles == null || roles.RoleIds == null ? new List<Guid>() : new List<Guid>(roles.RoleIds);
+        }
+
+        public static void BaseItemRolesRemove(Guid itemId, Guid roleId)
+        {
+            m_DataAccessor.BaseItemRolesRemove(itemId, roleId);
+            m_Cache.BaseItemRolesRemove(itemId, roleId);
+        }
+
+        /// <summary>
+        /// Removes the stored row of one property page of an item for one user (Guid.Empty: the shared row).
+        /// </summary>
+        public static void PropertiesRemove(Guid itemId, Guid propertiesId, Guid userId)
+        {
+            LoadProperties();
+            m_DataAccessor.PropertiesRemove(itemId, propertiesId, userId);
+            m_Cache.PropertiesRemove(new PropertiesItemData() { ItemId = itemId, PropertiesId = propertiesId, UserId = userId });
+        }
+
+        public static void SecurityGroupSet(SecurityGroup group)
+        {
+            SecurityGroupGetAll();
+            m_DataAccessor.SecurityGroupSet(group);
+            m_Cache.SecurityGroupSet(group);
+            m_AssignedGroups = null;
+        }
+
+        public static void SecurityGroupRemove(Guid groupId)
+        {
+            SecurityGroupGetAll();
+            SecurityAssignmentsGroupItemGet(Guid.Empty, Guid.Empty);
+            m_DataAccessor.SecurityGroupRemove(groupId);
+            m_Cache.SecurityGroupRemove(groupId);
+            m_AssignedGroups = null;
+        }
+
+        public static void SecurityGroupUsersAdd(SecurityGroupUsers user)
+        {
+            SecurityGroupGetAll();
+            m_DataAccessor.SecurityGroupUsersAdd(user);
+            m_Cache.SecurityGroupUsersSet(user);
+            m_AssignedGroups = null;
+        }
+
+        public static void SecurityGroupUsersRemove(SecurityGroupUsers user)
+        {
+            SecurityGroupGetAll();
+            m_DataAccessor.SecurityGroupUsersRemove(user);
+            m_Cache.SecurityGroupUsersRemove(user);
+            m_AssignedGroups = null;
+        }
+
+        /// <summary>
+        /// Stores the idents a group holds on an item (Guid.Empty: the global rights); no idents remove the assignment.
+        /// </summary>
+        public static void SecurityIdentsOfGroupSet(SecurityGroupAssignments assignments)
+        {
+            SecurityAssignmentsGroupItemGet(Guid.Empty, Guid.Empty);
+            m_DataAccessor.SecurityIdentsOfGroupSet(assignments);
+            m_Cache.SecurityAssignmentsGroupItemSetList(assignments);
+        }
+
+        #endregion
+
+        #region Data import
+
+        /// <summary>
+        /// Removes all items, properties, usages, roles and logs of the store; the root folders
+        /// come back with the next read.
+        /// </summary>
+        public static void ClearAll()
+        {
+            m_DataAccessor.ClearAll(m_UserId);
+            ClearCache();
+        }
+
+        /// <summary>
+        /// Writes a log entry as given (an imported entry keeps its own time stamp).
+        /// </summary>
+        public static void LogsAdd(LogItem log)
+        {
+            m_DataAccessor.LogsAdd(log);
+            Journal(ChangeActionTypes.Add, ChangeDestinationTypes.Logs, typeof(LogItem), log);
+        }
+
+        /// <summary>
+        /// Adds or updates a console user under a given id.
+        /// </summary>
+        public static void InitializeUser(Guid userId, string username, string domain, string sid, int type)
+        {
+            m_DataAccessor.InitializeUser(userId, username, domain, sid, type);
+        }
+
+        #endregion
+
+        /// <summary>
+        /// Every stored row of an item's properties, the shared one and the personal ones (data optimizer).
+        /// </summary>
+        public static List<IPropertiesItemData> PropertiesGetRows(Guid itemId)
+        {
+            LoadProperties();
+            return m_Cache.GetPropertiesList(itemId);
+        }
+
         /// <summary>
         /// Starts polling the terminal sessions of open connections.
         /// </summary>

@@ -115,7 +115,7 @@ namespace CloudAdminCommon.Access
                     // the page's control is created from the assembly that declared it
                     NodeRoleProperties nodeRoleProperties = properties as NodeRoleProperties;
                     if (nodeRoleProperties != null && string.IsNullOrEmpty(nodeRoleProperties.PropertyControlAssemblyName))
-                        nodeRoleProperties.PropertyControlAssemblyName = plugIn.AssemblyName;
+                        nodeRoleProperties.PropertyControlAssemblyName = instance.GetType().Assembly.Location;
                     NodeRolePropertiesAccessor.SetNodeTypeProperties(properties);
                 }
             }

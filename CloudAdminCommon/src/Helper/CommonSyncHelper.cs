@@ -27,7 +27,7 @@ namespace CloudAdminCommon.Helper
         /// with the columns the source supplies (not with ImportOnly); an entry without match is
         /// created. Children the source no longer has are deleted, marked with the deleted icon or
         /// kept, as options.DeleteOption says (not with ImportOnly). updatedItems gets the id and
-        /// name of every item created or updated.
+        /// console identifier of every item created or updated.
         /// </summary>
         public static void SyncSubObjects(IWin32Window owner, IBaseItem parent, List<SyncParameter> syncList, SyncOptions options, SyncColumns columns, BackgroundWorker bgw, ref Dictionary<Guid, string> updatedItems)
         {
@@ -46,12 +46,12 @@ namespace CloudAdminCommon.Helper
                 {
                     item = CreateItem(parent, sp);
                     UpdateItem(item, sp, columns, true);
-                    updatedItems[item.ItemId] = item.Text;
+                    updatedItems[item.ItemId] = sp.ConsoleIdentifier;
                 }
                 else if (!options.ImportOnly)
                 {
                     UpdateItem(item, sp, columns, false);
-                    updatedItems[item.ItemId] = item.Text;
+                    updatedItems[item.ItemId] = sp.ConsoleIdentifier;
                 }
                 matched.Add(item);
 

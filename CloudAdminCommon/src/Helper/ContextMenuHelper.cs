@@ -24,6 +24,8 @@ namespace CloudAdminCommon.Helper
             List<Guid> ids = new List<Guid>();
             DevComponents.DotNetBar.BaseItem menuItem = sender as DevComponents.DotNetBar.BaseItem;
             if (menuItem == null) return ids;
+            // a sub-menu item has no Tag of its own: the top item of the plug-in's menu holds the control
+            while (menuItem.Tag == null && menuItem.Parent != null) menuItem = menuItem.Parent;
 
             if (menuItem.Tag is AdvTree)
             {

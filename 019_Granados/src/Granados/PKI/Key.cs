@@ -1,3 +1,5 @@
+using System.Numerics;
+
 namespace Granados.PKI
 {
     public interface IKeyWriter

@@ -10,7 +10,6 @@ using prileno.vSIT2;
 using CloudAdminCommon.Dialogs;
 using CloudAdminCommon.Helper;
 using CloudAdminAPI.DataObjects;
-using CloudAdminResources.Localization;
 using CloudAdminAPI.Access;
 using System.Diagnostics;
 using System.IO;

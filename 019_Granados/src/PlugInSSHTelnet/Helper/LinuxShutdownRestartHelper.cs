@@ -1,5 +1,4 @@
 using CloudAdminAPI.Access;
-using CloudAdminAPI.Constants;
 using CloudAdminAPI.Interfaces;
 using CloudAdminCommon.Access;
 using CloudAdminCommon.DataObjects;
@@ -85,7 +84,7 @@ namespace PlugInSSHTelnet.Helper
                         {
                             // Output received before the failure is appended to the warning text.
                             commandOutput = _LinuxCommandOutput;
-                            MessagesAccessor.Messages.AddMessage(null, MessageTypes.Warning, Resources.RemoteCommandError_Title, string.Format(Resources.MessageBox_ErrorOnShutdownOrRestartLinux, connection.BaseItem.Text) + "\r\n" + commandOutput, ex);
+                            MessagesAccessor.Messages.AddMessage(null, MessageTypes.Warning, Resources.RemoteCommandError_Title, string.Format(Resources.MessageBox_ErrorOnShutdownOrRestartLinux, restart ? "restart" : "shut down", connection.BaseItem.Text) + "\r\n" + commandOutput, ex);
                         }
                         // Skips the no-credentials warning below, which only servers without
                         // CredentialsParameter reach.

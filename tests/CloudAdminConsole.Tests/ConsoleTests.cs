@@ -1,0 +1,227 @@
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using BaseIds = CloudAdminAPI.BaseIds;
+using CloudAdminAPI.Access;
+using CloudAdminAPI.DataObjects;
+using CloudAdminAPI.Interfaces;
+using CloudAdminCommon.Access;
+using CloudAdminCommon.Config;
+using CloudAdminCommon.Helper;
+using CloudAdminConsole;
+using DevComponents.AdvTree;
+using DevComponents.DotNetBar;
+using BaseItem = CloudAdminAPI.DataObjects.BaseItem;
+using Xunit;
+
+namespace CloudAdminConsole.Tests
+{
+    /// <summary>
+    /// The program's start and command line, and the main window on a file environment in a
+    /// temporary folder.
+    /// </summary>
+    public class ConsoleTests : IDisposable
+    {
+        private const BindingFlags Any = BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.Static | BindingFlags.Instance;
+        private readonly string m_Dir = Path.Combine(Path.GetTempPath(), "con-" + Guid.NewGuid().ToString("N"));
+        private readonly string m_File;
+
+        public ConsoleTests()
+        {
+            Directory.CreateDirectory(m_Dir);
+            m_File = Path.Combine(m_Dir, "test.roCCenv");
+            ProfileAccessor.ProfileFilePath = Path.Combine(m_Dir, "Profile.xml");
+            EnvironmentAccessor.CustomizedConfigurationFile = Path.Combine(m_Dir, "Environments.xml");
+        }
+
+        public void Dispose()
+        {
+            typeof(EnvironmentAccessor).GetField("m_Custom", Any).SetValue(null, null);
+            typeof(DesktopAccessor).GetField("m_Desktop", Any).SetValue(null, null);
+            ConfigDataAccessor.RunInSilentMode = false;
+            EnvironmentAccessor.CustomizedConfigurationFile = string.Empty;
+            ProfileAccessor.ProfileFilePath = string.Empty;
+            try { Directory.Delete(m_Dir, true); } catch (IOException) { }
+        }
+
+        /// <summary>Opens the file environment as the command line's /SettingsFile does, logged in.</summary>
+        private void OpenEnvironment()
+        {
+            EnvironmentAccessor.StartCustomEnvironment(m_File, EnvironmentTypes.XML, "Null");
+            Assert.True(DataAccessor.Initialize());
+            Assert.True(CloudAdminCommon.User.UserLogin.InitPassThrough());
+        }
+
+        private static BaseItem NewItem(Guid parent, Guid nodeType, string text)
+        {
+            BaseItem item = new BaseItem() { ItemId = Guid.NewGuid(), ParentItemId = parent, NodeTypeId = nodeType, Text = text };
+            DataAccessor.BaseItemSet(item);
+            return item;
+        }
+
+        private static int RunUnattended(params string[] args)
+        {
+            CmdLineArguments cmd = new CmdLineArguments();
+            Assert.True(cmd.ReadArguments(args));
+            MethodInfo run = typeof(MainForm).Assembly.GetType("CloudAdminConsole.Program").GetMethod("RunUnattended", Any);
+            return (int)run.Invoke(null, new object[] { cmd });
+        }
+
+        private static object Field(object owner, string name)
+        {
+            return owner.GetType().GetField(name, Any).GetValue(owner);
+        }
+
+        private static void Call(object owner, string name, params object[] args)
+        {
+            owner.GetType().GetMethod(name, Any).Invoke(owner, args);
+        }
+
+        private static readonly System.Collections.Concurrent.BlockingCollection<Action> m_Ui = new System.Collections.Concurrent.BlockingCollection<Action>();
+
+        /// <summary>Runs the body on the one STA thread that every window of these tests lives on.</summary>
+        private static void OnUi(Action body)
+        {
+            if (!m_UiThread.IsAlive) m_UiThread.Start();
+            Exception error = null;
+            ManualResetEvent done = new ManualResetEvent(false);
+            m_Ui.Add(() => { try { body(); } catch (Exception e) { error = e; } finally { done.Set(); } });
+            Assert.True(done.WaitOne(TimeSpan.FromSeconds(120)), "the UI did not finish");
+            if (error != null)
+                System.Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(error).Throw();
+        }
+
+        private static readonly Thread m_UiThread = new Thread(() => { foreach (Action a in m_Ui.GetConsumingEnumerable()) a(); })
+        {
+            IsBackground = true
+        };
+
+        static ConsoleTests()
+        {
+            m_UiThread.SetApartmentState(ApartmentState.STA);
+        }
+
+        /// <summary>Pumps the message loop until the condition holds.</summary>
+        private static void WaitFor(Func<bool> condition)
+        {
+            DateTime end = DateTime.Now.AddSeconds(30);
+            while (!condition())
+            {
+                Assert.True(DateTime.Now < end, "timed out");
+                Application.DoEvents();
+                Thread.Sleep(20);
+            }
+        }
+
+        /// <summary>Once a window of the type shows (also in a modal loop), acts on it.</summary>
+        private static void WhenShown(string typeName, Action<Form> act)
+        {
+            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 50 };
+            timer.Tick += delegate
+            {
+                Form form = Application.OpenForms.Cast<Form>().FirstOrDefault(f => f.Visible && f.GetType().Name == typeName);
+                if (form == null) return;
+                timer.Dispose();
+                act(form);
+            };
+            timer.Start();
+        }
+
+        [Fact]
+        public void CommandLineExportsTheConnectionsOfAFolderToCsv()
+        {
+            OpenEnvironment();
+            IBaseItem root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections);
+            BaseItem folder = NewItem(root.ItemId, BaseIds.NodeTypeIds.FolderConnections, "Servers");
+            NewItem(folder.ItemId, BaseIds.NodeTypeIds.Connection, "web01");
+            string csv = Path.Combine(m_Dir, "out.csv");
+            // the columns that the export wizard stored
+            CloudAdminCommon.DataObjects.InternalSettings settings = ConfigDataAccessor.InternalSettings;
+            settings.CsvColumns = new List<string> { CsvColumns.FolderName, CsvColumns.ConnectionName };
+            ConfigDataAccessor.InternalSettings = settings;
+
+            Assert.Equal(1, RunUnattended("/LoginSubmit", "/ExportAction:ConnectionsCsv", "/ExportId:" + root.ItemId, "/ExportOutputFile:" + csv));
+            Assert.Contains("Servers;web01", File.ReadAllText(csv));
+        }
+
+        [Fact]
+        public void CommandLineExportOfAnUnknownTypeFailsWithMinusOne()
+        {
+            OpenEnvironment();
+            string output = Path.Combine(m_Dir, "out.txt");
+
+            // log type names are matched case-sensitively
+            Assert.Equal(-1, RunUnattended("/LoginSubmit", "/ExportAction:error", "/ExportOutputFile:" + output));
+            Assert.Equal(typeof(MainForm).Assembly.GetType("CloudAdminConsole.Properties.Resources").GetProperty("AutoExportNoValidType", Any).GetValue(null),
+                File.ReadAllText(output));
+        }
+
+        [Fact]
+        public void UnattendedStartIsRefusedAtTheLicenceCheck()
+        {
+            OnUi(RefusedAtTheLicenceCheck);
+        }
+
+        private void RefusedAtTheLicenceCheck()
+        {
+            EnvironmentAccessor.StartCustomEnvironment(m_File, EnvironmentTypes.XML, "Null");
+            Assert.True(DataAccessor.Initialize());
+            string csv = Path.Combine(m_Dir, "out.csv");
+            // without a licence the check tells so, and the job does not run
+            WhenShown("TaskDialogForm", f => f.Close());
+            MethodInfo main = typeof(MainForm).Assembly.EntryPoint;
+            int code = (int)main.Invoke(null, new object[] { new[] { "/SettingsFile:" + m_File, "/LoginSubmit",
+                "/ExportAction:ConnectionsCsv", "/ExportId:" + BaseIds.NodeTypeIds.FolderConnections, "/ExportOutputFile:" + csv } });
+
+            Assert.Equal(-31, code);
+            Assert.False(File.Exists(csv));
+        }
+
+        [Fact]
+        public void MainWindowBuildsItsTreeFromTheStoreAndCreatesNewItems()
+        {
+            OnUi(MainWindow);
+        }
+
+        private void MainWindow()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            IBaseItem root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections);
+            NewItem(root.ItemId, BaseIds.NodeTypeIds.Connection, "db01");
+
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                AdvTree tree = (AdvTree)Field(form, "advTree1");
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                Assert.Equal(DataAccessor.GetRootItems().Select(i => i.Text).OrderBy(t => t), tree.Nodes.Cast<Node>().Select(n => n.Text).OrderBy(t => t));
+                Node connections = tree.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == root.ItemId);
+                Assert.Contains(connections.Nodes.Cast<Node>(), n => n.Text == "db01");
+
+                // New > Folder, then New > Connection in it, each confirmed in the properties dialog
+                foreach (Guid type in new[] { BaseIds.NodeTypeIds.FolderConnections, BaseIds.NodeTypeIds.Connection })
+                {
+                    tree.SelectedNode = type == BaseIds.NodeTypeIds.FolderConnections ? connections
+                        : connections.Nodes.Cast<Node>().Single(n => n.Text != "db01");
+                    Call(form, "advTree1_SelectionChanged", tree, EventArgs.Empty);
+                    ButtonItem newItem = ((ButtonItem)Field(form, "buttonItemContextNew")).SubItems.Cast<DevComponents.DotNetBar.BaseItem>().OfType<ButtonItem>()
+                        .Single(b => ((INodeType)b.Tag).NodeTypeId == type);
+                    WhenShown("CustomPropertiesDialog", f => f.AcceptButton.PerformClick());
+                    Call(form, "menuItem_Click", newItem, EventArgs.Empty);
+                }
+
+                IBaseItem folder = DataAccessor.BaseItemGetChilds(root.ItemId).Single(i => i.NodeTypeId == BaseIds.NodeTypeIds.FolderConnections);
+                IBaseItem connection = DataAccessor.BaseItemGetChilds(folder.ItemId).Single();
+                Assert.Equal(BaseIds.NodeTypeIds.Connection, connection.NodeTypeId);
+                Node folderNode = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == folder.ItemId);
+                Assert.Contains(folderNode.Nodes.Cast<Node>(), n => (Guid)n.Tag == connection.ItemId);
+                form.Close();
+            }
+        }
+    }
+}
