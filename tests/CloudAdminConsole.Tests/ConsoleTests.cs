@@ -182,6 +182,17 @@ namespace CloudAdminConsole.Tests
         }
 
         [Fact]
+        public void UnattendedStartOnAnUnreachableSqlServerEndsWithMinusEleven()
+        {
+            // nothing listens on port 1 of this machine
+            MethodInfo main = typeof(MainForm).Assembly.EntryPoint;
+            int code = (int)main.Invoke(null, new object[] { new[] { "/DCS:Server=127.0.0.1,1;Database=console;Integrated Security=true;Connect Timeout=3",
+                "/LoginSubmit", "/ExportAction:ConnectionsCsv", "/ExportOutputFile:" + Path.Combine(m_Dir, "out.csv") } });
+
+            Assert.Equal(-11, code);
+        }
+
+        [Fact]
         public void MainWindowBuildsItsTreeFromTheStoreAndCreatesNewItems()
         {
             OnUi(MainWindow);

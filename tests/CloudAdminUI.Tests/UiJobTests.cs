@@ -113,6 +113,31 @@ namespace CloudAdminUI.Tests
         }
 
         [Fact]
+        public void DatabaseWizardConnectionCheckReportsAnUnreachableServer()
+        {
+            Ui.Run(() =>
+            {
+                using (DatabaseWizard wizard = new DatabaseWizard(true))
+                {
+                    wizard.Show();
+                    Ui.Field<RadioButton>(wizard, "radioButtonDatabaseLocation").Checked = false;
+                    // nothing listens on port 1 of this machine
+                    Ui.Field<TextBox>(wizard, "textBoxConnectiongString").Text = "Server=127.0.0.1,1;Database=console;Integrated Security=true;Connect Timeout=3";
+                    string header = null;
+                    Ui.WhenShown(form => form.GetType().Name == "TaskDialogForm", form =>
+                    {
+                        foreach (Control c in form.Controls)
+                            if (c is Label && header == null) header = c.Text;
+                        form.Close();
+                    });
+                    typeof(DatabaseWizard).GetMethod("buttonTestConnection_Click", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic)
+                        .Invoke(wizard, new object[] { wizard, EventArgs.Empty });
+                    Assert.Equal(CloudAdminUI.Properties.Resources.DatabaseWizard_ConnectionCheckedFailed, header);
+                }
+            });
+        }
+
+        [Fact]
         public void EnvironmentManagerListsAddsAndRemovesAFileEnvironment()
         {
             m_Env.AddFileEnvironment("Office", null);

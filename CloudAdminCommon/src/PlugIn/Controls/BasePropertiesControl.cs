@@ -18,7 +18,7 @@ namespace CloudAdminCommon.PlugIns.Controls
 
         public BasePropertiesControl()
         {
-            TableLayoutPanel table = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 2 };
+            TableLayoutPanel table = new TableLayoutPanel { Dock = DockStyle.Top, ColumnCount = 2, AutoSize = true };
             table.ColumnStyles.Add(new ColumnStyle(SizeType.Absolute, 200F));
             table.ColumnStyles.Add(new ColumnStyle(SizeType.Percent, 100F));
             table.Controls.Add(new Label { Text = "Name", Dock = DockStyle.Fill }, 0, 0);

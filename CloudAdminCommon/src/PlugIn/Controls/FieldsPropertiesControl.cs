@@ -44,7 +44,7 @@ namespace CloudAdminCommon.PlugIns.Controls
         {
             m_Type = type;
             m_ItemNodeTypeId = itemNodeTypeId;
-            TableLayoutPanel table = new TableLayoutPanel { Dock = DockStyle.Fill, ColumnCount = 2, AutoScroll = true };
+            TableLayoutPanel table = new TableLayoutPanel { Dock = DockStyle.Top, ColumnCount = 2, AutoSize = true };
             table.ColumnStyles.Add(new ColumnStyle(SizeType.Absolute, 200F));
             table.ColumnStyles.Add(new ColumnStyle(SizeType.Percent, 100F));
             foreach (FieldInfo field in type.GetFields(BindingFlags.Public | BindingFlags.Instance))
@@ -61,6 +61,7 @@ namespace CloudAdminCommon.PlugIns.Controls
                 m_Inputs.Add(field, input);
             }
             Controls.Add(table);
+            AutoScroll = true;
             Size = new System.Drawing.Size(450, 300);
         }
 
