@@ -46,6 +46,18 @@ namespace PlugInExtApp
                 AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
                 HelpTopicId = 2601
             });
+            // The application the connection starts: ExtAppClientControl reads these settings.
+            list.Add(new NodeRoleProperties()
+            {
+                NodeTypeIdList = new List<Guid>() { NodeTypeIds.FolderConnections, NodeTypeIds.Connection },
+                RolePropertiesId = NodeRolePropertyIds.ExtApp_General,
+                Text = Properties.Resources.Properties_General_Caption,
+                PropertyControlFullname = "PlugInExtApp.Controls.ExtAppPropertiesControl",
+                PropertyDataObject = new global::PlugInExtApp.DataObjects.ExtAppGeneralProperties(),
+                NodeRoleId = NodeRoleIds.RemoteAccessExtApp,
+                AllowedUsageType = PropertiesAllowedUsageTypes.DefaultInherit,
+                HelpTopicId = 2601
+            });
 
           return  list;
         }

@@ -401,7 +401,7 @@ namespace TD.SandDock
             StartPosition = FormStartPosition.Manual;
             Bounds = bounds;
             Text = control.TabText;
-            Owner = control.Manager.OwnerForm;
+            // Not owned: under Mono, clearing the owner of a shown form (as the console does) unmaps it.
             control.Dock = DockStyle.Fill;
             Controls.Add(control);
         }
