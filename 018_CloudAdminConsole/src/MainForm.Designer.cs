@@ -412,7 +412,7 @@ namespace CloudAdminConsole
             conParam.BaseItem.ItemId = CloudAdminCommon.Access.ConnectionManager.ID_FOR_INTERNAL_WEBLINKS;
             conParam.ConnectionProperties = new CloudAdminCommon.DataObjects.ConnectionProperties();
             conParam.ConnectionProperties.Destination = System.IO.Path.Combine(System.IO.Path.Combine(Application.StartupPath, "ReleaseNotes"), Properties.Resources.ReleaseNotesFilename);            
-            conParam.ConnectionProperties.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.HTTP;
+            conParam.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.HTTP;
             conParam.DisplayProperties = new CloudAdminCommon.DataObjects.DisplayProperties();
             conParam.DisplayProperties.ConnectionPlace = CloudAdminCommon.DataObjects.ConnectionPlace.Tab;
             conParam.DisplayProperties.ShowInTab = true;
@@ -430,7 +430,7 @@ namespace CloudAdminConsole
             conParam.BaseItem.ItemId = CloudAdminCommon.Access.ConnectionManager.ID_FOR_INTERNAL_WEBLINKS;
             conParam.ConnectionProperties = new CloudAdminCommon.DataObjects.ConnectionProperties();
             conParam.ConnectionProperties.Destination = System.IO.Path.Combine(System.IO.Path.Combine(Application.StartupPath, "ReleaseNotes"), Properties.Resources.ReleaseNotesHistoryFilename);
-            conParam.ConnectionProperties.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.HTTP;
+            conParam.Protocol = CloudAdminAPI.DataObjects.ConnectionProtocols.HTTP;
             conParam.DisplayProperties = new CloudAdminCommon.DataObjects.DisplayProperties();
             conParam.DisplayProperties.ConnectionPlace = CloudAdminCommon.DataObjects.ConnectionPlace.Tab;
             conParam.DisplayProperties.ShowInTab = true;

@@ -79,7 +79,7 @@ namespace DevComponents.DotNetBar
                 e.Cancel = a.Cancel;
                 SubItems.Rebuild();
             };
-            m.DropDown.Closed += delegate { PopupFinalized?.Invoke(this, EventArgs.Empty); };
+            m.DropDown.Closed += delegate { m.DropDown.OwnerItem = m; PopupFinalized?.Invoke(this, EventArgs.Empty); };
             return m;
         }
 
@@ -133,8 +133,9 @@ namespace DevComponents.DotNetBar
             Menu.DisplayStyle = imageOnly ? ToolStripItemDisplayStyle.Image : ToolStripItemDisplayStyle.ImageAndText;
         }
 
-        /// <summary>Shows the sub-items as a popup menu at a screen point.</summary>
-        public void Popup(Point screenPosition) { Menu.DropDown.Show(screenPosition); }
+        /// <summary>Shows the sub-items as a popup menu at a screen point, tied to no bar item while it is open
+        /// (Mono's drop-down paints a join to its owner item, which fails when that item sits on no bar).</summary>
+        public void Popup(Point screenPosition) { Menu.DropDown.OwnerItem = null; Menu.DropDown.Show(screenPosition); }
 
         public object Clone()
         {

@@ -234,5 +234,42 @@ namespace CloudAdminConsole.Tests
                 form.Close();
             }
         }
+
+        [Fact]
+        public void DoubleClickOnAConnectionWithOnlyItsVisitedPagesStoredConnectsIt()
+        {
+            OnUi(DoubleClickConnects);
+        }
+
+        private void DoubleClickConnects()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            System.Net.Sockets.TcpListener listener = new System.Net.Sockets.TcpListener(System.Net.IPAddress.Loopback, 0);
+            listener.Start();
+            IBaseItem root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections);
+            BaseItem item = NewItem(root.ItemId, BaseIds.NodeTypeIds.Connection, "rdp01");
+            // as the properties dialog stores a new item: only the connection page and the RDP page that were opened
+            INodeRoleProperties rdpPage = NodeRolePropertiesAccessor.GetNodeTypeProperties(BaseIds.NodeTypeIds.Connection).Single(p => p.PropertyDataType?.Name == "RDPConnectionProperties");
+            object rdp = Activator.CreateInstance(rdpPage.PropertyDataType);
+            rdp.GetType().GetField("Port").SetValue(rdp, ((System.Net.IPEndPoint)listener.LocalEndpoint).Port);
+            foreach (KeyValuePair<Guid, object> page in new Dictionary<Guid, object> { { BaseIds.NodeRolePropertyIds.ConnectionProperties,
+                new CloudAdminCommon.DataObjects.ConnectionProperties { Destination = "127.0.0.1" } }, { rdpPage.RolePropertiesId, rdp } })
+                DataAccessor.PropertiesSet(new PropertiesItemData { ItemId = item.ItemId, PropertiesId = page.Key, XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(page.Value.GetType(), page.Value) });
+
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                AdvTree tree = (AdvTree)Field(form, "advTree1");
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                tree.SelectedNode = tree.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == root.ItemId).Nodes.Cast<Node>().Single(n => (Guid)n.Tag == item.ItemId);
+                Call(form, "advTree1_DoubleClick", tree, EventArgs.Empty);
+                System.Threading.Tasks.Task<System.Net.Sockets.TcpClient> accepted = listener.AcceptTcpClientAsync();
+                WaitFor(() => accepted.IsCompleted);
+                listener.Stop();
+                ConnectionManagerAccessor.ConnectionManager.DisconnectAll(false);
+                form.Close();
+            }
+        }
     }
 }

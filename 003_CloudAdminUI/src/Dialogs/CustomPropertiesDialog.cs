@@ -152,11 +152,12 @@ namespace CloudAdminUI.Dialogs
             listBoxPages.Enter += delegate { if (m_Current != null && m_Current.Role.RolePropertiesId == NodeRolePropertyIds.BaseRoles) RefreshPageList(); };
             comboBoxExUsage.SelectedIndexChanged += comboBoxExUsage_SelectedIndexChanged;
             buttonXOK.Click += delegate { Save(true, false); };
+            // sized before the anchored controls are added, so that they keep their places
+            ClientSize = new Size(720, 480);
             Controls.AddRange(new Control[] { listBoxPages, comboBoxExUsage, labelXInfo, panelPage, labelXAffected, checkBoxSetUsage,
                 checkBoxRemovePersonal, checkBoxRemoveDefault, buttonXOK, buttonXCancel });
             AcceptButton = buttonXOK;
             CancelButton = buttonXCancel;
-            ClientSize = new Size(720, 480);
             MinimizeBox = false;
             ShowInTaskbar = false;
             StartPosition = FormStartPosition.CenterParent;

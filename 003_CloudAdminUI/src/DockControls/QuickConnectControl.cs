@@ -68,7 +68,7 @@ namespace CloudAdminUI.DockControls
 			{
 				labels[i].Text = texts[i];
 				labels[i].Location = new Point(8, 11 + i * 28);
-				labels[i].Size = new Size(110, 13);
+				labels[i].Size = new Size(110, 16);
 				combos[i].Location = new Point(120, 8 + i * 28);
 				combos[i].Size = new Size(220, 21);
 				combos[i].Anchor = AnchorStyles.Top | AnchorStyles.Left | AnchorStyles.Right;

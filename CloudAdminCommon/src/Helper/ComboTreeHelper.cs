@@ -16,6 +16,8 @@ namespace CloudAdminCommon.Helper
         public static void FillWithCredentials(ComboTree comboTree)
         {
             comboTree.Nodes.Clear();
+            // the empty first entry stands for no credential, so that a node is always selected
+            comboTree.Nodes.Add(new Node { Text = string.Empty, Tag = Guid.Empty });
             IBaseItem root = DataAccessor.GetRootItem(NodeTypeIds.FolderCredentials);
             if (root != null)
                 AddChilds(comboTree.Nodes, root.ItemId);
@@ -36,11 +38,11 @@ namespace CloudAdminCommon.Helper
         }
 
         /// <summary>
-        /// Selects the node of the id; Guid.Empty or an unknown id clears the selection.
+        /// Selects the node of the id; Guid.Empty or an unknown id selects the empty first entry.
         /// </summary>
         public static void SetItem(ComboTree comboTree, Guid itemId)
         {
-            comboTree.SelectedNode = Guid.Empty.Equals(itemId) ? null : TreeHelper.GetNodeById(comboTree.Nodes, itemId);
+            comboTree.SelectedNode = TreeHelper.GetNodeById(comboTree.Nodes, itemId) ?? (comboTree.Nodes.Count > 0 ? comboTree.Nodes[0] : null);
         }
     }
 }

@@ -21,6 +21,9 @@ namespace CloudAdminCommon.Helper
             ConnectionParameter param = new ConnectionParameter();
             param.BaseItem = (BaseItem)DataAccessor.BaseItemGet(itemId);
             param.Properties = DataAccessor.PropertiesItemGet(itemId, BaseIds.NodeTypeIds.Connection);
+            foreach (CloudAdminAPI.Interfaces.INodeRoleProperties page in CloudAdminAPI.Access.NodeRolePropertiesAccessor.GetNodeTypeProperties(BaseIds.NodeTypeIds.Connection))
+                if (page.PropertyDataType != null && PropertiesHelper.GetPropertyObjectFromList(param.Properties, page.PropertyDataType) == null)
+                    param.Properties.Add(GetProperty(itemId, page.RolePropertiesId, page.PropertyDataType));
             param.ConnectionProperties = (ConnectionProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.ConnectionProperties, typeof(ConnectionProperties));
             param.DisplayProperties = (DisplayProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.BaseDisplay, typeof(DisplayProperties));
             param.ConnectionCredentialsProperties = (AssignedCredentialsProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.CredAssignment, typeof(AssignedCredentialsProperties));

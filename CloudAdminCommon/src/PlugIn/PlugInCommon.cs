@@ -18,7 +18,7 @@ namespace CloudAdminCommon.PlugIns
     /// the security types, the images, and the property pages of items and settings.
     /// </summary>
     public class PlugInCommon : IPlugIn, IPlugInNodeTypes, IPlugInNodeRelations, IPlugInNodeRoles, IPlugInNodeRoleGroups,
-        IPlugInNodeRoleProperties, IPlugInSecurityTypes, IPlugInImages
+        IPlugInNodeRoleProperties, IPlugInSecurityTypes, IPlugInImages, IPlugInNodeDoubleClick
     {
         private const string ControlNamespace = "CloudAdminCommon.PlugIns.Controls.";
 
@@ -28,6 +28,20 @@ namespace CloudAdminCommon.PlugIns
         public string GetPlugInName
         {
             get { return "Cloud Admin Common"; }
+        }
+
+        /// <summary>
+        /// A double click connects a connection and starts an application.
+        /// </summary>
+        public bool DoubleClick(Guid itemId, Guid nodeTypeId)
+        {
+            if (nodeTypeId == NodeTypeIds.Connection)
+                Access.ConnectionManagerAccessor.ConnectionManager.Connect(itemId);
+            else if (nodeTypeId == NodeTypeIds.Application)
+                Access.ExtAppManagerAccessor.ExtAppManager.Start(itemId, Guid.Empty, false);
+            else
+                return false;
+            return true;
         }
 
         public List<INodeType> GetPlugInNodeTypes()
