@@ -22,6 +22,7 @@ namespace CommonHelper.License
                 plugInDlls.Add("PlugInSSHTelnet.dll");
                 plugInDlls.Add("PlugInExtApp.dll");
                 plugInDlls.Add("PlugInVMWare.dll");
+                plugInDlls.Add("PlugInSync.dll");
 
                 return plugInDlls;
             }
