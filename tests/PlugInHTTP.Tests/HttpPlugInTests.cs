@@ -115,7 +115,10 @@ namespace PlugInHTTP.Tests
         public void PagesSaveAndReloadTheirProperties()
         {
             HttpConnectionProperties conn = new HttpConnectionProperties { Url = "https://intranet/", UseStandardBrowser = false, BrowserType = BrowserTypes.IE, IgnoreSecurityCertGecko = true };
-            Assert.Equal(conn, Reload(new PlugInHttp.Controls.ConnectionPropertiesControl(), new PlugInHttp.Controls.ConnectionPropertiesControl(), conn));
+            PlugInHttp.Controls.ConnectionPropertiesControl page = new PlugInHttp.Controls.ConnectionPropertiesControl();
+            Assert.Equal(conn, Reload(page, new PlugInHttp.Controls.ConnectionPropertiesControl(), conn));
+            // the browser list shows the engine by name
+            Assert.Equal("Internet Explorer", page.Controls[0].Controls.OfType<ComboBox>().Single().Text);
 
             HttpSettings settings = new HttpSettings { StandardBrowser = BrowserTypes.IE };
             Assert.Equal(settings, Reload(new PlugInHttp.Settings.HttpSettingsControl(), new PlugInHttp.Settings.HttpSettingsControl(), settings));

@@ -157,8 +157,8 @@ namespace PlugInSSHTelnet.Tests
             DataAccessor.PropertiesSet(new PropertiesItemData { ItemId = itemId, PropertiesId = propertiesId, XmlData = SerializerFunctions.GetXmlStringForObject(props.GetType(), props) });
         }
 
-        /// <summary>Chooses "Linux administration, Restart host" on the connection in the tree and confirms.</summary>
-        private void ChooseRestart(Guid id)
+        /// <summary>Chooses "Linux administration, Restart host" on the connection in the tree and confirms; gives the dialog's texts.</summary>
+        private string ChooseRestart(Guid id)
         {
             AdvTree tree = new AdvTree();
             Node node = new Node { Text = "linux", Tag = id };
@@ -169,23 +169,26 @@ namespace PlugInSSHTelnet.Tests
             DevComponents.DotNetBar.BaseItem restart = menu.SubItems.Cast<DevComponents.DotNetBar.BaseItem>().Single(i => i.Name == "buttonItemLinuxRestart");
 
             Timer yes = new Timer { Interval = 50 };
+            string shown = null;
             yes.Tick += delegate
             {
                 Button button = Application.OpenForms.Cast<Form>().SelectMany(f => f.Controls.Cast<Control>().SelectMany(c => c.Controls.Cast<Control>()))
                     .OfType<Button>().FirstOrDefault(b => b.Text == "Yes");
                 if (button == null) return;
                 yes.Stop();
+                shown = string.Join("\n", button.FindForm().Controls.OfType<Label>().Select(l => l.Text));
                 button.PerformClick();
             };
             yes.Start();
             typeof(DevComponents.DotNetBar.BaseItem).GetMethod("OnClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(restart, null);
             yes.Dispose();
+            return shown;
         }
 
         [Fact]
         public void LinuxRestartMenuSendsTheRestartCommandWithTheStoredCredentials()
         {
-            ChooseRestart(AddLinuxConnection(LinuxHosts.Password));
+            Assert.Contains("restart host 'linux'?", ChooseRestart(AddLinuxConnection(LinuxHosts.Password)));
             Assert.Contains("reboot", File.ReadAllLines(m_Hosts.Commands));
             Assert.Empty(PlugInTestHost.Messages.Texts);
         }

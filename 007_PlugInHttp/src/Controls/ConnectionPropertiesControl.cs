@@ -168,6 +168,7 @@ namespace PlugInHttp.Controls
             this.radioButtonCustomBrowser.Name = "radioButtonCustomBrowser";
             this.radioButtonCustomBrowser.TabIndex = 3;
             this.radioButtonCustomBrowser.CheckedChanged += new EventHandler(this.radioButtonCustomBrowser_CheckedChanged);
+            this.comboBoxExBrowser.DisplayMember = "Value";
             this.comboBoxExBrowser.Dock = DockStyle.Fill;
             this.comboBoxExBrowser.DropDownStyle = ComboBoxStyle.DropDownList;
             this.comboBoxExBrowser.Name = "comboBoxExBrowser";

@@ -41,7 +41,7 @@ namespace PlugInSSHTelnet.Helper
                         Resources.MessageBox_ShutdownAllSelected_Warning;
             }
             // Any answer other than Yes, including closing the dialog, cancels the whole batch.
-            if (TaskDialog.Show(null, new TaskDialogInfo("JALVOTRO-RemoteDesktop 2015", eTaskDialogIcon.Exclamation, restart ? Resources.ConfirmRestart : Resources.ConfirmShutdown, text, eTaskDialogButton.Yes | eTaskDialogButton.No)) != eTaskDialogResult.Yes)
+            if (TaskDialog.Show(null, new TaskDialogInfo("JALVOTRO-RemoteDesktop 2015", eTaskDialogIcon.Exclamation, string.Format(restart ? Resources.ConfirmRestart : Resources.ConfirmShutdown, string.Join("', '", connectionIds.ConvertAll(id => DataAccessor.BaseItemGet(id)?.Text))), text, eTaskDialogButton.Yes | eTaskDialogButton.No)) != eTaskDialogResult.Yes)
                 return;
             string commandOutput = string.Empty;
             foreach (System.Guid connectionId in connectionIds)
