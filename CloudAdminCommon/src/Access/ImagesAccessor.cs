@@ -19,7 +19,7 @@ namespace CloudAdminCommon.Access
         private static Dictionary<Guid, Image> m_Images24 = new Dictionary<Guid, Image>();
 
         /// <summary>
-        /// Adds the built-in images.
+        /// Adds the built-in images; the images of the core node types come with the built-in plug-in.
         /// </summary>
         public static void Initialize()
         {
@@ -28,32 +28,22 @@ namespace CloudAdminCommon.Access
                 { ImageIds.RootConnections, Icons.server_to_client },
                 { ImageIds.RootApplications, Icons.application },
                 { ImageIds.RootCredentials, Icons.users2 },
-                { ImageIds.RootFavorites, Icons.star_yellow },
-                { ImageIds.Connection, Icons.server_to_client },
                 { ImageIds.Connection_Connected, Icons.server_from_client_critical },
-                { ImageIds.Application, Icons.application },
-                { ImageIds.Credential, Icons.user },
                 { ImageIds.Credential_Private, Icons.user2 },
                 { ImageIds.Credential_Invalid, Icons.delete2 },
-                { ImageIds.Session, Icons.plasma_tv },
                 { ImageIds.DeletedServer, Icons.delete2 },
                 { ImageIds.DeletedFolder, Icons.delete2 },
                 { ImageIds.Deleted, Icons.delete2 },
-                { ImageIds.Folder, Icons.folder },
                 { ImageIds.FolderGreen, Icons.folder_green },
                 { ImageIds.FolderRed, Icons.folder_red },
                 { ImageIds.FolderBlue, Icons.folder_blue },
-                { ImageIds.Settings, Icons.magic_wand },
                 { ImageIds.Category_RemoteAccess, Icons.earth },
                 { ImageIds.NodeRole_HTTP, Icons.http },
                 { ImageIds.NodeRole_ICA, Icons.ica },
                 { ImageIds.NodeRole_VNC, Icons.vnc },
                 { ImageIds.NodeRole_SSH, Icons.ssh },
                 { ImageIds.NodeRole_Telnet, Icons.telnet },
-                { ImageIds.NodeRole_RDP, Icons.rdp },
-                { ImageIds.Category_EnvironmentSettings, Icons.magic_wand },
-                { ImageIds.Category_UserSettings, Icons.user },
-                { ImageIds.Category_ProfileSettings, Icons.user2 }
+                { ImageIds.NodeRole_RDP, Icons.rdp }
             };
             foreach (KeyValuePair<Guid, Icon> pair in icons)
                 AddImage(pair.Key, pair.Value);
