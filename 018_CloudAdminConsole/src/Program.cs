@@ -256,8 +256,13 @@ namespace CloudAdminConsole
                             CloudAdminCommon.Helper.CsvExportHelper exportHelper = new CloudAdminCommon.Helper.CsvExportHelper();
                             List<Guid> selected = exportHelper.GetIdListForExportCsv(cmdArgs.ExportId);
                             // The CSV column set comes from internal settings, so unattended
-                            // exports match the columns configured for the interactive export.
-                            exportHelper.ExportCsv(cmdArgs.ExportOutputFile, selected, ConfigDataAccessor.InternalSettings.CsvColumns);
+                            // exports match the columns configured for the interactive export;
+                            // until one is stored every column is taken, as the export wizard does.
+                            List<string> columns = ConfigDataAccessor.InternalSettings.CsvColumns;
+                            if (columns.Count == 0)
+                                foreach (System.Reflection.FieldInfo field in typeof(CloudAdminCommon.Helper.CsvColumns).GetFields())
+                                    columns.Add((string)field.GetValue(null));
+                            exportHelper.ExportCsv(cmdArgs.ExportOutputFile, selected, columns);
 
                             // Success is reported as 1; any exception during export becomes -1
                             // without further detail.

@@ -149,6 +149,20 @@ namespace CloudAdminConsole.Tests
         }
 
         [Fact]
+        public void CommandLineExportWithoutStoredColumnsTakesEveryColumn()
+        {
+            OpenEnvironment();
+            IBaseItem root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections);
+            BaseItem connection = NewItem(root.ItemId, BaseIds.NodeTypeIds.Connection, "web02");
+            string csv = Path.Combine(m_Dir, "out.csv");
+
+            Assert.Equal(1, RunUnattended("/LoginSubmit", "/ExportAction:ConnectionsCsv", "/ExportId:" + root.ItemId, "/ExportOutputFile:" + csv));
+            string[] lines = File.ReadAllLines(csv);
+            Assert.StartsWith(CsvColumns.ConnectionId + ";" + CsvColumns.ConnectionName + ";", lines[0]);
+            Assert.StartsWith(connection.ItemId + ";web02;", lines[1]);
+        }
+
+        [Fact]
         public void CommandLineExportOfAnUnknownTypeFailsWithMinusOne()
         {
             OpenEnvironment();
