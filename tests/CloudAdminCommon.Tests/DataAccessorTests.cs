@@ -208,6 +208,21 @@ namespace CloudAdminCommon.Tests
         }
 
         [Fact]
+        public void LicencePastItsExpiryDateIsMarkedExpiredAndFailsTheMaintenanceCheck()
+        {
+            DateTime installed = new DateTime(2020, 1, 1);
+            LicenseClass standard = new LicenseClass("c", "", "1", installed, "", ProductType.Standard, new string[] { }, int.MaxValue, installed.AddYears(1), false, new List<string>());
+            standard.MaintenanceEnd = installed.AddYears(1);
+            TimeBomb bomb = new TimeBomb(installed.Ticks, installed.Ticks);
+
+            Assert.False(ConfigDataAccessor.CheckForExpiredLicense(bomb, installed.AddMonths(6), standard));
+            Assert.Equal(ProductType.Standard, standard.ProdLicType);
+            Assert.True(ConfigDataAccessor.CheckForExpiredLicense(bomb, installed.AddYears(2), standard));
+            Assert.Equal(ProductType.Expired, standard.ProdLicType);
+            Assert.True(ConfigDataAccessor.ReleaseDate > standard.MaintenanceEnd);
+        }
+
+        [Fact]
         public void CsvExportWritesTheConnectionsOfAFolder()
         {
             OpenFile("csv.roCCenv", "Null", null);

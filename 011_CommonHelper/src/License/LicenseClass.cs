@@ -52,6 +52,7 @@ namespace CommonHelper.License
         public ProductType ProdLicType
         {
             get { return m_ProductType; }
+            set { m_ProductType = value; }
         }
 
         public int ExpireDays

@@ -74,17 +74,20 @@ namespace CloudAdminCommon.Access
 
         /// <summary>
         /// True when the time-bombed licence has run out at now: its days since installation or
-        /// its expiry date are passed, or the clock was set back before the last logon.
+        /// its expiry date are passed, or the clock was set back before the last logon. The
+        /// licence is then marked expired, as one that does not verify, so that no check accepts it.
         /// </summary>
         public static bool CheckForExpiredLicense(TimeBomb timeBomb, DateTime now, LicenseClass license)
         {
             // the time bomb holds the ticks of the store's dates as they were written
-            if (now.Ticks < timeBomb.LastLogonDate.Ticks)
+            if (now.Ticks < timeBomb.LastLogonDate.Ticks ||
+                license.ExpireDays != int.MaxValue && new TimeSpan(now.Ticks - timeBomb.InstallDate.Ticks).TotalDays > license.ExpireDays ||
+                license.ExpireDate != DateTime.MaxValue && now > license.ExpireDate)
+            {
+                license.ProdLicType = ProductType.Expired;
+                license.MaintenanceEnd = DateTime.MinValue;
                 return true;
-            if (license.ExpireDays != int.MaxValue && new TimeSpan(now.Ticks - timeBomb.InstallDate.Ticks).TotalDays > license.ExpireDays)
-                return true;
-            if (license.ExpireDate != DateTime.MaxValue && now > license.ExpireDate)
-                return true;
+            }
             return false;
         }
     }
