@@ -243,12 +243,12 @@ namespace CloudAdminUI.Dialogs
 
 		private void ScreenshotVideoSaveDialog_FormClosing(object sender, FormClosingEventArgs e)
 		{
-			// Closing is cancelled whenever the status is anything other than aborted or failed,
-			// which includes RecordingFinished, so a video dialog can never close once recording
-			// finishes. Recorder must be set before any close, or this throws.
+			// Closing is cancelled while the video is still being processed, that is until it is
+			// finished, aborted or failed. Recorder must be set before any close, or this throws.
 			if (IsVideo)
 			{
-				if (Recorder.Status != CloudAdminCommon.Helper.ScreenRecorder.ScreenRecordingStatus.RecordingAborted && Recorder.Status != CloudAdminCommon.Helper.ScreenRecorder.ScreenRecordingStatus.RecordingFailed)
+				if (Recorder.Status != CloudAdminCommon.Helper.ScreenRecorder.ScreenRecordingStatus.RecordingAborted && Recorder.Status != CloudAdminCommon.Helper.ScreenRecorder.ScreenRecordingStatus.RecordingFailed
+					&& Recorder.Status != CloudAdminCommon.Helper.ScreenRecorder.ScreenRecordingStatus.RecordingFinished)
 				{
 					CloudAdminAPI.Access.MessagesAccessor.Messages.AddMessage(this, CloudAdminAPI.Access.MessageTypes.Information, Properties.Resources.MessageBox_Video_WaitForVideoToFinishProcessing);
 					e.Cancel = true;
