@@ -6,6 +6,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
+using System.Xml.Linq;
 
 namespace DevComponents.DotNetBar
 {
@@ -376,9 +377,39 @@ namespace DevComponents.DotNetBar
         public DockSite ToolbarBottomDockSite { get; set; }
         public DockSite ToolbarLeftDockSite { get; set; }
         public DockSite ToolbarRightDockSite { get; set; }
-        /// <summary>Layout strings are kept as given; the stand-in arranges bars only as the designer places them.</summary>
+        /// <summary>Kept as given; the stand-in arranges bars only as the designer places them.</summary>
         public string Definition { get; set; }
-        public string LayoutDefinition { get; set; } = "";
+
+        /// <summary>The bars of the dock sites as a short XML text of name, visibility and dock side; setting it applies them by name.</summary>
+        public string LayoutDefinition
+        {
+            get
+            {
+                var bars = new XElement("Bars");
+                foreach (Bar bar in Bars())
+                    bars.Add(new XElement("Bar", new XAttribute("Name", bar.Name), new XAttribute("Visible", bar.Visible), new XAttribute("DockSide", bar.DockSide)));
+                return bars.ToString(SaveOptions.DisableFormatting);
+            }
+            set
+            {
+                foreach (XElement saved in XElement.Parse(value).Elements("Bar"))
+                    foreach (Bar bar in Bars())
+                        if (bar.Name == (string)saved.Attribute("Name"))
+                        {
+                            bar.Visible = (bool)saved.Attribute("Visible");
+                            bar.DockSide = (eDockSide)Enum.Parse(typeof(eDockSide), (string)saved.Attribute("DockSide"));
+                        }
+            }
+        }
+
+        IEnumerable<Bar> Bars()
+        {
+            foreach (DockSite site in new[] { TopDockSite, BottomDockSite, LeftDockSite, RightDockSite, ToolbarTopDockSite, ToolbarBottomDockSite, ToolbarLeftDockSite, ToolbarRightDockSite })
+                if (site != null)
+                    foreach (Control control in site.Controls)
+                        if (control is Bar bar && !bar.IsPopupHolder)
+                            yield return bar;
+        }
         public string LicenseKey { get; set; }
         public Form ParentForm { get; set; }
         public eDotNetBarStyle Style { get; set; }
