@@ -261,6 +261,95 @@ namespace CloudAdminUI.Tests
             Assert.Equal(ConnectionProtocols.VNC, web.Protocol);
         }
 
+        private static ConnectionParameter ImportedConnection(string name)
+        {
+            return StandardItemHelper.GetConnection(DataAccessor.BaseItemGetChilds(ConnectionsRoot.ItemId).Single(item => item.Text == name).ItemId);
+        }
+
+        [Fact]
+        public void RdpFilesBecomeRdpConnectionsWithTheirServerPortAndScreen()
+        {
+            PlugInAccessor.LoadPlugIns(AppDomain.CurrentDomain.BaseDirectory, new List<string> { "CloudAdminCommon.dll", "PlugInRDP.dll" });
+            string web = Path.Combine(m_Env.Dir, "web01.rdp"), db = Path.Combine(m_Env.Dir, "db01.rdp");
+            File.WriteAllLines(web, new[] { "screen mode id:i:2", "desktopwidth:i:1600", "desktopheight:i:900", "full address:s:web01.lab:3390" });
+            File.WriteAllLines(db, new[] { "screen mode id:i:1", "desktopwidth:i:1280", "desktopheight:i:1024", "full address:s:db01.lab", "server port:i:3391" });
+            Ui.Run(() =>
+            {
+                ImportWizard import = new ImportWizard();
+                import.Show();
+                Ui.Field<RadioButton>(import, "radioButtonRdp").Checked = true;
+                Button next = Ui.Field<Button>(import, "buttonNext");
+                next.PerformClick();
+                Ui.Field<TextBox>(import, "textBoxFile").Text = web + ";" + db;
+                next.PerformClick();
+                Assert.Equal("2", Ui.Field<ListView>(import, "listViewStatus").Items[0].SubItems[1].Text);
+                next.PerformClick();
+            });
+
+            foreach (var expected in new[] { new { Name = "web01", Port = 3390, Place = ConnectionPlace.FullScreen, Width = 1600 }, new { Name = "db01", Port = 3391, Place = ConnectionPlace.Tab, Width = 1280 } })
+            {
+                ConnectionParameter connection = ImportedConnection(expected.Name);
+                Assert.Equal(ConnectionProtocols.RDP, connection.Protocol);
+                Assert.Equal(expected.Name + ".lab", connection.ConnectionProperties.Destination);
+                Assert.Equal(expected.Port, ((PlugInRDP.DataObjects.RDPConnectionProperties)PropertiesHelper.GetPropertyObjectFromList(connection.Properties, typeof(PlugInRDP.DataObjects.RDPConnectionProperties))).Port);
+                Assert.Equal(expected.Place, connection.DisplayProperties.ConnectionPlace);
+                Assert.Equal(expected.Width, connection.DisplayProperties.ResolutionX);
+            }
+        }
+
+        [Fact]
+        public void DirectoryImportCreatesAConnectionPerCheckedComputer()
+        {
+            using (PlugInSync.Tests.DirectoryHost directory = new PlugInSync.Tests.DirectoryHost())
+            {
+                Ui.Run(() =>
+                {
+                    ImportWizard import = new ImportWizard();
+                    import.Show();
+                    Ui.Field<RadioButton>(import, "radioButtonAd").Checked = true;
+                    Button next = Ui.Field<Button>(import, "buttonNext");
+                    next.PerformClick();
+                    Ui.Field<TextBox>(import, "textBoxFile").Text = directory.BaseDn;
+                    next.PerformClick();
+                    ListView computers = Ui.Field<ListView>(import, "listViewComputers");
+                    Assert.Equal(new[] { "APP1", "OLD1", "WEB1" }, computers.Items.Cast<ListViewItem>().Select(item => item.Text).OrderBy(text => text));
+                    computers.Items.Cast<ListViewItem>().Single(item => item.Text == "OLD1").Checked = false;
+                    next.PerformClick();
+                    Assert.Equal("2", Ui.Field<ListView>(import, "listViewStatus").Items[0].SubItems[1].Text);
+                    next.PerformClick();
+                });
+            }
+            Assert.Equal("app1.corp.test", ImportedConnection("APP1").ConnectionProperties.Destination);
+            Assert.Equal("web1.corp.test", ImportedConnection("WEB1").ConnectionProperties.Destination);
+            Assert.DoesNotContain(DataAccessor.BaseItemGetChilds(ConnectionsRoot.ItemId), item => item.Text == "OLD1");
+        }
+
+        [Fact]
+        public void ChangeLogExportWritesTheChangeLogRows()
+        {
+            DataAccessor.AddChangeLogItem(Guid.NewGuid(), "web01", "Created", new List<string> { "Destination" });
+            DataAccessor.AddChangeLogItem(Guid.NewGuid(), "db01", "Deleted", new List<string>());
+            string file = Path.Combine(m_Env.Dir, "changes.csv");
+            Ui.Run(() =>
+            {
+                ExportWizard export = new ExportWizard();
+                export.Show();
+                Ui.Field<RadioButton>(export, "radioButtonLogs").Checked = true;
+                Button next = Ui.Field<Button>(export, "buttonNext");
+                next.PerformClick();
+                Ui.Field<ListBox>(export, "listBoxLogs").SelectedItem = new KeyValuePair<string, LogTypes>(Properties.Resources.ExportWizard_LogChange, LogTypes.Change);
+                next.PerformClick();
+                Ui.Field<TextBox>(export, "textBoxFile").Text = file;
+                Ui.Answer(DialogResult.OK, export);
+                next.PerformClick();
+                Assert.Equal(DialogResult.OK, export.DialogResult);
+            });
+            string[] lines = File.ReadAllLines(file);
+            Assert.Equal(DataAccessor.LogsGet(LogTypes.Change, Guid.Empty).Count + 1, lines.Length);
+            Assert.Contains(lines, line => line.Contains(";web01;") && line.Contains("Action=Created, Changes=Destination"));
+            Assert.Contains(lines, line => line.Contains(";db01;") && line.Contains("Action=Deleted"));
+        }
+
         [Fact]
         public void PortableFileWrittenIsReadByPortableData()
         {

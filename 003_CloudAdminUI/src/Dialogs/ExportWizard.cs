@@ -17,14 +17,18 @@ namespace CloudAdminUI.Dialogs
 	/// Exports the items the user selects, with everything nested below them, either as a CSV
 	/// file of connections (CsvExportHelper, with the columns chosen) or as a settings file
 	/// (SettingsHelper) with their properties, optionally with the environment and user settings
-	/// and protected by a password.
+	/// and protected by a password; or the entries of one log, as the command line writes them
+	/// (LogHelper).
 	/// </summary>
 	public class ExportWizard : WizardForm
 	{
 		private RadioButton radioButtonCsv;
 		private RadioButton radioButtonRde;
+		private RadioButton radioButtonLogs;
 		private TreeView treeViewSource;
+		private ListBox listBoxLogs;
 		private CheckedListBox checkedListBoxColumns;
+		private Label labelColumns;
 		private CheckBox checkBoxSettingsEnvironment;
 		private CheckBox checkBoxSettingsUser;
 		private TextBox textBoxFile;
@@ -38,13 +42,22 @@ namespace CloudAdminUI.Dialogs
 			Panel page = AddPage(Properties.Resources.ExportWizard_SelectType_Title, Properties.Resources.ExportWizard_SelectType_Description);
 			radioButtonCsv = AddRow(page, null, new RadioButton { Text = Properties.Resources.ExportWizard_SelectType_CSV, Checked = true }, 0);
 			radioButtonRde = AddRow(page, null, new RadioButton { Text = Properties.Resources.ExportWizard_SelectType_RDE }, 26);
+			radioButtonLogs = AddRow(page, null, new RadioButton { Text = Properties.Resources.ExportWizard_Logs }, 52);
 
 			page = AddPage(Properties.Resources.ExportWizard_SourceSelectionTitle, Properties.Resources.ExportWizard_SourceSelectionDescription);
 			treeViewSource = AddRow(page, null, new TreeView { CheckBoxes = true, Width = 250, Height = 270 }, 0);
 			treeViewSource.AfterCheck += delegate(object sender, TreeViewEventArgs e) { CheckChildren(e.Node); };
+			listBoxLogs = AddRow(page, null, new ListBox { DisplayMember = "Key", Width = 250, Height = 270 }, 0);
+			listBoxLogs.Items.AddRange(new object[] { new KeyValuePair<string, LogTypes>(Properties.Resources.ExportWizard_LogChange, LogTypes.Change),
+				new KeyValuePair<string, LogTypes>(Properties.Resources.ExportWizard_LogConnectionHistory, LogTypes.History),
+				new KeyValuePair<string, LogTypes>(Properties.Resources.ExportWizard_LogError, LogTypes.Error),
+				new KeyValuePair<string, LogTypes>(Properties.Resources.ExportWizard_LogLogBook, LogTypes.Logbook),
+				new KeyValuePair<string, LogTypes>(Properties.Resources.ExportWizard_LogSecurity, LogTypes.Security) });
+			listBoxLogs.SelectedIndex = 0;
 			checkedListBoxColumns = AddRow(page, null, new CheckedListBox { CheckOnClick = true, Width = 236, Height = 250 }, 20);
 			checkedListBoxColumns.Left = 258;
-			page.Controls.Add(new Label { Text = Properties.Resources.ExportWizard_SelectCsvColumns, Left = 258, Width = 236 });
+			labelColumns = AddRow(page, null, new Label { Text = Properties.Resources.ExportWizard_SelectCsvColumns, Width = 236 }, 0);
+			labelColumns.Left = 258;
 			checkBoxSettingsEnvironment = AddRow(page, null, new CheckBox { Text = Properties.Resources.ExportWizard_Settings_Environment, Width = 236 }, 0);
 			checkBoxSettingsUser = AddRow(page, null, new CheckBox { Text = Properties.Resources.ExportWizard_Settings_User, Width = 236 }, 26);
 			checkBoxSettingsEnvironment.Left = checkBoxSettingsUser.Left = 258;
@@ -71,14 +84,25 @@ namespace CloudAdminUI.Dialogs
 			get { return radioButtonCsv.Checked; }
 		}
 
+		private bool Rde
+		{
+			get { return radioButtonRde.Checked; }
+		}
+
 		protected override bool LeavePage(int page)
 		{
 			if (page == 0)
 			{
 				FillTree();
-				checkedListBoxColumns.Visible = Csv;
-				checkBoxSettingsEnvironment.Visible = checkBoxSettingsUser.Visible = !Csv;
-				checkBoxPassword.Visible = textBoxPassword.Visible = !Csv;
+				treeViewSource.Visible = !radioButtonLogs.Checked;
+				listBoxLogs.Visible = radioButtonLogs.Checked;
+				checkedListBoxColumns.Visible = labelColumns.Visible = Csv;
+				if (radioButtonLogs.Checked)
+					SetHeader(1, Properties.Resources.ExportWizard_Logs, "Select the log to export.");
+				else
+					SetHeader(1, Properties.Resources.ExportWizard_SourceSelectionTitle, Properties.Resources.ExportWizard_SourceSelectionDescription);
+				checkBoxSettingsEnvironment.Visible = checkBoxSettingsUser.Visible = Rde;
+				checkBoxPassword.Visible = textBoxPassword.Visible = Rde;
 			}
 			else if (page == 2)
 			{
@@ -131,7 +155,7 @@ namespace CloudAdminUI.Dialogs
 		{
 			using (SaveFileDialog dialog = new SaveFileDialog())
 			{
-				dialog.Filter = Csv ? Properties.Resources.ExportWizard_FileFilter_CSV : Properties.Resources.ExportWizard_FileFilter_RDE;
+				dialog.Filter = Rde ? Properties.Resources.ExportWizard_FileFilter_RDE : Properties.Resources.ExportWizard_FileFilter_CSV;
 				dialog.OverwritePrompt = false;
 				if (dialog.ShowDialog(this) == DialogResult.OK)
 					textBoxFile.Text = dialog.FileName;
@@ -157,19 +181,24 @@ namespace CloudAdminUI.Dialogs
 				Cursor = Cursors.WaitCursor;
 				if (Csv)
 					ExportCsv(file, items);
-				else
+				else if (Rde)
 					ExportSettingsFile(file, items);
+				else if (LogHelper.Export(file, ((KeyValuePair<string, LogTypes>)listBoxLogs.SelectedItem).Value, DateTime.MinValue, DateTime.MaxValue) < 0)
+				{
+					MessagesAccessor.Messages.AddMessage(this, MessageTypes.Error, Properties.Resources.ExportWizard_ErrorExportCSV);
+					return false;
+				}
 			}
 			catch (Exception ex)
 			{
-				MessagesAccessor.Messages.AddMessage(this, MessageTypes.Error, Csv ? Properties.Resources.ExportWizard_ErrorExportCSV : Properties.Resources.ExportWizard_Destination_Description, ex);
+				MessagesAccessor.Messages.AddMessage(this, MessageTypes.Error, Rde ? Properties.Resources.ExportWizard_Destination_Description : Properties.Resources.ExportWizard_ErrorExportCSV, ex);
 				return false;
 			}
 			finally
 			{
 				Cursor = Cursors.Default;
 			}
-			MessageBox.Show(this, Csv ? Properties.Resources.ExportWizard_ExportCSVDone : Properties.Resources.ExportWizard_ExportRDEDone,
+			MessageBox.Show(this, Rde ? Properties.Resources.ExportWizard_ExportRDEDone : Properties.Resources.ExportWizard_ExportCSVDone,
 				Properties.Resources.ExportWizard_ExportTitle, MessageBoxButtons.OK, MessageBoxIcon.Information);
 			return true;
 		}

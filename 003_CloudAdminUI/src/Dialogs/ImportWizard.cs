@@ -7,8 +7,11 @@ using CloudAdminAPI.Access;
 using CloudAdminAPI.DataObjects;
 using CloudAdminAPI.Interfaces;
 using CloudAdminCommon.Access;
+using CloudAdminCommon.DataObjects;
 using CloudAdminCommon.Helper;
 using CloudAdminDataAccess;
+using CommonHelper.Directory;
+using CommonHelper.Helper;
 using NodeTypeIds = CloudAdminAPI.BaseIds.NodeTypeIds;
 
 namespace CloudAdminUI.Dialogs
@@ -17,18 +20,24 @@ namespace CloudAdminUI.Dialogs
 	/// Imports a CSV file of connections (the layout of the CSV export: a header line of
 	/// CsvColumns names, ';' separated) into a connections folder, merged through
 	/// CommonSyncHelper; or the items, properties and settings of a settings file written by
-	/// the export wizard, existing items only replaced when the user says so. The last page
-	/// counts what was imported.
+	/// the export wizard, existing items only replaced when the user says so; or Remote Desktop
+	/// (.rdp) files as RDP connections, read by the RDP plug-in; or the computer objects below a
+	/// directory path that the user keeps checked, merged as the directory sync merges them. The
+	/// last page counts what was imported.
 	/// </summary>
 	public class ImportWizard : WizardForm
 	{
 		private RadioButton radioButtonCsv;
 		private RadioButton radioButtonRde;
+		private RadioButton radioButtonRdp;
+		private RadioButton radioButtonAd;
 		private TextBox textBoxFile;
 		private ComboBox comboBoxDestination;
 		private CheckBox checkBoxImportOnly;
 		private CheckBox checkBoxOverwrite;
 		private TextBox textBoxPassword;
+		private ComboBox comboBoxMapping;
+		private ListView listViewComputers;
 		private ListView listViewStatus;
 
 		public ImportWizard()
@@ -38,6 +47,8 @@ namespace CloudAdminUI.Dialogs
 			Panel page = AddPage(Properties.Resources.ImportWizard_SelectType_Title, Properties.Resources.ImportWizard_SelectType_Description);
 			radioButtonCsv = AddRow(page, null, new RadioButton { Text = Properties.Resources.ImportWizard_ImportCSV, Checked = true }, 0);
 			radioButtonRde = AddRow(page, null, new RadioButton { Text = Properties.Resources.ImportWizard_ImportRDE }, 26);
+			radioButtonRdp = AddRow(page, null, new RadioButton { Text = Properties.Resources.ImportWizard_RDPTitle, Enabled = CreateRdpFileReader() != null }, 52);
+			radioButtonAd = AddRow(page, null, new RadioButton { Text = Properties.Resources.ImportWizard_ImportAD }, 78);
 
 			page = AddPage(Properties.Resources.ImportWizard_SourceTitle, Properties.Resources.ImportWizard_SourceDescription);
 			textBoxFile = AddRow(page, Properties.Resources.ImportWizard_SourceFile, new TextBox { Width = 320 }, 0);
@@ -49,6 +60,13 @@ namespace CloudAdminUI.Dialogs
 			checkBoxOverwrite = AddRow(page, null, new CheckBox { Text = Properties.Resources.ImportWizard_OverwriteExistingData }, 30);
 			textBoxPassword = AddRow(page, Properties.Resources.ExportWizard_PasswordProtection, new TextBox { UseSystemPasswordChar = true }, 60);
 			checkBoxImportOnly.Left = checkBoxOverwrite.Left = 134;
+			comboBoxMapping = AddRow(page, Properties.Resources.ImportWizard_ADSyncMapping, new ComboBox { DropDownStyle = ComboBoxStyle.DropDownList }, 90);
+			comboBoxMapping.Items.AddRange(new object[] { Properties.Resources.ImportWizard_ADSyncMapping_NameName, Properties.Resources.ImportWizard_ADSyncMapping_NameFQDN, Properties.Resources.ImportWizard_ADSyncMapping_FQDNFQDN });
+			comboBoxMapping.SelectedIndex = 1;
+			listViewComputers = AddRow(page, null, new ListView { View = View.Details, CheckBoxes = true, Height = 170 }, 120);
+			listViewComputers.Columns.Add(Properties.Resources.ImportWizard_AddRemoveServersToList, 240);
+			listViewComputers.Columns.Add("FQDN", 230);
+			textBoxFile.TextChanged += delegate { listViewComputers.Items.Clear(); };
 
 			page = AddPage(Properties.Resources.ImportWizard_StatusTitle, Properties.Resources.ImportWizard_StatusDescription);
 			listViewStatus = AddRow(page, null, new ListView { View = View.Details, Height = 250 }, 0);
@@ -61,26 +79,59 @@ namespace CloudAdminUI.Dialogs
 			get { return radioButtonCsv.Checked; }
 		}
 
+		private bool Rde
+		{
+			get { return radioButtonRde.Checked; }
+		}
+
+		private bool Rdp
+		{
+			get { return radioButtonRdp.Checked; }
+		}
+
+		private bool Ad
+		{
+			get { return radioButtonAd.Checked; }
+		}
+
 		protected override bool LeavePage(int page)
 		{
 			if (page == 0)
 			{
-				comboBoxDestination.Visible = checkBoxImportOnly.Visible = Csv;
-				checkBoxOverwrite.Visible = textBoxPassword.Visible = !Csv;
+				comboBoxDestination.Visible = !Rde;
+				checkBoxImportOnly.Visible = Csv || Ad;
+				checkBoxOverwrite.Visible = textBoxPassword.Visible = Rde;
+				comboBoxMapping.Visible = listViewComputers.Visible = Ad;
 				foreach (Control control in comboBoxDestination.Parent.Controls)
 				{
 					if (control is Label && control.Top == comboBoxDestination.Top + 3)
-						control.Visible = Csv;
+						control.Visible = !Rde;
 					if (control is Label && control.Top == textBoxPassword.Top + 3)
-						control.Visible = !Csv;
+						control.Visible = Rde;
+					if (control is Label && control.Top == comboBoxMapping.Top + 3)
+						control.Visible = Ad;
+					if (control is Label && control.Top == textBoxFile.Top + 3)
+						control.Text = Ad ? Properties.Resources.ImportWizard_ADTitle : Properties.Resources.ImportWizard_SourceFile;
 				}
-				if (Csv && comboBoxDestination.Items.Count == 0)
+				if (Rdp)
+					SetHeader(1, Properties.Resources.ImportWizard_RDPTitle, Properties.Resources.ImportWizard_RDPDescription);
+				else if (Ad)
+					SetHeader(1, Properties.Resources.ImportWizard_ADTitle, Properties.Resources.ImportWizard_ADRootInfo);
+				else
+					SetHeader(1, Properties.Resources.ImportWizard_SourceTitle, Properties.Resources.ImportWizard_SourceDescription);
+				if (!Rde && comboBoxDestination.Items.Count == 0)
 					FillFolders(DataAccessor.GetRootItem(NodeTypeIds.FolderConnections), string.Empty);
 				if (comboBoxDestination.SelectedIndex < 0 && comboBoxDestination.Items.Count > 0)
 					comboBoxDestination.SelectedIndex = 0;
 			}
 			else if (page == 1)
 			{
+				// the computers are listed first, to be checked or unchecked before the import
+				if (Ad && listViewComputers.Items.Count == 0)
+				{
+					ReadComputers();
+					return false;
+				}
 				return Import();
 			}
 			return true;
@@ -104,21 +155,69 @@ namespace CloudAdminUI.Dialogs
 
 		private void buttonBrowse_Click(object sender, EventArgs e)
 		{
+			if (Ad)
+			{
+				ReadComputers();
+				return;
+			}
 			using (OpenFileDialog dialog = new OpenFileDialog())
 			{
-				dialog.Filter = Csv ? Properties.Resources.ExportWizard_FileFilter_CSV : Properties.Resources.ExportWizard_FileFilter_RDE;
+				dialog.Filter = Csv ? Properties.Resources.ExportWizard_FileFilter_CSV : Rdp ? Properties.Resources.ExportWizard_FileFilter_RDP : Properties.Resources.ExportWizard_FileFilter_RDE;
+				dialog.Multiselect = Rdp;
 				if (dialog.ShowDialog(this) == DialogResult.OK)
-					textBoxFile.Text = dialog.FileName;
+					textBoxFile.Text = string.Join(";", dialog.FileNames);
+			}
+		}
+
+		/// <summary>
+		/// The computer objects below the directory path, all checked. The directory server is
+		/// named by the path's DC= parts, as the directory sync takes it.
+		/// </summary>
+		private void ReadComputers()
+		{
+			listViewComputers.Items.Clear();
+			string server = string.Empty;
+			foreach (string token in textBoxFile.Text.Split(','))
+			{
+				if (token.Trim().StartsWith("DC=", StringComparison.InvariantCultureIgnoreCase))
+					server += (server.Length == 0 ? string.Empty : ".") + token.Trim().Substring(3);
+			}
+			Cursor = Cursors.WaitCursor;
+			try
+			{
+				DirProvider directory = CommonHelper.Directory.GetDirProvider.GetProvider(server);
+				if (directory.SearchDirObject("objectCategory=computer", textBoxFile.Text.Trim(), DirSearchType.SubTree, new string[] { "Name", "dNSHostName", "objectSid", "Description" }, true) > 0)
+				{
+					do
+					{
+						SyncParameter sp = new SyncParameter { NodeTypeId = NodeTypeIds.Connection, Description = directory.GetStringForSearchObject("Description") };
+						sp.ExternalIdentifier = string.Concat(Array.ConvertAll(directory.GetByteArrayForSearchObject("objectSid") ?? new byte[0], b => b.ToString()));
+						string[] names = { directory.GetStringForSearchObject("Name"), directory.GetStringForSearchObject("dNSHostName") };
+						listViewComputers.Items.Add(new ListViewItem(names) { Checked = true, Tag = sp });
+					} while (directory.SetNextSearchObject());
+				}
+			}
+			catch (Exception ex)
+			{
+				MessagesAccessor.Messages.AddMessage(this, MessageTypes.Error, Properties.Resources.Import_Error, ex);
+			}
+			finally
+			{
+				Cursor = Cursors.Default;
 			}
 		}
 
 		private bool Import()
 		{
 			string file = textBoxFile.Text.Trim();
-			if (!File.Exists(file))
+			string[] files = Rdp ? file.Split(new char[] { ';' }, StringSplitOptions.RemoveEmptyEntries) : new string[] { file };
+			foreach (string name in Ad ? new string[0] : files)
 			{
-				MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning, Properties.Resources.Import_LoadError, file);
-				return false;
+				if (!File.Exists(name))
+				{
+					MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning, Properties.Resources.Import_LoadError, name);
+					return false;
+				}
 			}
 			listViewStatus.Items.Clear();
 			bool ok;
@@ -126,7 +225,7 @@ namespace CloudAdminUI.Dialogs
 			try
 			{
 				DataAccessor.StartTransaction();
-				ok = Csv ? ImportCsv(file) : ImportSettingsFile(file);
+				ok = Csv ? ImportCsv(file) : Rde ? ImportSettingsFile(file) : Rdp ? ImportRdpFiles(files) : ImportComputers();
 				DataAccessor.EndTransaction(ok);
 			}
 			catch (Exception ex)
@@ -154,7 +253,6 @@ namespace CloudAdminUI.Dialogs
 		/// </summary>
 		private bool ImportCsv(string file)
 		{
-			IBaseItem destination = ((KeyValuePair<string, IBaseItem>)comboBoxDestination.SelectedItem).Value;
 			string[] lines = File.ReadAllLines(file);
 			if (lines.Length == 0)
 				return false;
@@ -189,7 +287,32 @@ namespace CloudAdminUI.Dialogs
 					sp.Protocol = ConnectionProtocols.Default;
 				GetFolder(syncList, value(CsvColumns.FolderName)).Add(sp);
 			}
+			return Merge(syncList, columns);
+		}
 
+		/// <summary>
+		/// The checked computers, named and addressed as the mapping says.
+		/// </summary>
+		private bool ImportComputers()
+		{
+			List<SyncParameter> syncList = new List<SyncParameter>();
+			foreach (ListViewItem computer in listViewComputers.CheckedItems)
+			{
+				SyncParameter sp = (SyncParameter)computer.Tag;
+				sp.Name = comboBoxMapping.SelectedIndex == 2 ? computer.SubItems[1].Text : computer.Text;
+				sp.ComputerName = comboBoxMapping.SelectedIndex == 0 ? computer.Text : computer.SubItems[1].Text;
+				syncList.Add(sp);
+			}
+			return Merge(syncList, SyncColumns.GetADSyncColumns());
+		}
+
+		/// <summary>
+		/// Merges the connections and folders into the destination folder and counts the
+		/// connections created or updated.
+		/// </summary>
+		private bool Merge(List<SyncParameter> syncList, SyncColumns columns)
+		{
+			IBaseItem destination = ((KeyValuePair<string, IBaseItem>)comboBoxDestination.SelectedItem).Value;
 			SyncOptions options = new SyncOptions();
 			options.ImportOnly = checkBoxImportOnly.Checked;
 			Dictionary<Guid, string> updatedItems = null;
@@ -203,6 +326,55 @@ namespace CloudAdminUI.Dialogs
 			}
 			AddStatus(Properties.Resources.ImportWizard_DestConnections, count);
 			return true;
+		}
+
+		/// <summary>
+		/// The RDP plug-in's reader of .rdp files, from the plug-ins the program has loaded; null
+		/// when it is not loaded.
+		/// </summary>
+		private static object CreateRdpFileReader()
+		{
+			foreach (PlugIn plugIn in PlugInAccessor.PlugIns)
+			{
+				object reader = plugIn.PlugInInstance.GetType().Assembly.CreateInstance("PlugInRDP.Helper.ReadRdpFile");
+				if (reader != null)
+					return reader;
+			}
+			return null;
+		}
+
+		/// <summary>
+		/// Each file as a new RDP connection in the destination folder, named after the file; the
+		/// RDP plug-in reads the destination and settings into the connection's pages, which are
+		/// stored with its connection and display pages.
+		/// </summary>
+		private bool ImportRdpFiles(string[] files)
+		{
+			IBaseItem destination = ((KeyValuePair<string, IBaseItem>)comboBoxDestination.SelectedItem).Value;
+			object reader = CreateRdpFileReader();
+			foreach (string file in files)
+			{
+				BaseItem item = new BaseItem { ItemId = Guid.NewGuid(), ParentItemId = destination.ItemId, NodeTypeId = NodeTypeIds.Connection,
+					ImageId = CloudAdminAPI.BaseIds.ImageIds.Connection, Text = Path.GetFileNameWithoutExtension(file), Description = string.Empty };
+				DataAccessor.BaseItemSet(item);
+				ConnectionParameter param = StandardItemHelper.GetConnection(item.ItemId);
+				param.ConnectionProperties.Protocol = ConnectionProtocols.RDP;
+				reader.GetType().GetMethod("ReadFile").Invoke(reader, new object[] { file, param });
+				SetProperties(item.ItemId, CloudAdminAPI.BaseIds.NodeRolePropertyIds.ConnectionProperties, param.ConnectionProperties);
+				SetProperties(item.ItemId, CloudAdminAPI.BaseIds.NodeRolePropertyIds.BaseDisplay, param.DisplayProperties);
+				foreach (INodeRoleProperties page in NodeRolePropertiesAccessor.GetNodeTypeProperties(NodeTypeIds.Connection))
+				{
+					if (page.PropertyDataType != null && page.PropertyDataType.Assembly == reader.GetType().Assembly)
+						SetProperties(item.ItemId, page.RolePropertiesId, PropertiesHelper.GetPropertyObjectFromList(param.Properties, page.PropertyDataType));
+				}
+			}
+			AddStatus(Properties.Resources.ImportWizard_DestConnections, files.Length);
+			return true;
+		}
+
+		private static void SetProperties(Guid itemId, Guid propertiesId, object props)
+		{
+			DataAccessor.PropertiesSet(new PropertiesItemData { ItemId = itemId, PropertiesId = propertiesId, XmlData = SerializerFunctions.GetXmlStringForObject(props.GetType(), props) });
 		}
 
 		/// <summary>

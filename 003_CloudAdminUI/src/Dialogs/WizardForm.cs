@@ -59,6 +59,15 @@ namespace CloudAdminUI.Dialogs
 			return page;
 		}
 
+		/// <summary>
+		/// Sets the title and description a page shows, for a page whose content follows a choice
+		/// made before it.
+		/// </summary>
+		protected void SetHeader(int page, string title, string description)
+		{
+			m_Headers[page] = new string[] { title, description };
+		}
+
 		protected int CurrentPage
 		{
 			get { return m_Page; }

@@ -8,7 +8,7 @@ namespace PlugInRDP.Helper
 {
     /// <summary>
     /// Imports the settings it recognizes from a saved remote desktop file into the property
-    /// objects of an existing connection.
+    /// objects of an existing connection, its destination and its display page.
     /// </summary>
     public class ReadRdpFile
     {
@@ -49,6 +49,7 @@ namespace PlugInRDP.Helper
                     case "connect to console": //RDP6
                     case "server port": //RDP5
                     case "compression": //RDP9
+                    case "use multimon": //RDP10
                     case "enablecredsspsupport":
                         // Each setter catches its own exceptions, so a value that cannot be
                         // converted leaves that one property unchanged and reading carries on with
@@ -82,6 +83,18 @@ namespace PlugInRDP.Helper
                     //Gateway Properties
                     case "gatewayhostname":
                         SetGatewayProperties(firstVar, lastVar, objRdpgp);
+                        break;
+
+                    //Destination and Display Properties
+                    case "full address":
+                        // An address may end in ":port", so the value is all the text after the
+                        // type, not only the text after the last colon.
+                        SetAddress(line.Substring(line.IndexOf(":", line.IndexOf(":") + 1) + 1).ToLower(), param, objRdpcp);
+                        break;
+                    case "desktopwidth":
+                    case "desktopheight":
+                    case "screen mode id":
+                        SetDisplayProperties(firstVar, lastVar, param.DisplayProperties);
                         break;
                 }
             }
@@ -146,6 +159,49 @@ namespace PlugInRDP.Helper
                         // The integer is cast straight to the enum without a range check, so a
                         // number with no named member is still stored.
                         props.KeyboardMode = (RDPLocalResourcesProperties.RDPKeyboardMode)Convert.ToInt32(lastvar);
+                        break;
+                }
+            }
+            catch (Exception)
+            {
+
+            }
+        }
+
+        private void SetAddress(string address, ConnectionParameter param, RDPConnectionProperties props)
+        {
+            try
+            {
+                // "host:port" sets the port too; an address with more colons (IPv6) is kept whole.
+                int colon = address.LastIndexOf(":");
+                if (colon > 0 && address.IndexOf(":") == colon)
+                {
+                    props.Port = Convert.ToInt32(address.Substring(colon + 1));
+                    address = address.Substring(0, colon);
+                }
+                param.ConnectionProperties.Destination = address;
+            }
+            catch (Exception)
+            {
+
+            }
+        }
+
+        private void SetDisplayProperties(string firstvar, string lastvar, DisplayProperties props)
+        {
+            try
+            {
+                switch (firstvar)
+                {
+                    case "desktopwidth":
+                        props.ResolutionX = Convert.ToInt32(lastvar);
+                        break;
+                    case "desktopheight":
+                        props.ResolutionY = Convert.ToInt32(lastvar);
+                        break;
+                    case "screen mode id":
+                        // 2 is full screen; 1, a window, is shown in a tab.
+                        props.ConnectionPlace = Convert.ToInt32(lastvar) == 2 ? ConnectionPlace.FullScreen : ConnectionPlace.Tab;
                         break;
                 }
             }
