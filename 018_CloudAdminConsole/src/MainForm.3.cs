@@ -368,10 +368,8 @@ namespace CloudAdminConsole
                 if (m_SaveLayoutData)
                 {
                     settings.DotNetBarLayout = dotNetBarManager1.LayoutDefinition;
-                    // Throws if no node is selected; the empty catch below then swallows it, and
-                    // the remaining settings, including the connection handling, are skipped for
-                    // this close.
-                    settings.LastSelectedNode = (Guid)advTree1.SelectedNode.Tag;
+                    if (advTree1.SelectedNode != null)
+                        settings.LastSelectedNode = (Guid)advTree1.SelectedNode.Tag;
                     settings.ExpandedNodes = TreeBuilder.ExpandedNodesGet(advTree1.Nodes, null);
                     settings.DockingLayout = sandDockManager1.GetLayout();
                 }

@@ -68,7 +68,7 @@ namespace CloudAdminUI.Dialogs
 			this.linkLabelScreenshotPath.TabIndex = 3;
 			this.linkLabelScreenshotPath.TabStop = true;
 			this.linkLabelScreenshotPath.Text = "linkLabel1";
-			this.linkLabelScreenshotPath.TextAlign = System.Drawing.ContentAlignment.MiddleLeft;
+			this.linkLabelScreenshotPath.TextAlign = System.Drawing.ContentAlignment.TopLeft;
 			this.linkLabelScreenshotPath.LinkClicked += new System.Windows.Forms.LinkLabelLinkClickedEventHandler(this.linkLabelScreenshotPath_LinkClicked);
 			// 
 			// reflectionImageCam
