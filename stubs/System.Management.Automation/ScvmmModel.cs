@@ -130,7 +130,7 @@ namespace ScvmmStandIn
                     PSObject host = values.TryGetValue("Host", out object h) ? Find("Host", h.ToString()) : Objects("Host").FirstOrDefault();
                     if (host == null) throw new ArgumentException("The machine " + name + " needs a host of the model.");
                     Set(props, "ComputerName", name, "Status", "PowerOff", "HostName", Prop(host, "Name"), "HostId", Prop(host, "ID"), "HostType", "VMHost",
-                        "Location", ((IList)Prop(host, "VMPaths"))[0] + "\\" + name, "TotalSize", 10L << 30, "PerfMemory", 0, "PerfCPUUtilization", 0, "MarkedAsTemplate", false);
+                        "Location", ((IList)Prop(host, "VMPaths"))[0] + "\\" + name, "TotalSize", 10L << 30, "PerfMemory", 0, "PerfCPUUtilization", 0, "MarkedAsTemplate", false, "VMId", Guid.NewGuid().ToString());
                     break;
                 case "libraryshare":
                     Set(props, "Path", @"\\" + (values.TryGetValue("LibraryServer", out object ls) ? ls : "library") + @"\" + name);

@@ -39,6 +39,13 @@ Public Class MSHEnvironmentTests
     End Sub
 
     <Fact>
+    Public Sub AListedMachineCarriesItsHyperVIdForTheConsole()
+        Dim web01 = m_Environment.GetVirtualMachines(True).Values.Single(Function(vm) vm.Name = "web01")
+
+        Assert.Equal(m_Server.Find("VM", "web01").Properties("VMId").Value.ToString(), web01.ConsoleIdentifier)
+    End Sub
+
+    <Fact>
     Public Sub StartPauseResetAndStopChangeTheState()
         Assert.Equal(VEFunctionsResult.Complete, m_Environment.StartVM(Machine("db01"), False))
         Assert.Equal("Running", Status("db01"))

@@ -101,6 +101,7 @@ Namespace vVE.vMSH
             ComputerName
             Location
             ID
+            VMId
             Description
             VirtualNetworkAdapters
             Status
@@ -1268,6 +1269,9 @@ Namespace vVE.vMSH
                 vmSource.AllProperties = AllProperties
 
                 vmSource.Identifier = psProperties(VMPropertyNames.ID).Value.ToString()
+                If (psProperties(VMPropertyNames.VMId) IsNot Nothing) AndAlso (psProperties(VMPropertyNames.VMId).Value IsNot Nothing) Then
+                    vmSource.ConsoleIdentifier = psProperties(VMPropertyNames.VMId).Value.ToString()
+                End If
                 vmSource.VMVirtualEnvironment = p_PowerShellHelper.VirtualEnvironment
                 If psProperties(VMPropertyNames.Description).Value Is Nothing Then
                     vmSource.Description = String.Empty
@@ -3001,6 +3005,7 @@ Namespace vVE.vMSH
         Private Class VMPropertyNames
 
             Public Const ID As String = "ID"
+            Public Const VMId As String = "VMId"
             Public Const Name As String = "Name"
             Public Const Description As String = "Description"
             Public Const Location As String = "Location"
