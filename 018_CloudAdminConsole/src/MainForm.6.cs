@@ -294,7 +294,7 @@ namespace CloudAdminConsole
             // Cut clears the clipboard before storing; copy below overwrites it without clearing
             // first.
             System.Windows.Forms.Clipboard.Clear();
-            System.Windows.Forms.Clipboard.SetDataObject(copyData);
+            System.Windows.Forms.Clipboard.SetDataObject(new System.Windows.Forms.DataObject(copyData));
         }
 
         private void commandCopy_Executed(object sender, EventArgs e)
@@ -310,7 +310,7 @@ namespace CloudAdminConsole
             copyData.Copy = true;
             copyData.CopyNodeTypeId = item.NodeTypeId;
 
-            System.Windows.Forms.Clipboard.SetDataObject(copyData);
+            System.Windows.Forms.Clipboard.SetDataObject(new System.Windows.Forms.DataObject(copyData));
 
             advTree1_SelectionChanged(null, null);
         }
@@ -629,7 +629,7 @@ namespace CloudAdminConsole
                 connectionParams.TabId.Equals(Guid.Empty) ||
                 connectionParams.BaseItem.ItemId.Equals(ConnectionManager.ID_FOR_INTERNAL_HELPLINKS))
             {
-                // The Floating place opens the window docked in the center, and every other place
+                // The Tab place opens the window docked in the center, and every other place
                 // opens it floating.
                 if (connectionParams.DisplayProperties.ConnectionPlace == ConnectionPlace.Tab)
                 {
