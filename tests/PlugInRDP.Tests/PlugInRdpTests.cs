@@ -85,7 +85,7 @@ namespace PlugInRDP.Tests
             Assert.Equal(new[] { "disconnected" }, events);
             string message = Assert.Single(PlugInTestHost.Messages.Texts);
             Assert.Contains("127.0.0.1", message);
-            Assert.Contains("516", message);
+            Assert.Contains("Disconnect Reason 516.", message);
         }
 
         [Fact]

@@ -404,7 +404,7 @@ namespace PlugInRDP.Controls
 				// nothing is shown, but OnDisconnected is still raised.
 				if (description != "")
 					MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning,
-						 String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_Error, host, e.DisconnectReason),
+						 String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_Error, e.DisconnectReason, host),
 						description + Environment.NewLine + Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_SocketClosedError);
             }
             else if (e.DisconnectReason == 7943 ||
@@ -429,7 +429,7 @@ namespace PlugInRDP.Controls
 						// Choosing Retry reconnects at once and returns, so OnDisconnected is not
 						// raised for a disconnect the user chose to retry.
 						if (MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning,
-							 String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_Error, host, e.DisconnectReason), description, false,
+							 String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_Error, e.DisconnectReason, host), description, false,
 							 DevComponents.DotNetBar.eTaskDialogButton.Cancel | DevComponents.DotNetBar.eTaskDialogButton.Retry) == DevComponents.DotNetBar.eTaskDialogResult.Retry)
 						{
 							Reconnect();
@@ -447,7 +447,7 @@ namespace PlugInRDP.Controls
 					else
 					{
 						MessagesAccessor.Messages.AddMessage(this, MessageTypes.Warning,
-							 String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_Error, host, e.DisconnectReason), description);
+							 String.Format(Properties.Resources.MessageBox_Warning_RDPClient_Disconnect_Error, e.DisconnectReason, host), description);
 					}
 				}   
             }
