@@ -236,6 +236,40 @@ namespace CloudAdminConsole.Tests
         }
 
         [Fact]
+        public void CopyAndPasteDuplicatesAConnectionIntoAFolder()
+        {
+            OnUi(CopyAndPaste);
+        }
+
+        private void CopyAndPaste()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            IBaseItem root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections);
+            BaseItem folder = NewItem(root.ItemId, BaseIds.NodeTypeIds.FolderConnections, "Servers");
+            BaseItem item = NewItem(root.ItemId, BaseIds.NodeTypeIds.Connection, "db01");
+
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                AdvTree tree = (AdvTree)Field(form, "advTree1");
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                Node connections = tree.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == root.ItemId);
+                tree.SelectedNode = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == item.ItemId);
+                Call(form, "commandCopy_Executed", form, EventArgs.Empty);
+                tree.SelectedNode = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == folder.ItemId);
+                Call(form, "advTree1_SelectionChanged", tree, EventArgs.Empty);
+                Assert.True(((Command)Field(form, "commandPaste")).Enabled);
+                Call(form, "commandPaste_Executed", form, EventArgs.Empty);
+
+                IBaseItem copy = DataAccessor.BaseItemGetChilds(folder.ItemId).Single();
+                Assert.Equal("db01", copy.Text);
+                Assert.NotEqual(item.ItemId, copy.ItemId);
+                form.Close();
+            }
+        }
+
+        [Fact]
         public void DoubleClickOnAConnectionWithOnlyItsVisitedPagesStoredConnectsIt()
         {
             OnUi(DoubleClickConnects);
