@@ -156,6 +156,24 @@ namespace CloudAdminCommon.Tests
         }
 
         [Fact]
+        public void ConnectionInheritingItsCredentialsConnectsWithThoseOfTheNearestFolderThatHasThem()
+        {
+            OpenFile("inherit.roCCenv", "Null", null);
+            Guid root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId;
+            BaseItem outer = NewItem(root, BaseIds.NodeTypeIds.FolderConnections, "outer");
+            BaseItem inner = NewItem(outer.ItemId, BaseIds.NodeTypeIds.FolderConnections, "inner");
+            BaseItem server = NewItem(inner.ItemId, BaseIds.NodeTypeIds.Connection, "server");
+            Guid credentialsId = Guid.NewGuid();
+            DataAccessor.PropertiesSet(new PropertiesItemData() { ItemId = outer.ItemId, PropertiesId = BaseIds.NodeRolePropertyIds.CredAssignment,
+                XmlData = SerializerFunctions.GetXmlStringForObject(typeof(AssignedCredentialsProperties), new AssignedCredentialsProperties() { CredentialsId = credentialsId }) });
+            foreach (BaseItem item in new[] { inner, server })
+                DataAccessor.PropertiesUsageSet(new PropertiesItemUsage() { ItemId = item.ItemId, UserId = DataAccessor.UserId,
+                    PropertiesId = BaseIds.NodeRolePropertyIds.CredAssignment, UsageType = PropertiesUsageTypes.Inherit });
+
+            Assert.Equal(credentialsId, StandardItemHelper.GetConnection(server.ItemId).ConnectionCredentialsProperties.CredentialsId);
+        }
+
+        [Fact]
         public void ChangeMadeOfflineIsReplayedOnReconnect()
         {
             string file = OpenFile("offline.roCCenv", "Null", null);

@@ -1,6 +1,7 @@
 using System;
 using CloudAdminAPI;
 using CloudAdminAPI.DataObjects;
+using CloudAdminAPI.Interfaces;
 using CloudAdminCommon.Access;
 using CloudAdminCommon.DataObjects;
 using CommonHelper.Helper;
@@ -51,8 +52,37 @@ namespace CloudAdminCommon.Helper
         {
             string xml = DataAccessor.PropertiesGet(itemId, BaseIds.NodeTypeIds.Connection, propertyId);
             if (string.IsNullOrEmpty(xml))
+                xml = InheritedXml(itemId, propertyId);
+            if (string.IsNullOrEmpty(xml))
                 xml = DataAccessor.PropertiesGet(DataAccessor.ID_DEFAULT_CONNECTION, BaseIds.NodeTypeIds.Connection, propertyId);
             return SerializerFunctions.GetObjectFromXmlString(type, xml);
+        }
+
+        /// <summary>
+        /// The values an inheriting item takes, as the properties dialog shows them: those of the
+        /// nearest parent that does not inherit itself; empty when the item does not inherit.
+        /// </summary>
+        private static string InheritedXml(Guid itemId, Guid propertyId)
+        {
+            IPropertiesItemUsage usage = DataAccessor.PropertiesUsageGet(itemId, propertyId);
+            IBaseItem item = DataAccessor.BaseItemGet(itemId);
+            if (usage == null || usage.UsageType != PropertiesUsageTypes.Inherit || item == null)
+                return string.Empty;
+            IBaseItem parent = DataAccessor.BaseItemGet(item.ParentItemId);
+            while (parent != null)
+            {
+                usage = DataAccessor.PropertiesUsageGet(parent.ItemId, propertyId);
+                string xml = DataAccessor.PropertiesGet(parent.ItemId, BaseIds.NodeTypeIds.Connection, propertyId);
+                if (usage == null || usage.UsageType != PropertiesUsageTypes.Inherit)
+                {
+                    if (!string.IsNullOrEmpty(xml))
+                        return xml;
+                    if (usage != null)
+                        break;
+                }
+                parent = DataAccessor.BaseItemGet(parent.ParentItemId);
+            }
+            return string.Empty;
         }
     }
 }
