@@ -94,6 +94,12 @@ namespace CloudAdminCommon.Helper
         private static Node CreateNode(IBaseItem item, SuperTooltip superTooltip, int imageSize)
         {
             Node node = new Node { Text = item.Text };
+            // a favourite link shows the text of the item it links to, as the favourites menu does
+            if (item.NodeTypeId == NodeTypeIds.FavoritesLink)
+            {
+                IBaseItem linkItem = DataAccessor.BaseItemGet(new Guid(item.ExternalId));
+                if (linkItem != null) node.Text = linkItem.Text;
+            }
             node.Tag = item.ItemId;
             INodeType nodeType = NodeTypesAccessor.GetNodeType(item.NodeTypeId);
             node.DataKey = nodeType != null ? nodeType.ImageId : item.ImageId;
