@@ -464,6 +464,10 @@ namespace CloudAdminDataAccess
 		    if (checkIfExists != null)
 		        xmlData.BaseItems.Remove(checkIfExists); // Remove
 
+		    // the parent's sort, which the database store reads from the parent's row
+		    BaseItem parent = xmlData.BaseItems.Find(cp => cp.ItemId == baseItem.ParentItemId);
+		    if (parent != null)
+		        ((BaseItem)baseItem).ParentSort = parent.Sort;
 		    xmlData.BaseItems.Add((BaseItem)baseItem); // and Add new
 
 		    SaveXml();
@@ -471,8 +475,8 @@ namespace CloudAdminDataAccess
 		}
 
         /// <summary>
-        /// Unlike BaseItemSet, this does not save. The change reaches the file with the next
-        /// SaveXml from any other call. userId is not used.
+        /// Stores the item's sort, and gives its children the ParentSort that the database store
+        /// reads from the parent's row. userId is not used.
         /// </summary>
         public bool BaseItemSortSet(IBaseItem baseItem, Guid userId)
         {
@@ -480,6 +484,9 @@ namespace CloudAdminDataAccess
 			if (checkIfExists != null)
 				xmlData.BaseItems.Remove((BaseItem)checkIfExists); // Remove
 			xmlData.BaseItems.Add((BaseItem)baseItem); // and Add new
+			foreach (BaseItem child in xmlData.BaseItems.FindAll(cp => cp.ParentItemId == baseItem.ItemId))
+				child.ParentSort = baseItem.Sort;
+			SaveXml();
 			return true;
         }
 
@@ -492,6 +499,7 @@ namespace CloudAdminDataAccess
 			if (checkIfExists != null)
 				xmlData.BaseItems.Remove((BaseItem)checkIfExists); // Remove
 			xmlData.BaseItems.Add((BaseItem)baseItem); // and Add new
+			SaveXml();
 			return true;
 		}
 		

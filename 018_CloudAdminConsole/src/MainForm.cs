@@ -929,8 +929,9 @@ namespace CloudAdminConsole
             }
 
             // Ctrl+Plus moves the selection down and Ctrl+Minus moves it up; when moving is not
-            // allowed the key press is passed on to the tree.
-            if (e.KeyValue == (int)Keys.Oemplus && e.Control)
+            // allowed the key press is passed on to the tree. The key code is compared, as Mono's
+            // KeyValue keeps the modifiers.
+            if (e.KeyCode == Keys.Oemplus && e.Control)
             {
                 if (CanMoveNode())
                 {
@@ -939,7 +940,7 @@ namespace CloudAdminConsole
                     NodeMoveDown(null, null);
                 }
             }
-            if (e.KeyValue == (int)Keys.OemMinus && e.Control)
+            if (e.KeyCode == Keys.OemMinus && e.Control)
             {
                 if (CanMoveNode())
                 {

@@ -349,6 +349,19 @@ namespace CloudAdminCommon.Access
             Journal(ChangeActionTypes.Update, ChangeDestinationTypes.ItemOrder, typeof(BaseItem), item);
         }
 
+        /// <summary>
+        /// Stores whether the item sorts its children by name; its children's ParentSort follows.
+        /// </summary>
+        public static void BaseItemSortSet(IBaseItem item)
+        {
+            LoadItems();
+            m_DataAccessor.BaseItemSortSet(item, m_UserId);
+            m_Cache.BaseItemSet(item);
+            foreach (IBaseItem child in m_Cache.BaseItemGetChilds(item.ItemId, m_UserId))
+                ((BaseItem)child).ParentSort = item.Sort;
+            Journal(ChangeActionTypes.Update, ChangeDestinationTypes.ItemSort, typeof(BaseItem), item);
+        }
+
         public static void BaseItemRolesAdd(Guid itemId, Guid roleId)
         {
             m_DataAccessor.BaseItemRolesAdd(itemId, roleId);
@@ -645,6 +658,9 @@ namespace CloudAdminCommon.Access
                     break;
                 case ChangeDestinationTypes.ItemOrder:
                     m_DataAccessor.BaseItemSequenceSet((BaseItem)SerializerFunctions.GetObjectFromXmlString(typeof(BaseItem), change.NewData), m_UserId);
+                    break;
+                case ChangeDestinationTypes.ItemSort:
+                    m_DataAccessor.BaseItemSortSet((BaseItem)SerializerFunctions.GetObjectFromXmlString(typeof(BaseItem), change.NewData), m_UserId);
                     break;
                 case ChangeDestinationTypes.ItemProperties:
                     m_DataAccessor.PropertiesSet((PropertiesItemData)SerializerFunctions.GetObjectFromXmlString(typeof(PropertiesItemData), change.NewData));
