@@ -100,6 +100,13 @@ namespace Gecko
 
         private void Fetch(int load, Uri uri, string referrer)
         {
+            // a local file is read from the disk, as the engine opens file URLs
+            if (uri.IsFile)
+            {
+                try { ShowPage(load, uri, File.ReadAllText(uri.LocalPath)); }
+                catch (Exception ex) when (ex is IOException || ex is UnauthorizedAccessException) { Show(load, uri, "Problem loading page", ex.Message); }
+                return;
+            }
             NetworkCredential credential = null;
             for (int attempt = 0; ; attempt++)
             {

@@ -94,6 +94,9 @@ namespace CloudAdminCommon.Access
         /// </summary>
         public bool Connect(ConnectionParameter connParams, ref IConnectionDocument connDoc)
         {
+            // internal web and help links store no pages: they take the defaults, as a stored connection does
+            if (IsInternalLink(connParams.BaseItem.ItemId))
+                StandardItemHelper.AddMissingProperties(connParams, connParams.BaseItem.ItemId);
             if (connDoc == null)
                 connDoc = OpenDocument(connParams);
             if (connParams.SpecialParameters != null && connParams.SpecialParameters.ContainsKey("NewWindowOnly"))

@@ -22,9 +22,7 @@ namespace CloudAdminCommon.Helper
             ConnectionParameter param = new ConnectionParameter();
             param.BaseItem = (BaseItem)DataAccessor.BaseItemGet(itemId);
             param.Properties = DataAccessor.PropertiesItemGet(itemId, BaseIds.NodeTypeIds.Connection);
-            foreach (CloudAdminAPI.Interfaces.INodeRoleProperties page in CloudAdminAPI.Access.NodeRolePropertiesAccessor.GetNodeTypeProperties(BaseIds.NodeTypeIds.Connection))
-                if (page.PropertyDataType != null && PropertiesHelper.GetPropertyObjectFromList(param.Properties, page.PropertyDataType) == null)
-                    param.Properties.Add(GetProperty(itemId, page.RolePropertiesId, page.PropertyDataType));
+            AddMissingProperties(param, itemId);
             param.ConnectionProperties = (ConnectionProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.ConnectionProperties, typeof(ConnectionProperties));
             param.DisplayProperties = (DisplayProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.BaseDisplay, typeof(DisplayProperties));
             param.ConnectionCredentialsProperties = (AssignedCredentialsProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.CredAssignment, typeof(AssignedCredentialsProperties));
@@ -33,6 +31,19 @@ namespace CloudAdminCommon.Helper
             if (param.ConnectionCredentialsProperties.CredentialsId != Guid.Empty)
                 param.CredentialsParameter = GetCredentials(param.ConnectionCredentialsProperties.CredentialsId);
             return param;
+        }
+
+        /// <summary>
+        /// Adds each connection page's object that the connection lacks: its stored one, or the
+        /// default connection's.
+        /// </summary>
+        public static void AddMissingProperties(ConnectionParameter param, Guid itemId)
+        {
+            if (param.Properties == null)
+                param.Properties = new System.Collections.Generic.List<object>();
+            foreach (CloudAdminAPI.Interfaces.INodeRoleProperties page in CloudAdminAPI.Access.NodeRolePropertiesAccessor.GetNodeTypeProperties(BaseIds.NodeTypeIds.Connection))
+                if (page.PropertyDataType != null && PropertiesHelper.GetPropertyObjectFromList(param.Properties, page.PropertyDataType) == null)
+                    param.Properties.Add(GetProperty(itemId, page.RolePropertiesId, page.PropertyDataType));
         }
 
         /// <summary>
