@@ -1,6 +1,7 @@
 using System;
 using CloudAdminAPI;
 using CloudAdminAPI.DataObjects;
+using CloudAdminAPI.Interfaces;
 using CloudAdminCommon.Access;
 using CloudAdminCommon.DataObjects;
 using CommonHelper.Helper;
@@ -21,9 +22,7 @@ namespace CloudAdminCommon.Helper
             ConnectionParameter param = new ConnectionParameter();
             param.BaseItem = (BaseItem)DataAccessor.BaseItemGet(itemId);
             param.Properties = DataAccessor.PropertiesItemGet(itemId, BaseIds.NodeTypeIds.Connection);
-            foreach (CloudAdminAPI.Interfaces.INodeRoleProperties page in CloudAdminAPI.Access.NodeRolePropertiesAccessor.GetNodeTypeProperties(BaseIds.NodeTypeIds.Connection))
-                if (page.PropertyDataType != null && PropertiesHelper.GetPropertyObjectFromList(param.Properties, page.PropertyDataType) == null)
-                    param.Properties.Add(GetProperty(itemId, page.RolePropertiesId, page.PropertyDataType));
+            AddMissingProperties(param, itemId);
             param.ConnectionProperties = (ConnectionProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.ConnectionProperties, typeof(ConnectionProperties));
             param.DisplayProperties = (DisplayProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.BaseDisplay, typeof(DisplayProperties));
             param.ConnectionCredentialsProperties = (AssignedCredentialsProperties)GetProperty(itemId, BaseIds.NodeRolePropertyIds.CredAssignment, typeof(AssignedCredentialsProperties));
@@ -32,6 +31,19 @@ namespace CloudAdminCommon.Helper
             if (param.ConnectionCredentialsProperties.CredentialsId != Guid.Empty)
                 param.CredentialsParameter = GetCredentials(param.ConnectionCredentialsProperties.CredentialsId);
             return param;
+        }
+
+        /// <summary>
+        /// Adds each connection page's object that the connection lacks: its stored one, or the
+        /// default connection's.
+        /// </summary>
+        public static void AddMissingProperties(ConnectionParameter param, Guid itemId)
+        {
+            if (param.Properties == null)
+                param.Properties = new System.Collections.Generic.List<object>();
+            foreach (CloudAdminAPI.Interfaces.INodeRoleProperties page in CloudAdminAPI.Access.NodeRolePropertiesAccessor.GetNodeTypeProperties(BaseIds.NodeTypeIds.Connection))
+                if (page.PropertyDataType != null && PropertiesHelper.GetPropertyObjectFromList(param.Properties, page.PropertyDataType) == null)
+                    param.Properties.Add(GetProperty(itemId, page.RolePropertiesId, page.PropertyDataType));
         }
 
         /// <summary>
@@ -51,8 +63,37 @@ namespace CloudAdminCommon.Helper
         {
             string xml = DataAccessor.PropertiesGet(itemId, BaseIds.NodeTypeIds.Connection, propertyId);
             if (string.IsNullOrEmpty(xml))
+                xml = InheritedXml(itemId, propertyId);
+            if (string.IsNullOrEmpty(xml))
                 xml = DataAccessor.PropertiesGet(DataAccessor.ID_DEFAULT_CONNECTION, BaseIds.NodeTypeIds.Connection, propertyId);
             return SerializerFunctions.GetObjectFromXmlString(type, xml);
+        }
+
+        /// <summary>
+        /// The values an inheriting item takes, as the properties dialog shows them: those of the
+        /// nearest parent that does not inherit itself; empty when the item does not inherit.
+        /// </summary>
+        private static string InheritedXml(Guid itemId, Guid propertyId)
+        {
+            IPropertiesItemUsage usage = DataAccessor.PropertiesUsageGet(itemId, propertyId);
+            IBaseItem item = DataAccessor.BaseItemGet(itemId);
+            if (usage == null || usage.UsageType != PropertiesUsageTypes.Inherit || item == null)
+                return string.Empty;
+            IBaseItem parent = DataAccessor.BaseItemGet(item.ParentItemId);
+            while (parent != null)
+            {
+                usage = DataAccessor.PropertiesUsageGet(parent.ItemId, propertyId);
+                string xml = DataAccessor.PropertiesGet(parent.ItemId, BaseIds.NodeTypeIds.Connection, propertyId);
+                if (usage == null || usage.UsageType != PropertiesUsageTypes.Inherit)
+                {
+                    if (!string.IsNullOrEmpty(xml))
+                        return xml;
+                    if (usage != null)
+                        break;
+                }
+                parent = DataAccessor.BaseItemGet(parent.ParentItemId);
+            }
+            return string.Empty;
         }
     }
 }
