@@ -905,22 +905,23 @@ namespace CloudAdminConsole
             }
 
             // The copy, paste and cut shortcuts only run when the matching command is enabled, so
-            // the keyboard follows the same rules as the menus.
-            if (e.KeyValue == (int)Keys.C && e.Control == true && commandCopy.Enabled)
+            // the keyboard follows the same rules as the menus. Key codes are compared, as Mono's
+            // KeyValue keeps the modifiers.
+            if (e.KeyCode == Keys.C && e.Control == true && commandCopy.Enabled)
             {
                 e.Handled = true;
                 e.SuppressKeyPress = true;
 
                 commandCopy_Executed(null, null);
             }
-            if (e.KeyValue == (int)Keys.V && e.Control == true && commandPaste.Enabled)
+            if (e.KeyCode == Keys.V && e.Control == true && commandPaste.Enabled)
             {
                 e.Handled = true;
                 e.SuppressKeyPress = true;
 
                 commandPaste_Executed(null, null);
             }
-            if (e.KeyValue == (int)Keys.X && e.Control == true && commandCut.Enabled)
+            if (e.KeyCode == Keys.X && e.Control == true && commandCut.Enabled)
             {
                 e.Handled = true;
                 e.SuppressKeyPress = true;
@@ -929,8 +930,7 @@ namespace CloudAdminConsole
             }
 
             // Ctrl+Plus moves the selection down and Ctrl+Minus moves it up; when moving is not
-            // allowed the key press is passed on to the tree. The key code is compared, as Mono's
-            // KeyValue keeps the modifiers.
+            // allowed the key press is passed on to the tree.
             if (e.KeyCode == Keys.Oemplus && e.Control)
             {
                 if (CanMoveNode())
