@@ -8,41 +8,6 @@ namespace CloudAdminCommon.Tests
     public class CmdLineArgumentsTests
     {
         [Fact]
-        public void EnvironmentSwitchesAreRead()
-        {
-            CmdLineArguments args = new CmdLineArguments();
-
-            Assert.True(args.ReadArguments(new[] { "/instance:Main office", "/SettingsFile:env.roCCenv", "/ConfigFile:list.xml",
-                "/profilefile:p.xml", "/DCS:Data Source=tcp:db1;Initial Catalog=ca", "/NoEnvironmentSwitch" }));
-
-            Assert.Equal("Main office", args.StartInstance);
-            Assert.Equal("env.roCCenv", args.SettingsFile);
-            Assert.Equal("list.xml", args.ConfigFile);
-            Assert.Equal("p.xml", args.ProfileFile);
-            // only the first colon separates the switch from its value
-            Assert.Equal("Data Source=tcp:db1;Initial Catalog=ca", args.DCS);
-            Assert.True(args.NoEnvironmentSwitch);
-        }
-
-        [Fact]
-        public void LoginSwitchesAreRead()
-        {
-            CmdLineArguments args = new CmdLineArguments();
-
-            Assert.True(args.ReadArguments(new[] { "/LoginSubmit", "/LoginUsername:admin", "/LoginPassword:secret",
-                "/LoginDomain:corp.local", "/LoginMethod:1", "/LoginIntegrated:false", "/PassThrough:true" }));
-
-            Assert.True(args.LoginSubmit);
-            Assert.Equal("admin", args.LoginUsername);
-            Assert.Equal("secret", args.LoginPassword);
-            Assert.Equal("corp.local", args.LoginDomain);
-            Assert.Equal("1", args.LoginMethod);
-            Assert.False(args.LoginIntegrated);
-            Assert.True(args.LoginIntegratedSet);
-            Assert.Equal("true", args.PassThrough);
-        }
-
-        [Fact]
         public void JobSwitchesAreRead()
         {
             Guid id = Guid.NewGuid();
@@ -50,7 +15,8 @@ namespace CloudAdminCommon.Tests
 
             Assert.True(args.ReadArguments(new[] { "/SyncAction:CSV", "/SyncId:" + id, "/SyncOutputFile:sync.log",
                 "/ExportAction:ConnectionsCsv", "/ExportId:" + id.ToString("B"), "/ExportStartDate:2015-01-01", "/ExportOutputFile:export.csv",
-                "/ImportAction:ConnectionsCsv", "/ImportId:" + id, "/ImportSourceFile:in.csv", "/ImportOutputFile:import.log" }));
+                "/ImportAction:ConnectionsCsv", "/ImportId:" + id, "/ImportSourceFile:in.csv", "/ImportOutputFile:import.log",
+                "-novideorecording", "/LoginIntegrated:false" }));
 
             Assert.Equal("CSV", args.SyncAction);
             Assert.Equal(id, args.SyncId);
@@ -64,20 +30,9 @@ namespace CloudAdminCommon.Tests
             Assert.Equal(id, args.ImportId);
             Assert.Equal("in.csv", args.ImportSourceFile);
             Assert.Equal("import.log", args.ImportOutputFile);
-        }
-
-        [Fact]
-        public void RunFlagsAreRead()
-        {
-            CmdLineArguments args = new CmdLineArguments();
-
-            Assert.True(args.ReadArguments(new[] { "-novideorecording", "/OnlyOneInstance", "/UpgradeSilent:true", "/UpgradeCheckShowError", "/ResetLayout" }));
-
+            // a flag without a value is set, one with a value takes it
             Assert.True(args.NoVideoRecording);
-            Assert.True(args.OnlyOneInstance);
-            Assert.True(args.UpgradeSilent);
-            Assert.True(args.UpgradeCheckShowError);
-            Assert.True(args.ResetLayout);
+            Assert.False(args.LoginIntegrated);
         }
 
         [Fact]

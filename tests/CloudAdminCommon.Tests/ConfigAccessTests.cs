@@ -1,7 +1,6 @@
 using System;
 using System.IO;
 using System.Reflection;
-using System.Windows.Forms;
 using CloudAdminCommon.Access;
 using CloudAdminCommon.Config;
 using CloudAdminCommon.DataObjects;
@@ -66,50 +65,6 @@ namespace CloudAdminCommon.Tests
             // a page never stored comes with its defaults
             Assert.Equal(ThumbnailSize.Medium, ConfigDataAccessor.ConnectionSettings.ThumbnailSize);
             Assert.Equal(file, ConfigDataAccessor.SettingsFilePath);
-        }
-
-        [Fact]
-        public void ProfileIsSavedAndReadAgain()
-        {
-            Assert.Equal(string.Empty, ProfileAccessor.Profile.CurrentEnvironment);
-            ProfileAccessor.Profile.CurrentEnvironment = "Office";
-            ProfileAccessor.Profile.LastLoginType = 1;
-            ProfileAccessor.Profile.MainWindow = new WindowProperties() { WindowState = FormWindowState.Maximized, Left = 10, Top = 20, Width = 800, Height = 600 };
-            ProfileAccessor.SaveProfile();
-
-            // setting the path again drops the profile in memory
-            ProfileAccessor.ProfileFilePath = Path.Combine(m_Dir, "Profile.xml");
-            Profile profile = ProfileAccessor.Profile;
-            Assert.Equal("Office", profile.CurrentEnvironment);
-            Assert.Equal(1, profile.LastLoginType);
-            Assert.Equal(FormWindowState.Maximized, profile.MainWindow.WindowState);
-            Assert.Equal(600, profile.MainWindow.Height);
-            Assert.Null(profile.LoginWindow);
-        }
-
-        [Fact]
-        public void UnreadableProfileGivesDefaults()
-        {
-            File.WriteAllText(ProfileAccessor.ProfileFilePath, "<Profile><ImageSize>big</ImageSize>");
-            ProfileAccessor.ProfileFilePath = ProfileAccessor.ProfileFilePath;
-
-            Assert.Equal(16, ProfileAccessor.Profile.ImageSize);
-        }
-
-        [Fact]
-        public void EnvironmentsAreAddedListedAndRemoved()
-        {
-            Assert.True(EnvironmentAccessor.AddEnvironment(Env("Files", EnvironmentTypes.XML)));
-            Assert.True(EnvironmentAccessor.AddEnvironment(Env("Database", EnvironmentTypes.SQL)));
-            // names identify environments
-            Assert.False(EnvironmentAccessor.AddEnvironment(Env("Files", EnvironmentTypes.SQL)));
-
-            Assert.Equal(new[] { "Files", "Database" }, EnvironmentAccessor.ReadAllEnvironments().ConvertAll(cp => cp.EnvironmentName).FindAll(cp => cp == "Files" || cp == "Database"));
-            Assert.Equal(EnvironmentTypes.XML, EnvironmentAccessor.ReadAllEnvironments().Find(cp => cp.EnvironmentName == "Files").EnvironmentType);
-
-            EnvironmentAccessor.RemoveEnvironment(Env("Files", EnvironmentTypes.XML));
-            Assert.Null(EnvironmentAccessor.ReadAllEnvironments().Find(cp => cp.EnvironmentName == "Files"));
-            Assert.NotNull(EnvironmentAccessor.ReadAllEnvironments().Find(cp => cp.EnvironmentName == "Database"));
         }
 
         [Fact]

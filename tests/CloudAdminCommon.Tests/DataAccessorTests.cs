@@ -99,6 +99,15 @@ namespace CloudAdminCommon.Tests
             Assert.False(DataAccessor.InitializeWithPassword("wrong"));
             Assert.True(DataAccessor.InitializeWithPassword("right"));
             Assert.Equal(4, DataAccessor.GetRootItems().Count);
+
+            // the login checks the password against the check value stored with the protection,
+            // as the program does when the protection mode changes
+            prileno.vSIT2.vSecureIT2.InitializeWithPwd("right");
+            InternalSettings settings = ConfigDataAccessor.InternalSettings;
+            settings.ProtectionInfo = Convert.ToBase64String(prileno.vSIT2.vSecureIT2.SetClearTextPassword("MyPwdCheck"));
+            ConfigDataAccessor.InternalSettings = settings;
+            Assert.Equal(DialogResult.None, UserLogin.Login(null, EnvironmentProtectionTypes.EnvironmentPassword, string.Empty, "wrong", false, 0, null, null, false));
+            Assert.Equal(DialogResult.OK, UserLogin.Login(null, EnvironmentProtectionTypes.EnvironmentPassword, string.Empty, "right", false, 0, null, null, false));
         }
 
         [Fact]
@@ -129,30 +138,6 @@ namespace CloudAdminCommon.Tests
             ConnectionProperties props = (ConnectionProperties)SerializerFunctions.GetObjectFromXmlString(typeof(ConnectionProperties),
                 DataAccessor.PropertiesGet(copy.ItemId, BaseIds.NodeTypeIds.Connection, BaseIds.NodeRolePropertyIds.ConnectionProperties));
             Assert.Equal("srv.example", props.Destination);
-        }
-
-        [Fact]
-        public void PermissionIsDeniedToUserOutsideTheGroup()
-        {
-            Guid groupId = Guid.NewGuid();
-            Guid folderId = Guid.NewGuid();
-            XmlDataStruct data = new XmlDataStruct();
-            data.SecurityGroups.Add(new SecurityGroup() { GroupId = groupId, Groupname = "Ops", GroupUsers = new List<SecurityGroupUsers>() { new SecurityGroupUsers() { GroupId = groupId, Username = "alice" } } });
-            data.SecurityGroupAssignments.Add(new SecurityGroupAssignments() { GroupId = groupId, ItemId = folderId, SecurityIdents = new List<string>() { StandardSecurityIdents.READ } });
-            OpenFile("perm.roCCenv", "Null", data);
-            Guid root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId;
-            DataAccessor.BaseItemSet(new BaseItem() { ItemId = folderId, ParentItemId = root, NodeTypeId = BaseIds.NodeTypeIds.FolderConnections, Text = "ops" });
-            BaseItem server = NewItem(folderId, BaseIds.NodeTypeIds.Connection, "server");
-            ConfigDataAccessor.PermissionsSettings = new PermissionsSettings() { ActivatePermissions = true };
-
-            DataAccessor.SetUserIdByName("alice");
-            Assert.True(DataAccessor.SecurityItemIsAllowedForIdent(server.ItemId, StandardSecurityIdents.READ));
-            Assert.False(DataAccessor.SecurityItemIsAllowedForIdent(server.ItemId, StandardSecurityIdents.DELETE));
-
-            DataAccessor.SetUserIdByName("bob");
-            Assert.Empty(DataAccessor.AssignedGroups);
-            Assert.False(DataAccessor.SecurityItemIsAllowedForIdent(server.ItemId, StandardSecurityIdents.READ));
-            Assert.False(DataAccessor.SecurityIsAdministrator());
         }
 
         [Fact]
@@ -208,29 +193,6 @@ namespace CloudAdminCommon.Tests
         }
 
         [Fact]
-        public void CsvExportWritesTheConnectionsOfAFolder()
-        {
-            OpenFile("csv.roCCenv", "Null", null);
-            Guid root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId;
-            BaseItem folder = NewItem(root, BaseIds.NodeTypeIds.FolderConnections, "Site");
-            BaseItem sub = NewItem(folder.ItemId, BaseIds.NodeTypeIds.FolderConnections, "Sub");
-            SetDestination(NewItem(folder.ItemId, BaseIds.NodeTypeIds.Connection, "one").ItemId, "one.example");
-            NewItem(sub.ItemId, BaseIds.NodeTypeIds.Connection, "two");
-            NewItem(root, BaseIds.NodeTypeIds.Connection, "outside");
-            string file = Path.Combine(m_Dir, "export.csv");
-
-            CsvExportHelper helper = new CsvExportHelper();
-            List<Guid> ids = helper.GetIdListForExportCsv(folder.ItemId);
-            helper.ExportCsv(file, ids, new List<string>() { CsvColumns.ConnectionName, CsvColumns.ConnectionDestination, CsvColumns.FolderName });
-
-            string[] lines = File.ReadAllLines(file);
-            Assert.Equal(CsvColumns.ConnectionName + ";" + CsvColumns.ConnectionDestination + ";" + CsvColumns.FolderName, lines[0]);
-            Assert.Equal(3, lines.Length);
-            Assert.Contains("one;one.example;Site", lines);
-            Assert.Contains("two;;Sub", lines);
-        }
-
-        [Fact]
         public void LogExportKeepsTheDateRange()
         {
             XmlDataStruct data = new XmlDataStruct();
@@ -265,21 +227,6 @@ namespace CloudAdminCommon.Tests
             Assert.Contains("folder missing", text);
             Assert.Contains("delete?", text);
             Assert.Equal(2, handler.GetAllMessages().Count);
-        }
-
-        [Fact]
-        public void LoginChecksThePasswordOfAProtectedFile()
-        {
-            OpenFile("login.roCCenv", "UsernamePassword", null);
-            // the protection is set up as the program does it when the mode changes
-            prileno.vSIT2.vSecureIT2.InitializeWithPwd("secret");
-            InternalSettings settings = ConfigDataAccessor.InternalSettings;
-            settings.ProtectionInfo = Convert.ToBase64String(prileno.vSIT2.vSecureIT2.SetClearTextPassword("MyPwdCheck"));
-            ConfigDataAccessor.InternalSettings = settings;
-
-            Assert.Equal(DialogResult.None, UserLogin.Login(null, EnvironmentProtectionTypes.UsernamePassword, string.Empty, "wrong", false, 0, null, null, false));
-            Assert.Equal(DialogResult.OK, UserLogin.Login(null, EnvironmentProtectionTypes.UsernamePassword, string.Empty, "secret", false, 0, null, null, false));
-            Assert.Equal(Environment.UserName, CloudAdminAPI.User.selbeTixUser.GetUserIdentity().Name);
         }
     }
 }

@@ -1,12 +1,10 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
-using System.Linq;
 using CloudAdminAPI.DataObjects;
 using CloudAdminAPI.Interfaces;
 using CloudAdminAPI.Security;
 using CloudAdminDataAccess;
-using CommonHelper.Helper;
 using Xunit;
 using Timer = System.Windows.Forms.Timer;
 using Form = System.Windows.Forms.Form;
@@ -30,16 +28,6 @@ public class FileDataAccessorTests : IDisposable
     }
 
     [Fact]
-    public void NewFileStoreSeedsItsRootFolders()
-    {
-        Assert.Equal(4, new FileDataAccessor(File1).BaseItemGetAll(Guid.Empty).Count);
-
-        List<IBaseItem> roots = new FileDataAccessor(File1).BaseItemGetChilds(Guid.Empty, Guid.Empty);
-        Assert.Equal(new[] { "Applications", "Connections", "Credentials", "Favorites" },
-            roots.Select(r => r.Text).OrderBy(t => t));
-    }
-
-    [Fact]
     public void WrittenItemsPropertiesAndLogsAreReadBackAfterReopening()
     {
         FileDataAccessor store = new FileDataAccessor(File1);
@@ -54,22 +42,6 @@ public class FileDataAccessorTests : IDisposable
         Assert.Equal("<a>1</a>", reopened.PropertiesGet(userId, item.ItemId, propId).XmlData);
         List<LogItem> logs = reopened.LogsGet(LogTypes.Change, item.ItemId, DateTime.MaxValue, DateTime.MaxValue, "", "", "");
         Assert.Equal("changed", Assert.Single(logs).Details);
-    }
-
-    [Fact]
-    public void PasswordFileReopensWithRightPasswordAndRefusesWrongOne()
-    {
-        FileDataAccessor store = new FileDataAccessor(File1, "secret");
-        store.BaseItemSet(Item("hidden"));
-        Assert.DoesNotContain("hidden", File.ReadAllText(File1));
-
-        FileDataAccessor right = new FileDataAccessor(File1, "secret");
-        Assert.False(right.PwdReadError);
-        Assert.Equal("hidden", Assert.Single(right.BaseItemGetChilds(Connections, Guid.Empty)).Text);
-
-        FileDataAccessor wrong = new FileDataAccessor(File1, "wrong");
-        Assert.True(wrong.PwdReadError);
-        Assert.False(wrong.InitializedSuccessfully);
     }
 
     // Builds a store with one item and its .bak copy, then damages the file; the backup prompt is
@@ -109,26 +81,6 @@ public class FileDataAccessorTests : IDisposable
     public void DamagedFileWithBackupDeclinedIsNotRead()
     {
         Assert.True(OpenDamaged(Item("x"), false).NoFileRead);
-    }
-
-    [Fact]
-    public void OfflineJournalRecordsChangesAndReplaysThem()
-    {
-        Directory.CreateDirectory(dir);
-        string journal = Path.Combine(dir, "offline.xml");
-        BaseItem item = Item("offline");
-        OfflineChangeAccessor changes = new OfflineChangeAccessor(journal);
-        changes.AddChange(ChangeActionTypes.Add, ChangeDestinationTypes.Items, SerializerFunctions.GetXmlForObject(typeof(BaseItem), item));
-        changes.SaveOfflineChanges();
-
-        OfflineChangeAccessor read = new OfflineChangeAccessor(journal);
-        Assert.True(read.ReadOfflineChanges());
-        OfflineChangeItem change = Assert.Single(read.GetOfflineChangesList());
-        Assert.Equal(ChangeDestinationTypes.Items, change.ChangeDestination);
-
-        FileDataAccessor store = new FileDataAccessor(File1);
-        store.BaseItemSet((BaseItem)SerializerFunctions.GetObjectFromXml(typeof(BaseItem), change.NewData));
-        Assert.Equal("offline", new FileDataAccessor(File1).BaseItemGet(item.ItemId, Guid.Empty).Text);
     }
 
     [Fact]

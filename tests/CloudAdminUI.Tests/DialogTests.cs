@@ -151,43 +151,6 @@ namespace CloudAdminUI.Tests
         }
 
         [Fact]
-        public void FileEnvironmentWizardCreatesAPasswordProtectedEnvironmentThatLogsIn()
-        {
-            string file = Path.Combine(m_Env.Dir, "Vault.roCCenv");
-            Ui.Run(() =>
-            {
-                FileEnvironmentWizard wizard = new FileEnvironmentWizard(true, EnvironmentAccessor.ReadAllEnvironments());
-                Ui.WhenShown<FileEnvironmentWizard>(w =>
-                {
-                    Ui.Field<TextBox>(w, "textBoxName").Text = "Vault";
-                    Ui.Field<TextBox>(w, "textBoxFile").Text = file;
-                    ComboBoxEx protection = Ui.Field<ComboBoxEx>(w, "comboBoxExProtection");
-                    protection.SetComboIndexKeyString((int)EnvironmentProtectionTypes.EnvironmentPassword);
-                    Ui.Field<TextBox>(w, "textBoxPassword").Text = "s3cret";
-                    Ui.Field<TextBox>(w, "textBoxPasswordConfirm").Text = "other";
-                    Assert.False(Ui.Field<ButtonX>(w, "buttonXOK").Enabled);
-                    Ui.Field<TextBox>(w, "textBoxPasswordConfirm").Text = "s3cret";
-                    Ui.Field<ButtonX>(w, "buttonXOK").PerformClick();
-                });
-                Assert.Equal(DialogResult.OK, wizard.ShowDialog());
-                Assert.True(wizard.ConnectAfterCreate);
-                EnvironmentAccessor.AddEnvironment(wizard.CurrentEnvironment);
-                ProfileAccessor.Profile.CurrentEnvironment = "Vault";
-
-                LoginDialog login = new LoginDialog(false, new CmdLineArguments());
-                Ui.WhenShown(form => form == login, form =>
-                {
-                    Ui.Field<TextBox>(login, "textBoxPassword").Text = "s3cret";
-                    Ui.Field<ButtonX>(login, "buttonXLogin").PerformClick();
-                });
-                Assert.Equal(DialogResult.OK, login.ShowDialog());
-            });
-            Assert.Equal(file, EnvironmentAccessor.CurrentEnvironment.ConnectionString);
-            Assert.Equal(EnvironmentProtectionTypes.EnvironmentPassword, EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection);
-            Assert.NotEmpty(DataAccessor.GetRootItems());
-        }
-
-        [Fact]
         public void SecurityGroupDeniesAnItemToAUserOutsideIt()
         {
             Guid server = AddConnection("server");

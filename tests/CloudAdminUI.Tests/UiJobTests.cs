@@ -153,9 +153,19 @@ namespace CloudAdminUI.Tests
                 // Add > File: the wizard creates the environment file
                 Ui.WhenShown<FileEnvironmentWizard>(wizard =>
                 {
-                    Ui.Field<TextBox>(wizard, "textBoxName").Text = "Lab";
+                    Ui.Field<TextBox>(wizard, "textBoxName").Text = "Office";
                     Ui.Field<TextBox>(wizard, "textBoxFile").Text = newFile;
                     Ui.Field<CheckBox>(wizard, "checkBoxConnectAfterCreate").Checked = false;
+                    // names identify environments: a second one named Office is refused
+                    Ui.Answer(DialogResult.OK, wizard);
+                    Ui.Field<ButtonX>(wizard, "buttonXOK").PerformClick();
+                    Ui.Field<TextBox>(wizard, "textBoxName").Text = "Lab";
+                    // a new environment password must be typed twice alike
+                    CommonUIHelper.KeyValue.KeyValueComboHelper.SetComboIndexKeyString(Ui.Field<ComboBoxEx>(wizard, "comboBoxExProtection"), (int)EnvironmentProtectionTypes.EnvironmentPassword);
+                    Ui.Field<TextBox>(wizard, "textBoxPassword").Text = "s3cret";
+                    Ui.Field<TextBox>(wizard, "textBoxPasswordConfirm").Text = "other";
+                    Assert.False(Ui.Field<ButtonX>(wizard, "buttonXOK").Enabled);
+                    Ui.Field<TextBox>(wizard, "textBoxPasswordConfirm").Text = "s3cret";
                     Ui.Field<ButtonX>(wizard, "buttonXOK").PerformClick();
                 });
                 Ui.Field<ToolStripMenuItem>(manager, "fileToolStripMenuItem").PerformClick();

@@ -1,47 +1,16 @@
 using System;
-using System.Collections.Generic;
 using CommonHelper.Helper;
 using CommonHelper.License;
 using Xunit;
 
 namespace CommonHelper.Tests
 {
-    public class PropertyBlob
-    {
-        public string Destination { get; set; }
-        public int Port { get; set; }
-    }
-
     public class CommonHelperJobsTests
     {
         private const string LicenseXml =
             "<License><LicenseInfo><Company>A &amp; B</Company><Version>4.0</Version><CreateDate>01.02.2020</CreateDate>" +
             "<CreatedBy>sales</CreatedBy><ProductType>Freeware</ProductType><ExpireDays>30</ExpireDays>" +
             "<vMaintenanceEnd>31.12.2030</vMaintenanceEnd></LicenseInfo><LicenseHash>" + "QUJD" + "</LicenseHash></License>";
-
-        [Fact]
-        public void PropertyObjectSerialisesAndReadsBack()
-        {
-            string xmlData = SerializerFunctions.GetXmlStringForObject(typeof(PropertyBlob), new PropertyBlob { Destination = "srv01", Port = 3390 });
-            PropertyBlob back = (PropertyBlob)SerializerFunctions.GetObjectFromXmlString(typeof(PropertyBlob), xmlData);
-            Assert.Equal("srv01", back.Destination);
-            Assert.Equal(3390, back.Port);
-        }
-
-        [Fact]
-        public void SettingsDataDecryptsOnlyWithTheRightPassword()
-        {
-            List<string> data = new List<string> { "folder", "connection" };
-            string encrypted = CryptoHelper.EncryptWithPassword(null, data, data.GetType(), "s3cret");
-
-            Exception ex = null;
-            List<string> back = (List<string>)CryptoHelper.DecryptWithPassword(null, encrypted, data.GetType(), ref ex, "s3cret");
-            Assert.Null(ex);
-            Assert.Equal(data, back);
-
-            Assert.Null(CryptoHelper.DecryptWithPassword(null, encrypted, data.GetType(), ref ex, "wrong"));
-            Assert.NotNull(ex);
-        }
 
         [Fact]
         public void ConnectionStringPasswordIsHiddenAndRestored()

@@ -250,6 +250,13 @@ namespace PlugInVMware.Tests
 
             ClickContextMenu(db01, "buttonItemHyperVStart");
             Assert.Equal("Running", server.Find("VM", "db01").Properties["Status"].Value.ToString());
+            ClickContextMenu(db01, "buttonItemHyperVReset");
+            Assert.Contains(server.Objects("Job"), job => job.ToString() == "Reset virtual machine" && job.Properties["Status"].Value.ToString() == "Completed");
+            ClickContextMenu(db01, "buttonItemHyperVPause");
+            Assert.Equal("Paused", server.Find("VM", "db01").Properties["Status"].Value.ToString());
+            // starting a paused machine resumes it
+            ClickContextMenu(db01, "buttonItemHyperVStart");
+            Assert.Equal("Running", server.Find("VM", "db01").Properties["Status"].Value.ToString());
             ClickContextMenu(db01, "buttonItemHyperVStop");
             Assert.Equal("PowerOff", server.Find("VM", "db01").Properties["Status"].Value.ToString());
         }

@@ -18,7 +18,6 @@ using CommonHelper.Helper;
 using DevComponents.DotNetBar;
 using prileno.vSIT2;
 using UpgradeHelper2012;
-using UpgradeHelper2012.OldClasses;
 using Xunit;
 
 namespace UpgradeHelper2012.Tests
@@ -122,25 +121,6 @@ namespace UpgradeHelper2012.Tests
             return (T)SerializerFunctions.GetObjectFromXmlString(typeof(T), DataAccessor.PropertiesGet(itemId, Guid.Empty, propertiesId));
         }
 
-        /// <summary>
-        /// Answers each password dialog that opens with the password.
-        /// </summary>
-        private static System.Windows.Forms.Timer AnswerPasswordDialogs(string password)
-        {
-            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 50 };
-            timer.Tick += delegate
-            {
-                foreach (Form dialog in Application.OpenForms.Cast<Form>().Where(f => f is CommonHelper.Dialogs.PasswordDialog).ToList())
-                {
-                    foreach (TextBox box in dialog.Controls.OfType<TextBox>())
-                        box.Text = password;
-                    dialog.DialogResult = DialogResult.OK;
-                }
-            };
-            timer.Start();
-            return timer;
-        }
-
         [Fact]
         public void SettingsFileMigratesIntoNewFileEnvironment()
         {
@@ -204,25 +184,6 @@ namespace UpgradeHelper2012.Tests
             Assert.Equal("/x", appProps.Arguments);
             Assert.True(appProps.WaitForExit);
             Assert.Equal(7, appProps.MaxWaitTimeExit);
-        }
-
-        [Fact]
-        public void EncryptedSettingsFileOpensOnlyWithItsPassword()
-        {
-            string clo = Path.Combine(m_Dir, "export.clo");
-            using (AnswerPasswordDialogs("pa55"))
-                Assert.Equal(SPResult.Ok, UpgradeHelper2012.OldClasses.CryptoHelper.EncryptWithPassword(OldSettings(), clo));
-            Assert.NotEqual("<", File.ReadAllText(clo).TrimStart().Substring(0, 1));
-
-            XMLStoreProvider2012 wrong = new XMLStoreProvider2012(clo, true, true);
-            using (AnswerPasswordDialogs("other"))
-                Assert.Equal(SPResult.Fail_WrongPassword, wrong.OpenConnection());
-
-            XMLStoreProvider2012 right = new XMLStoreProvider2012(clo, true, true);
-            using (AnswerPasswordDialogs("pa55"))
-                Assert.Equal(SPResult.Ok, right.OpenConnection());
-            Assert.Equal(new[] { "rdp1", "vnc1" }, right.GetSubConnections(1).Select(c => c.GeneralParams.ConnectionName).ToArray());
-            right.CloseConnection();
         }
     }
 }

@@ -21,10 +21,6 @@ Public Class MSHEnvironmentTests
         m_Environment.ConnectEnvironment4Job(ve)
     End Sub
 
-    Private Function Status(vmName As String) As String
-        Return m_Server.Find("VM", vmName).Properties("Status").Value.ToString()
-    End Function
-
     Private Function Machine(vmName As String) As VirtualMachine
         Return m_Environment.GetVirtualMachineOrTemplate(m_Server.Find("VM", vmName).Properties("ID").Value.ToString(), False)
     End Function
@@ -36,25 +32,6 @@ Public Class MSHEnvironmentTests
         Assert.Equal({"db01", "web01"}, vms.Values.Select(Function(vm) vm.Name).OrderBy(Function(n) n).ToArray())
         Assert.Equal(PowerState.PowerOn, vms.Values.Single(Function(vm) vm.Name = "web01").PowerStatus)
         Assert.Equal("hv01", vms.Values.Single(Function(vm) vm.Name = "db01").VMHost.Name)
-    End Sub
-
-    <Fact>
-    Public Sub StartPauseResetAndStopChangeTheState()
-        Assert.Equal(VEFunctionsResult.Complete, m_Environment.StartVM(Machine("db01"), False))
-        Assert.Equal("Running", Status("db01"))
-
-        Assert.Equal(VEFunctionsResult.Complete, m_Environment.ResetVM(Machine("db01"), False))
-        Assert.Contains(m_Server.Objects("Job"), Function(job) job.ToString() = "Reset virtual machine" AndAlso job.Properties("Status").Value.ToString() = "Completed")
-
-        Assert.Equal(VEFunctionsResult.Complete, m_Environment.PauseVM(Machine("db01"), False))
-        Assert.Equal("Paused", Status("db01"))
-
-        ' Starting a paused machine resumes it.
-        Assert.Equal(VEFunctionsResult.Complete, m_Environment.StartVM(Machine("db01"), False))
-        Assert.Equal("Running", Status("db01"))
-
-        Assert.Equal(VEFunctionsResult.Complete, m_Environment.StopVM(Machine("db01"), False))
-        Assert.Equal("PowerOff", Status("db01"))
     End Sub
 
     <Fact>

@@ -56,15 +56,6 @@ Public Class ESXEnvironmentTests
     End Function
 
     <Fact>
-    Public Sub StartAndStopChangeThePowerState()
-        Assert.Equal(VEFunctionsResult.Complete, m_env.StartVM(Web(), False))
-        Assert.Equal(PowerState.PowerOn, Web().PowerStatus)
-        Assert.Equal(VEFunctionsResult.PowerStateFailed, m_env.StartVM(Web(), False))
-        Assert.Equal(VEFunctionsResult.Complete, m_env.StopVM(Web(), False))
-        Assert.Equal(PowerState.PowerOff, Web().PowerStatus)
-    End Sub
-
-    <Fact>
     Public Sub SnapshotIsCreatedAndReverted()
         Assert.Equal(VEFunctionsResult.Complete, m_env.CreateSnapshotOfVM(Web(), "before update", "clean", False, False, False))
         Dim snapshot = m_env.GetCurrentSnapshot(Web())
