@@ -9,6 +9,7 @@ using CloudAdminCommon.DataObjects;
 using CloudAdminCommon.Helper;
 using CloudAdminCommon.PlugIns;
 using CloudAdminUI.Dialogs;
+using CloudAdminUI.DockControls;
 using CommonHelper.Helper;
 using Xunit;
 using BaseIds = CloudAdminAPI.BaseIds;
@@ -122,6 +123,48 @@ namespace CloudAdminUI.Tests
                 Assert.Equal(30, ConfigDataAccessor.LogSettings.RetentionPeriod);
                 ProfileAccessor.ProfileFilePath = ProfileAccessor.ProfileFilePath;
                 Assert.Equal(24, ProfileAccessor.Profile.ImageSize);
+            });
+        }
+
+        [Fact]
+        public void ChangeLogWindowListsCreatedRenamedMovedCopiedEditedAndDeletedItemsAndAChangedSetting()
+        {
+            Ui.Run(() =>
+            {
+                Guid root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId;
+                IBaseItem folder = Create(root, BaseIds.NodeTypeIds.FolderConnections, "Servers", Guid.Empty);
+                IBaseItem connection = Create(root, BaseIds.NodeTypeIds.Connection, "web01", BaseIds.NodeRolePropertyIds.ConnectionProperties, "Destination", "web01.corp");
+                // renamed in the tree and moved by cut and paste: the main window changes the stored item itself
+                connection.Text = "web02";
+                DataAccessor.BaseItemSet(connection);
+                ((BaseItem)connection).ParentItemId = folder.ItemId;
+                DataAccessor.BaseItemSet(connection);
+                DataAccessor.ItemCopy(connection, root);
+                CustomPropertiesDialog dialog = new CustomPropertiesDialog(connection, null);
+                dialog.Show();
+                Edit(dialog, BaseIds.NodeRolePropertyIds.ConnectionProperties, "Destination", "web02.corp");
+                Assert.True(dialog.Save(true, false));
+                Assert.True(DataAccessor.BaseItemRemoveList(new List<Guid> { connection.ItemId }, null));
+                dialog = new CustomPropertiesDialog(new BaseItem { ItemId = ConfigDataAccessor.SettingsId, NodeTypeId = BaseIds.NodeTypeIds.Settings, Text = "Settings" }, null, true);
+                dialog.Show();
+                Edit(dialog, BaseIds.NodeRolePropertyIds.EnvironmentSettings_Logs, "RetentionPeriod", "30");
+                Assert.True(dialog.Save(true, false));
+
+                ChangeLogControl log = new ChangeLogControl();
+                Form form = new Form();
+                form.Controls.Add(log);
+                form.Show();
+                List<string> rows = new List<string>();
+                foreach (DataGridViewRow row in Ui.Field<DataGridView>(log, "dataGridView1").Rows)
+                    rows.Add(row.Cells["Detail0"].Value + "|" + row.Cells["Detail1"].Value + "|" + row.Cells["Detail2"].Value);
+                Assert.Contains("Servers|Item Created|", rows);
+                Assert.Contains("web02|Item Changed Standard|Text: web01 -> web02", rows);
+                Assert.Contains("web02|Item Moved|Connections -> Servers", rows);
+                Assert.Contains("web02|Item Copied|Servers -> Connections", rows);
+                Assert.Contains("web02|Item Changed Standard|Destination: web01.corp -> web02.corp", rows);
+                Assert.Contains("web02|Item Deleted|", rows);
+                Assert.Contains("Logs|Settings Changed Standard|RetentionPeriod: 0 -> 30", rows);
+                form.Close();
             });
         }
     }

@@ -107,6 +107,31 @@ namespace CloudAdminUI.Tests
         }
 
         [Fact]
+        public void ConnectionHistoryListsTheConnectAndTheDisconnectOfAConnection()
+        {
+            SamplePlugIn.Load();
+            IBaseItem item = AddConnection(ConnectionsRoot.ItemId, "web01", "web01.lab");
+            Ui.Run(() =>
+            {
+                ConnectionManager manager = new ConnectionManager();
+                manager.Initialize(new RecordingPanel());
+                IConnectionDocument doc;
+                Assert.True(manager.Connect(item.ItemId, null, out doc));
+                manager.Disconnect(doc);
+
+                HistoryControl history = new HistoryControl();
+                Form form = Host(history);
+                DataGridView grid = Ui.Field<DataGridView>(history, "dataGridView1");
+                List<string> rows = new List<string>();
+                foreach (DataGridViewRow row in grid.Rows)
+                    rows.Add(string.Join("|", Enumerable.Range(0, 5).Select(i => row.Cells["Detail" + i].Value)));
+                rows.Sort();
+                Assert.Equal(new[] { "web01|Connect|VNC|web01.lab|", "web01|Disconnect|VNC|web01.lab|" }, rows);
+                form.Close();
+            });
+        }
+
+        [Fact]
         public void MessagesWindowListsTheNewestMessageFirstAndClears()
         {
             MessagesAccessor.Messages.ClearAllMessages();

@@ -72,6 +72,7 @@ namespace PlugInSync.Helper
         return false;
       }
       DataAccessor.EndTransaction(true);
+      DataAccessor.AddChangeLogItem(startItemId, startObject.Text, "SyncSuccessful", new List<string> { props.SourceFile });
       return true;
     }
 
@@ -107,6 +108,7 @@ namespace PlugInSync.Helper
         Dictionary<Guid, string> updatedItems = null;
         CommonSyncHelper.SyncSubObjects(owner, startObject, syncList, syncOptions, SyncColumns.GetADSyncColumns(), ref updatedItems);
         DataAccessor.EndTransaction(true);
+        DataAccessor.AddChangeLogItem(startItemId, startObject.Text, "SyncSuccessful", new List<string> { props.OU });
         
         // The tree refresh is skipped in silent mode.
         if (!ConfigDataAccessor.RunInSilentMode)

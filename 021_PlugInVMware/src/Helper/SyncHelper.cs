@@ -321,6 +321,8 @@ namespace PlugInVMware.Helper
             }
         
             
+            cAccess.DataAccessor.AddChangeLogItem(folderParams.ItemId, folderParams.Text, "SyncSuccessful",
+                new List<string> { props is EsxSyncProperties ? ((EsxSyncProperties)props).EsxHost : ((HyperVSyncProperties)props).HyperVHost });
             return true;
         }
 

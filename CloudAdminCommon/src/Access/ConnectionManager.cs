@@ -28,6 +28,7 @@ namespace CloudAdminCommon.Access
         private IOverviewDocument m_OverviewDocument;
         private List<IConnectionDocument> m_ConnectionDocuments = new List<IConnectionDocument>();
         private List<IConnectionDocument> m_DelayedConnections = new List<IConnectionDocument>();
+        private List<IConnectionDocument> m_ConnectedDocuments = new List<IConnectionDocument>();
 
         public void Initialize(IConnectionPanel panel)
         {
@@ -133,12 +134,27 @@ namespace CloudAdminCommon.Access
             IConnectionDocument connDoc = m_Panel.AddNewConnectionDocument(connParams);
             connDoc.DocumentClosing += DocumentClosing;
             connDoc.DocumentRefreshThumbnail += DocumentRefreshThumbnail;
+            connDoc.OnConnected += DocumentConnected;
             m_ConnectionDocuments.Add(connDoc);
             return connDoc;
         }
 
+        /// <summary>
+        /// The first connect of a document goes into the connection history; its closing then
+        /// writes the disconnect.
+        /// </summary>
+        private void DocumentConnected(IConnectionDocument connDoc)
+        {
+            if (m_ConnectedDocuments.Contains(connDoc))
+                return;
+            m_ConnectedDocuments.Add(connDoc);
+            AddHistory(connDoc.ConnectionParameter, false);
+        }
+
         private void DocumentClosing(IConnectionDocument connDoc)
         {
+            if (m_ConnectedDocuments.Remove(connDoc))
+                AddHistory(connDoc.ConnectionParameter, true);
             m_ConnectionDocuments.Remove(connDoc);
             m_DelayedConnections.Remove(connDoc);
             if (m_OverviewDocument != null)
@@ -209,6 +225,21 @@ namespace CloudAdminCommon.Access
         private static bool IsInternalLink(Guid itemId)
         {
             return itemId == ID_FOR_INTERNAL_WEBLINKS || itemId == ID_FOR_INTERNAL_HELPLINKS;
+        }
+
+        /// <summary>
+        /// A history entry with the protocol, the destination and the user of the credentials;
+        /// the internal web and help pages are no connections.
+        /// </summary>
+        private static void AddHistory(ConnectionParameter connParams, bool disconnect)
+        {
+            if (IsInternalLink(connParams.BaseItem.ItemId))
+                return;
+            ConnectionProperties props = connParams.ConnectionProperties;
+            CredentialsProperties creds = connParams.CredentialsParameter == null ? null : connParams.CredentialsParameter.CredentialsProperties;
+            string destination = props == null ? string.Empty : string.IsNullOrEmpty(props.Destination) ? props.Url : props.Destination;
+            string user = creds == null ? string.Empty : string.IsNullOrEmpty(creds.Domain) ? creds.Username : creds.Domain + "\\" + creds.Username;
+            DataAccessor.AddHistoryItem(connParams.BaseItem.ItemId, connParams.BaseItem.Text, connParams.Protocol.ToString(), destination, user, disconnect);
         }
 
         private static bool IsStoredItem(Guid itemId)

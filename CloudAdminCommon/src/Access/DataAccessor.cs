@@ -2,6 +2,8 @@ using System;
 using System.Collections.Generic;
 using System.ComponentModel;
 using System.IO;
+using System.Xml;
+using System.Xml.Linq;
 using CloudAdminAPI;
 using CloudAdminAPI.Access;
 using CloudAdminAPI.DataObjects;
@@ -33,6 +35,18 @@ namespace CloudAdminCommon.Access
         private static Guid m_UserId = Guid.Empty;
         private static string m_UserName = string.Empty;
         private static List<Guid> m_AssignedGroups;
+
+        /// <summary>
+        /// A copy of each item as last stored, for the change log: callers change the cached item
+        /// itself before they store it.
+        /// </summary>
+        private static Dictionary<Guid, IBaseItem> m_StoredItems = new Dictionary<Guid, IBaseItem>();
+
+        /// <summary>
+        /// The property row removed last: the properties dialog removes a row before it stores the
+        /// page again (in a file store the user's row is the shared one).
+        /// </summary>
+        private static IPropertiesItemData m_RemovedProperties;
 
         /// <summary>
         /// Pseudo item holding the default properties of new connections.
@@ -230,6 +244,9 @@ namespace CloudAdminCommon.Access
                 return;
             m_Cache.SetBaseItems(m_DataAccessor.BaseItemGetAll(m_UserId));
             m_Cache.ItemsLoaded = true;
+            m_StoredItems.Clear();
+            foreach (IBaseItem item in m_Cache.BaseItemGetAll())
+                m_StoredItems[item.ItemId] = (IBaseItem)((ICloneable)item).Clone();
         }
 
         /// <summary>
@@ -337,9 +354,32 @@ namespace CloudAdminCommon.Access
         {
             LoadItems();
             bool exists = m_Cache.BaseItemGet(item.ItemId) != null;
+            IBaseItem stored;
+            m_StoredItems.TryGetValue(item.ItemId, out stored);
             m_DataAccessor.BaseItemSet(item);
             m_Cache.BaseItemSet(item);
             Journal(exists ? ChangeActionTypes.Update : ChangeActionTypes.Add, ChangeDestinationTypes.Items, typeof(BaseItem), item);
+            m_StoredItems[item.ItemId] = (IBaseItem)((ICloneable)item).Clone();
+            // the pseudo item of the default connection properties is no item of the tree
+            if (item.ItemId == ID_DEFAULT_CONNECTION)
+                return;
+            if (stored == null)
+                AddChangeLogItem(item.ItemId, item.Text, "ItemCreated", new List<string>());
+            else
+            {
+                if (stored.ParentItemId != item.ParentItemId)
+                    AddChangeLogItem(item.ItemId, item.Text, "ItemMoved", new List<string>() { ItemText(stored.ParentItemId) + " -> " + ItemText(item.ParentItemId) });
+                List<string> changes = XmlChanges(SerializerFunctions.GetXmlStringForObject(typeof(BaseItem), stored),
+                    SerializerFunctions.GetXmlStringForObject(typeof(BaseItem), item), "ParentItemId", "Sequence");
+                if (changes.Count > 0)
+                    AddChangeLogItem(item.ItemId, item.Text, "ItemChangedStandard", changes);
+            }
+        }
+
+        private static string ItemText(Guid itemId)
+        {
+            IBaseItem item = m_Cache.BaseItemGet(itemId);
+            return item == null ? string.Empty : item.Text;
         }
 
         public static void BaseItemSequenceSet(IBaseItem item)
@@ -355,6 +395,7 @@ namespace CloudAdminCommon.Access
             m_Cache.BaseItemRolesSet(itemId, roleId);
             Journal(ChangeActionTypes.Add, ChangeDestinationTypes.ItemRoles, typeof(BaseItemRoleAssignments),
                 new BaseItemRoleAssignments() { ItemId = itemId, RoleIds = new List<Guid>() { roleId } });
+            AddRoleChangeLogItem(itemId, roleId, "BaseRolesAdded");
         }
 
         /// <summary>
@@ -369,6 +410,8 @@ namespace CloudAdminCommon.Access
             m_DataAccessor.ItemCopy(item, newId, parentId);
             m_Cache.ItemCopy(item, newId, parentId);
             IBaseItem copy = m_Cache.BaseItemGet(newId);
+            m_StoredItems[newId] = (IBaseItem)((ICloneable)copy).Clone();
+            AddChangeLogItem(newId, copy.Text, "ItemCopied", new List<string>() { ItemText(item.ParentItemId) + " -> " + ItemText(parentId) });
             if (m_Offline)
             {
                 Journal(ChangeActionTypes.Add, ChangeDestinationTypes.Items, typeof(BaseItem), copy);
@@ -408,6 +451,8 @@ namespace CloudAdminCommon.Access
                 m_Cache.SecurityAssignmentsGroupItemRemoveAll(id);
                 if (item != null)
                     Journal(ChangeActionTypes.Remove, ChangeDestinationTypes.Items, typeof(BaseItem), item);
+                m_StoredItems.Remove(id);
+                AddChangeLogItem(id, item == null ? string.Empty : item.Text, "ItemDeleted", new List<string>());
                 done++;
             }
             return true;
@@ -470,9 +515,29 @@ namespace CloudAdminCommon.Access
         public static void PropertiesSet(IPropertiesItemData data)
         {
             LoadProperties();
+            IPropertiesItemData old = m_Cache.GetPropertiesList(data.ItemId).Find(cp => cp.PropertiesId == data.PropertiesId && cp.UserId == data.UserId);
+            if (old == null && m_RemovedProperties != null && m_RemovedProperties.ItemId == data.ItemId && m_RemovedProperties.PropertiesId == data.PropertiesId &&
+                m_RemovedProperties.UserId == data.UserId)
+                old = m_RemovedProperties;
+            m_RemovedProperties = null;
+            INodeRoleProperties page = NodeRolePropertiesAccessor.GetNodeTypeProperty(data.PropertiesId);
+            // a page stored for the first time is compared with the page's defaults
+            string oldXml = old != null ? old.XmlData : page != null && page.PropertyDataObject != null ?
+                SerializerFunctions.GetXmlStringForObject(page.PropertyDataObject.GetType(), page.PropertyDataObject) : null;
             m_DataAccessor.PropertiesSet(data);
             m_Cache.PropertiesSet(data);
             Journal(ChangeActionTypes.Update, ChangeDestinationTypes.ItemProperties, typeof(PropertiesItemData), data);
+
+            // settings rows that no page shows (the program's own state, licence, store version)
+            // are no settings a user changes
+            List<string> changes = XmlChanges(oldXml, data.XmlData);
+            if (changes.Count == 0 || (data.ItemId == ConfigDataAccessor.SettingsId && page == null))
+                return;
+            bool personal = data.UserId != Guid.Empty;
+            if (data.ItemId == ConfigDataAccessor.SettingsId)
+                AddChangeLogItem(Guid.Empty, page.Text, personal ? "SettingsChangedPersonal" : "SettingsChangedStandard", changes);
+            else
+                AddChangeLogItem(data.ItemId, ItemText(data.ItemId), personal ? "ItemChangedPersonal" : "ItemChangedStandard", changes);
         }
 
         public static List<IPropertiesItemUsage> PropertiesUsageGet(Guid itemId)
@@ -493,9 +558,20 @@ namespace CloudAdminCommon.Access
             if (usage == null)
                 return;
             LoadProperties();
+            IPropertiesItemUsage old = m_Cache.PropertiesUsageGet(usage.ItemId, usage.PropertiesId);
+            // no stored usage is read as the default one
+            PropertiesUsageTypes oldUsage = old == null ? PropertiesUsageTypes.Default : old.UsageType;
             m_DataAccessor.PropertiesUsageSet(usage);
             m_Cache.PropertiesUsageSet(usage);
             Journal(ChangeActionTypes.Update, ChangeDestinationTypes.ItemPropertiesUsages, typeof(PropertiesItemUsage), usage);
+            if (oldUsage == usage.UsageType)
+                return;
+            INodeRoleProperties page = NodeRolePropertiesAccessor.GetNodeTypeProperty(usage.PropertiesId);
+            List<string> changes = new List<string>() { (page == null ? string.Empty : page.Text) + ": " + oldUsage + " -> " + usage.UsageType };
+            if (usage.ItemId == ConfigDataAccessor.SettingsId)
+                AddChangeLogItem(Guid.Empty, string.Empty, "SettingsUsageChanged", changes);
+            else
+                AddChangeLogItem(usage.ItemId, ItemText(usage.ItemId), "ItemUsageChanged", changes);
         }
 
         #endregion
@@ -999,6 +1075,67 @@ namespace CloudAdminCommon.Access
             AddLog(LogTypes.Security, Guid.Empty, string.Empty, user, typeof(SecurityLogDetails), new SecurityLogDetails() { Login = login, Successful = successful });
         }
 
+        public static void AddHistoryItem(Guid itemId, string itemName, string protocol, string computer, string user, bool disconnect)
+        {
+            AddLog(LogTypes.History, itemId, itemName, CurrentUserName, typeof(ConnectionLogDetails),
+                new ConnectionLogDetails() { ConnectionProtocol = protocol, ConnectToComputer = computer, ConnectWithUser = user, Disconnect = disconnect });
+        }
+
+        private static void AddRoleChangeLogItem(Guid itemId, Guid roleId, string action)
+        {
+            INodeRole role = NodeRolesAccessor.GetNodeRole(roleId);
+            AddChangeLogItem(itemId, ItemText(itemId), action, new List<string>() { role == null ? roleId.ToString() : role.Text });
+        }
+
+        /// <summary>
+        /// "Name: old -> new" for each value of the new data that the old one (may be null) holds
+        /// otherwise, a missing value being empty. The data are XML as SerializerFunctions stores
+        /// it; values are found by element name, those of repeated names joined. Passwords are named
+        /// without their values.
+        /// </summary>
+        internal static List<string> XmlChanges(string oldXml, string newXml, params string[] skip)
+        {
+            List<string> changes = new List<string>();
+            Dictionary<string, string> old = XmlValues(oldXml);
+            foreach (KeyValuePair<string, string> value in XmlValues(newXml))
+            {
+                string before;
+                old.TryGetValue(value.Key, out before);
+                if (Array.IndexOf(skip, value.Key) >= 0 || (before ?? string.Empty) == value.Value)
+                    continue;
+                changes.Add(value.Key.Contains("Password") ? value.Key : value.Key + ": " + before + " -> " + value.Value);
+            }
+            return changes;
+        }
+
+        private static Dictionary<string, string> XmlValues(string xml)
+        {
+            Dictionary<string, string> values = new Dictionary<string, string>();
+            if (string.IsNullOrEmpty(xml))
+                return values;
+            try
+            {
+                XmlReaderSettings settings = new XmlReaderSettings() { DtdProcessing = DtdProcessing.Prohibit, XmlResolver = null };
+                using (XmlReader reader = XmlReader.Create(new MemoryStream(Convert.FromBase64String(xml)), settings))
+                {
+                    foreach (XElement element in XDocument.Load(reader).Root.Descendants())
+                    {
+                        if (element.HasElements)
+                            continue;
+                        string key = element.Name.LocalName;
+                        values[key] = values.ContainsKey(key) ? values[key] + ", " + element.Value : element.Value;
+                    }
+                }
+            }
+            catch (FormatException)
+            {
+            }
+            catch (XmlException)
+            {
+            }
+            return values;
+        }
+
         /// <summary>
         /// Error log entry for a reported exception; nothing is written before a store is open,
         /// and a failing write is dropped so that reporting an error raises none.
@@ -1047,6 +1184,7 @@ namespace CloudAdminCommon.Access
         {
             m_DataAccessor.BaseItemRolesRemove(itemId, roleId);
             m_Cache.BaseItemRolesRemove(itemId, roleId);
+            AddRoleChangeLogItem(itemId, roleId, "BaseRolesRemoved");
         }
 
         /// <summary>
@@ -1055,6 +1193,7 @@ namespace CloudAdminCommon.Access
         public static void PropertiesRemove(Guid itemId, Guid propertiesId, Guid userId)
         {
             LoadProperties();
+            m_RemovedProperties = m_Cache.GetPropertiesList(itemId).Find(cp => cp.PropertiesId == propertiesId && cp.UserId == userId);
             m_DataAccessor.PropertiesRemove(itemId, propertiesId, userId);
             m_Cache.PropertiesRemove(new PropertiesItemData() { ItemId = itemId, PropertiesId = propertiesId, UserId = userId });
         }

@@ -30,6 +30,11 @@ namespace CloudAdminCommon.Access
     {
         private List<Guid> m_Requested = new List<Guid>();
 
+        /// <summary>
+        /// The change-log action of each operation, in the order of SMOperation.
+        /// </summary>
+        private static readonly string[] ChangeLogActions = { "ShutdownComputer", "RestartComputer", "LogOffSession", "SendMessage" };
+
         public bool IsAlreadyRequested(Guid connId)
         {
             lock (m_Requested) return m_Requested.Contains(connId);
@@ -48,6 +53,11 @@ namespace CloudAdminCommon.Access
                     try
                     {
                         Execute(item);
+                        List<string> changes = new List<string> { item.Connection.ConnectionProperties.Destination };
+                        if (item.Operation == SMOperation.SendMessage)
+                            changes.Add(item.Message ?? string.Empty);
+                        context.Post(s => DataAccessor.AddChangeLogItem(item.Connection.BaseItem.ItemId, item.Connection.BaseItem.Text,
+                            ChangeLogActions[(int)item.Operation], changes), null);
                     }
                     catch (Exception ex)
                     {

@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.IO;
 using CloudAdminCommon.Access;
 using CloudAdminDataAccess;
@@ -64,6 +65,7 @@ namespace CloudAdminCommon.Helper
                 long now = DataAccessor.GetCurrentDate().Ticks;
                 TimeBomb bomb = running ?? new TimeBomb(now, now);
                 ConfigDataAccessor.LicenseText = LicenseHandler.SetTimeBombInfoToLicense(text, bomb);
+                DataAccessor.AddChangeLogItem(Guid.Empty, string.Empty, "LicenseImported", new List<string> { path });
             }
             return true;
         }

@@ -79,6 +79,8 @@ namespace PlugInSSHTelnet.Helper
                         {
                             SshExecutor sshExecutor = new SshExecutor(OutputReceiver);
                             sshExecutor.ExecuteSSHv2(connection.ConnectionProperties.Destination, connection.CredentialsParameter.CredentialsProperties.Username, prileno.vSIT2.vSecureIT2.GetClearTextPassword(connection.CredentialsParameter.CredentialsProperties.Password), command, port);
+                            DataAccessor.AddChangeLogItem(connectionId, connection.BaseItem.Text, restart ? "RestartComputer" : "ShutdownComputer",
+                                new List<string> { connection.ConnectionProperties.Destination });
                         }
                         catch (System.Exception ex)
                         {

@@ -1,8 +1,10 @@
 using System;
+using System.Collections.Generic;
 using CloudAdminAPI.BaseIds;
 using CloudAdminAPI.Interfaces;
 using CloudAdminCommon.Access;
 using CloudAdminCommon.DataObjects;
+using CommonHelper.Helper;
 
 namespace CloudAdminCommon.PlugIns.Controls
 {
@@ -93,8 +95,13 @@ namespace CloudAdminCommon.PlugIns.Controls
 
         public void AfterSave()
         {
+            string before = SerializerFunctions.GetXmlStringForObject(typeof(Profile), ProfileAccessor.Profile);
             WriteTo(ProfileAccessor.Profile);
             ProfileAccessor.SaveProfile();
+            // the profile is neither a standard nor a personal row of the environment
+            List<string> changes = DataAccessor.XmlChanges(before, SerializerFunctions.GetXmlStringForObject(typeof(Profile), ProfileAccessor.Profile));
+            if (changes.Count > 0)
+                DataAccessor.AddChangeLogItem(Guid.Empty, "Profile", "SettingsChanged", changes);
         }
     }
 }
