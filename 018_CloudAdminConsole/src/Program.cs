@@ -258,7 +258,7 @@ namespace CloudAdminConsole
                             // The CSV column set comes from internal settings, so unattended
                             // exports match the columns configured for the interactive export;
                             // until one is stored every column is taken, as the export wizard does.
-                            List<string> columns = ConfigDataAccessor.InternalSettings.CsvColumns;
+                            List<string> columns = new List<string>(ConfigDataAccessor.InternalSettings.CsvColumns);
                             if (columns.Count == 0)
                                 foreach (System.Reflection.FieldInfo field in typeof(CloudAdminCommon.Helper.CsvColumns).GetFields())
                                     columns.Add((string)field.GetValue(null));
