@@ -641,6 +641,9 @@ namespace CloudAdminDataAccess
 			BaseItem copyItem = (BaseItem) ((BaseItem) item).Clone();
 			copyItem.ItemId = copyItemId;
 			copyItem.ParentItemId = parentCopyItemId;
+			BaseItem parent = xmlData.BaseItems.Find(cp => cp.ItemId == parentCopyItemId);
+			if (parent != null)
+				copyItem.ParentSort = parent.Sort;
 			xmlData.BaseItems.Add(copyItem);
 
             // the Properties assigned

@@ -250,6 +250,56 @@ namespace CloudAdminConsole.Tests
         }
 
         [Fact]
+        public void FolderWithoutSortKeepsItsKeyMovedOrderAndCopiesFromItSortByNameAfterReopen()
+        {
+            OnUi(MoveAndCopyInAFolderWithoutSort);
+        }
+
+        private void MoveAndCopyInAFolderWithoutSort()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            IBaseItem root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections);
+            BaseItem folder = NewItem(root.ItemId, BaseIds.NodeTypeIds.FolderConnections, "Servers");
+            BaseItem sorted = NewItem(root.ItemId, BaseIds.NodeTypeIds.FolderConnections, "Sorted");
+            string[] names = { "a", "b", "c" };
+            for (int i = 0; i < names.Length; i++)
+                DataAccessor.BaseItemSet(new BaseItem { ItemId = Guid.NewGuid(), ParentItemId = folder.ItemId, NodeTypeId = BaseIds.NodeTypeIds.Connection, Text = names[i], Sequence = i });
+
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                AdvTree tree = (AdvTree)Field(form, "advTree1");
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                Node connections = tree.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == root.ItemId);
+                Node servers = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == folder.ItemId);
+                // the sort check box off on the folder's General page
+                tree.SelectedNode = servers;
+                WhenShown("CustomPropertiesDialog", f => { ((CheckBox)f.Controls.Find("Sort", true)[0]).Checked = false; f.AcceptButton.PerformClick(); });
+                Call(form, "commandProperties_Executed", form, EventArgs.Empty);
+                servers = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == folder.ItemId);
+                // a down twice with Ctrl+Plus and up once with Ctrl+Minus: b, a, c
+                tree.SelectedNode = servers.Nodes.Cast<Node>().Single(n => n.Text == "a");
+                foreach (Keys key in new[] { Keys.Oemplus, Keys.Oemplus, Keys.OemMinus })
+                    Call(form, "advTree1_KeyDown", tree, new KeyEventArgs(Keys.Control | key));
+                // b, then a, copied with Ctrl+C and pasted with Ctrl+V into the folder that sorts
+                foreach (string name in new[] { "b", "a" })
+                {
+                    tree.SelectedNode = servers.Nodes.Cast<Node>().Single(n => n.Text == name);
+                    Call(form, "advTree1_KeyDown", tree, new KeyEventArgs(Keys.Control | Keys.C));
+                    tree.SelectedNode = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == sorted.ItemId);
+                    Call(form, "advTree1_KeyDown", tree, new KeyEventArgs(Keys.Control | Keys.V));
+                }
+                Assert.Equal(new[] { "a", "b" }, tree.SelectedNode.Nodes.Cast<Node>().Select(n => n.Text));
+                form.Close();
+            }
+
+            Assert.True(DataAccessor.Initialize());
+            Assert.Equal(new[] { "b", "a", "c" }, DataAccessor.BaseItemGetChilds(folder.ItemId).Select(i => i.Text));
+            Assert.Equal(new[] { "a", "b" }, DataAccessor.BaseItemGetChilds(sorted.ItemId).Select(i => i.Text));
+        }
+
+        [Fact]
         public void CopyAndPasteDuplicatesAConnectionIntoAFolder()
         {
             OnUi(CopyAndPaste);

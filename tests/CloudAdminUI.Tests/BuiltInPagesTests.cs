@@ -106,33 +106,6 @@ namespace CloudAdminUI.Tests
         }
 
         [Fact]
-        public void FolderWithoutSortKeepsTheOrderItsItemsAreMovedIntoAfterReopen()
-        {
-            Ui.Run(() =>
-            {
-                IBaseItem folder = Create(DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId, BaseIds.NodeTypeIds.FolderConnections, "Servers", Guid.Empty);
-                foreach (string name in new[] { "a", "b", "c" })
-                    DataAccessor.BaseItemSet(new BaseItem { ItemId = Guid.NewGuid(), ParentItemId = folder.ItemId, NodeTypeId = BaseIds.NodeTypeIds.Connection, Text = name });
-                CustomPropertiesDialog dialog = new CustomPropertiesDialog(folder, null);
-                dialog.Show();
-                Edit(dialog, BaseIds.NodeRolePropertyIds.BaseProperties, "Sort", "false");
-                Assert.True(dialog.Save(true, false));
-                // as the main window's move up writes the positions: c to the top
-                List<IBaseItem> childs = DataAccessor.BaseItemGetChilds(folder.ItemId);
-                childs.Insert(0, childs[2]);
-                childs.RemoveAt(3);
-                for (int i = 0; i < childs.Count; i++)
-                {
-                    ((BaseItem)childs[i]).Sequence = i;
-                    DataAccessor.BaseItemSequenceSet(childs[i]);
-                }
-
-                Assert.True(DataAccessor.Initialize());
-                Assert.Equal(new[] { "c", "a", "b" }, DataAccessor.BaseItemGetChilds(folder.ItemId).ConvertAll(i => i.Text));
-            });
-        }
-
-        [Fact]
         public void SettingsSavedOnTheSettingsDialogsPagesAreReadByConfigDataAccessorAndTheProfile()
         {
             Ui.Run(() =>

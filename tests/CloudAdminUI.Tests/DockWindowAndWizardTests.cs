@@ -241,6 +241,18 @@ namespace CloudAdminUI.Tests
             });
         }
 
+        /// <summary>
+        /// Back, Next and Cancel lie inside the wizard, where a click reaches them.
+        /// </summary>
+        private static void AssertButtonsInside(Form wizard)
+        {
+            foreach (string name in new[] { "buttonBack", "buttonNext", "buttonCancel" })
+            {
+                Button button = Ui.Field<Button>(wizard, name);
+                Assert.True(wizard.ClientRectangle.Contains(wizard.RectangleToClient(button.RectangleToScreen(button.ClientRectangle))), name + " lies outside the wizard");
+            }
+        }
+
         [Fact]
         public void CsvExportThenImportRoundTripsTwoConnections()
         {
@@ -252,7 +264,9 @@ namespace CloudAdminUI.Tests
             {
                 ExportWizard export = new ExportWizard();
                 export.Show();
+                AssertButtonsInside(export);
                 Button next = Ui.Field<Button>(export, "buttonNext");
+                Assert.Equal("Next >", next.Text);
                 next.PerformClick();
                 Ui.Field<TreeView>(export, "treeViewSource").Nodes[0].Checked = true;
                 next.PerformClick();
@@ -263,6 +277,7 @@ namespace CloudAdminUI.Tests
 
                 ImportWizard import = new ImportWizard();
                 import.Show();
+                AssertButtonsInside(import);
                 next = Ui.Field<Button>(import, "buttonNext");
                 next.PerformClick();
                 Ui.Field<TextBox>(import, "textBoxFile").Text = file;

@@ -27,7 +27,7 @@ namespace CloudAdminUI.Dialogs
 			labelTitle = new Label { Dock = DockStyle.Top, Height = 22, Font = new Font(Font, FontStyle.Bold), Padding = new Padding(8, 6, 0, 0) };
 			labelDescription = new Label { Dock = DockStyle.Top, Height = 34, Padding = new Padding(16, 2, 8, 0) };
 			panelPages = new Panel { Dock = DockStyle.Fill, Padding = new Padding(12) };
-			Panel panelButtons = new Panel { Dock = DockStyle.Bottom, Height = 40 };
+			Panel panelButtons = new Panel { Dock = DockStyle.Bottom, Size = new Size(528, 40) };
 			buttonBack = new Button { Text = "< Back", Size = new Size(80, 23), Location = new Point(262, 8), Anchor = AnchorStyles.Right | AnchorStyles.Bottom };
 			buttonNext = new Button { Text = "Next >", Size = new Size(80, 23), Location = new Point(346, 8), Anchor = AnchorStyles.Right | AnchorStyles.Bottom };
 			buttonCancel = new Button { Text = "Cancel", Size = new Size(80, 23), Location = new Point(440, 8), Anchor = AnchorStyles.Right | AnchorStyles.Bottom, DialogResult = DialogResult.Cancel };
@@ -54,8 +54,7 @@ namespace CloudAdminUI.Dialogs
 			panelPages.Controls.Add(page);
 			m_Pages.Add(page);
 			m_Headers.Add(new string[] { title, description });
-			if (m_Page < 0)
-				ShowPage(0);
+			ShowPage(Math.Max(m_Page, 0));
 			return page;
 		}
 

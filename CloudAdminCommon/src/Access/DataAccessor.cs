@@ -423,6 +423,7 @@ namespace CloudAdminCommon.Access
             m_DataAccessor.ItemCopy(item, newId, parentId);
             m_Cache.ItemCopy(item, newId, parentId);
             IBaseItem copy = m_Cache.BaseItemGet(newId);
+            ((BaseItem)copy).ParentSort = m_Cache.BaseItemGet(parentId).Sort;
             m_StoredItems[newId] = (IBaseItem)((ICloneable)copy).Clone();
             AddChangeLogItem(newId, copy.Text, "ItemCopied", new List<string>() { ItemText(item.ParentItemId) + " -> " + ItemText(parentId) });
             if (m_Offline)
