@@ -15,7 +15,7 @@ namespace CloudAdminCommon.Tests
 
             Assert.True(args.ReadArguments(new[] { "/SyncAction:CSV", "/SyncId:" + id, "/SyncOutputFile:sync.log",
                 "/ExportAction:ConnectionsCsv", "/ExportId:" + id.ToString("B"), "/ExportStartDate:2015-01-01", "/ExportOutputFile:export.csv",
-                "/ImportAction:ConnectionsCsv", "/ImportId:" + id, "/ImportSourceFile:in.csv", "/ImportOutputFile:import.log",
+                "/ImportAction:ConnectionsCsv", "/ImportId:" + id, @"/ImportSourceFile:C:\data\in.csv", "/ImportOutputFile:import.log",
                 "-novideorecording", "/LoginIntegrated:false" }));
 
             Assert.Equal("CSV", args.SyncAction);
@@ -28,7 +28,8 @@ namespace CloudAdminCommon.Tests
             Assert.Equal("export.csv", args.ExportOutputFile);
             Assert.Equal("ConnectionsCsv", args.ImportAction);
             Assert.Equal(id, args.ImportId);
-            Assert.Equal("in.csv", args.ImportSourceFile);
+            // only the first colon splits switch and value
+            Assert.Equal(@"C:\data\in.csv", args.ImportSourceFile);
             Assert.Equal("import.log", args.ImportOutputFile);
             // a flag without a value is set, one with a value takes it
             Assert.True(args.NoVideoRecording);

@@ -175,6 +175,24 @@ namespace CloudAdminConsole.Tests
         }
 
         [Fact]
+        public void CommandLineImportCreatesTheConnectionsOfACsvAndSkipsABadRow()
+        {
+            OpenEnvironment();
+            IBaseItem root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections);
+            string csv = Path.Combine(m_Dir, "in.csv");
+            // semicolons, a header of column names; a row with another field count is bad
+            File.WriteAllLines(csv, new[] { "FolderName;ConnectionName;ConnectionDestination",
+                "Servers;web01;10.0.0.1", ";db01;10.0.0.2", "Servers;bad01" });
+
+            Assert.Equal(1, RunUnattended("/LoginSubmit", "/ImportAction:ConnectionsCsv", "/ImportId:" + root.ItemId, "/ImportSourceFile:" + csv));
+            List<IBaseItem> top = DataAccessor.BaseItemGetChilds(root.ItemId);
+            Assert.Equal(new[] { "Servers", "db01" }, top.Select(i => i.Text).OrderBy(t => t, StringComparer.Ordinal));
+            IBaseItem folder = top.Single(i => i.Text == "Servers");
+            Assert.Equal(BaseIds.NodeTypeIds.FolderConnections, folder.NodeTypeId);
+            Assert.Equal("web01", DataAccessor.BaseItemGetChilds(folder.ItemId).Single().Text);
+        }
+
+        [Fact]
         public void UnattendedStartIsRefusedAtTheLicenceCheck()
         {
             OnUi(RefusedAtTheLicenceCheck);
@@ -269,12 +287,11 @@ namespace CloudAdminConsole.Tests
                 AdvTree tree = (AdvTree)Field(form, "advTree1");
                 WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
                 Node connections = tree.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == root.ItemId);
+                // Ctrl+C and Ctrl+V as Mono delivers them: the key value keeps the modifiers
                 tree.SelectedNode = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == item.ItemId);
-                Call(form, "commandCopy_Executed", form, EventArgs.Empty);
+                Call(tree, "OnKeyDown", new KeyEventArgs(Keys.Control | Keys.C));
                 tree.SelectedNode = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == folder.ItemId);
-                Call(form, "advTree1_SelectionChanged", tree, EventArgs.Empty);
-                Assert.True(((Command)Field(form, "commandPaste")).Enabled);
-                Call(form, "commandPaste_Executed", form, EventArgs.Empty);
+                Call(tree, "OnKeyDown", new KeyEventArgs(Keys.Control | Keys.V));
 
                 IBaseItem copy = DataAccessor.BaseItemGetChilds(folder.ItemId).Single();
                 Assert.Equal("db01", copy.Text);

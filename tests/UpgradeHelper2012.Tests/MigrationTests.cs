@@ -121,11 +121,32 @@ namespace UpgradeHelper2012.Tests
             return (T)SerializerFunctions.GetObjectFromXmlString(typeof(T), DataAccessor.PropertiesGet(itemId, Guid.Empty, propertiesId));
         }
 
+        /// <summary>
+        /// Answers each password dialog that opens with the password, and closes each message box.
+        /// </summary>
+        private static System.Windows.Forms.Timer AnswerPasswordDialogs(string password)
+        {
+            System.Windows.Forms.Timer timer = new System.Windows.Forms.Timer { Interval = 50 };
+            timer.Tick += delegate
+            {
+                foreach (Form dialog in Application.OpenForms.Cast<Form>().Where(f => f is CommonHelper.Dialogs.PasswordDialog || f.GetType().Name == "MessageBoxForm").ToList())
+                {
+                    foreach (TextBox box in dialog.Controls.OfType<TextBox>())
+                        box.Text = password;
+                    dialog.DialogResult = DialogResult.OK;
+                }
+            };
+            timer.Start();
+            return timer;
+        }
+
         [Fact]
         public void SettingsFileMigratesIntoNewFileEnvironment()
         {
-            string oldFile = Path.Combine(m_Dir, "settings.xml");
-            OldSettings().Save(oldFile);
+            // the settings file as the 2012 program exported it, encrypted with a password
+            string oldFile = Path.Combine(m_Dir, "settings.clo");
+            using (AnswerPasswordDialogs("pa55"))
+                Assert.Equal(OldClasses.SPResult.Ok, OldClasses.CryptoHelper.EncryptWithPassword(OldSettings(), oldFile));
             EnvironmentAccessor.StartCustomEnvironment(Path.Combine(m_Dir, "new.roCCenv"), EnvironmentTypes.XML, "Null");
             Assert.True(DataAccessor.Initialize());
             DataAccessor.SetUserIdByName("tester");
@@ -135,8 +156,14 @@ namespace UpgradeHelper2012.Tests
                 ((RadioButton)wizard.Controls.Find("radioButtonFromFile", true)[0]).Checked = true;
                 Wizard pages = (Wizard)wizard.Controls.Find("wizardMigration", true)[0];
                 pages.NavigateNext();
-                wizard.Controls.Find("textBoxFile", true)[0].Text = oldFile;
-                pages.NavigateNext();
+                Control file = wizard.Controls.Find("textBoxFile", true)[0];
+                file.Text = oldFile;
+                // another password keeps the wizard on the file page; the file's own opens it
+                using (AnswerPasswordDialogs("other"))
+                    pages.NavigateNext();
+                Assert.True(pages.SelectedPage.Contains(file));
+                using (AnswerPasswordDialogs("pa55"))
+                    pages.NavigateNext();
                 ListView progress = (ListView)wizard.Controls.Find("listViewProgress", true)[0];
                 Assert.Equal(string.Empty, wizard.Controls.Find("textBoxErrors", true)[0].Text);
                 Assert.Equal(12, progress.Items.Count);
