@@ -319,5 +319,109 @@ namespace CloudAdminConsole.Tests
                 form.Close();
             }
         }
+
+        [Fact]
+        public void HelpReleaseNotesOpensTheShippedPageInATab()
+        {
+            OnUi(ReleaseNotes);
+        }
+
+        private void ReleaseNotes()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                ((ToolStripItem)Field(Field(form, "buttonItemReleaseNotes"), "View")).PerformClick();
+
+                CloudAdminCommon.Interfaces.IConnectionDocument tab = ConnectionManagerAccessor.ConnectionManager.GetOpenedConnections(ConnectionManager.ID_FOR_INTERNAL_WEBLINKS).Single();
+                Gecko.GeckoWebBrowser browser = ((Control)tab.ClientControl).Controls.OfType<Gecko.GeckoWebBrowser>().Single();
+                WaitFor(() => browser.DocumentTitle != null);
+                // the page in ReleaseNotes beside the program (here the test runner stands in the program's place)
+                Assert.Equal(new Uri(Path.Combine(Application.StartupPath, "ReleaseNotes", "Console_Release_Notes")), browser.Url);
+                Assert.Contains("<title>Release Notes</title>", File.ReadAllText(Path.Combine(Path.GetDirectoryName(typeof(MainForm).Assembly.Location), "ReleaseNotes", "Console_Release_Notes")));
+                ConnectionManagerAccessor.ConnectionManager.DisconnectAll(false);
+                form.Close();
+            }
+        }
+
+        [Fact]
+        public void TrayIconMenuOpensAConnection()
+        {
+            OnUi(TrayMenuConnects);
+        }
+
+        private void TrayMenuConnects()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            string page = Path.Combine(m_Dir, "status.html");
+            File.WriteAllText(page, "<html><head><title>Server status</title></head><body>All services run.</body></html>");
+            BaseItem item = NewItem(DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId, BaseIds.NodeTypeIds.Connection, "web01");
+            DataAccessor.PropertiesSet(new PropertiesItemData { ItemId = item.ItemId, PropertiesId = BaseIds.NodeRolePropertyIds.ConnectionProperties, XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(
+                typeof(CloudAdminCommon.DataObjects.ConnectionProperties), new CloudAdminCommon.DataObjects.ConnectionProperties { Protocol = ConnectionProtocols.HTTP, Destination = page }) });
+
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                // a right click on the tray icon opens its menu, built on opening
+                ContextMenuStrip menu = ((NotifyIcon)Field(form, "notifyIcon1")).ContextMenuStrip;
+                menu.Show(form, System.Drawing.Point.Empty);
+                ((ToolStripMenuItem)Field(form, "toolStripMenuItemConnections")).DropDownItems.Cast<ToolStripItem>().Single(i => i.Text == "web01").PerformClick();
+                menu.Close();
+
+                CloudAdminCommon.Interfaces.IConnectionDocument tab = ConnectionManagerAccessor.ConnectionManager.GetOpenedConnections(item.ItemId).Single();
+                Gecko.GeckoWebBrowser browser = ((Control)tab.ClientControl).Controls.OfType<Gecko.GeckoWebBrowser>().Single();
+                WaitFor(() => browser.DocumentTitle == "Server status");
+                ConnectionManagerAccessor.ConnectionManager.DisconnectAll(false);
+                form.Close();
+            }
+        }
+
+        [Fact]
+        public void ScreenshotAndVideoOfAConnectionTabAreSaved()
+        {
+            OnUi(ScreenshotAndVideo);
+        }
+
+        private void ScreenshotAndVideo()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            string page = Path.Combine(m_Dir, "status.html");
+            File.WriteAllText(page, "<html><head><title>Server status</title></head><body>All services run.</body></html>");
+            BaseItem item = NewItem(DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId, BaseIds.NodeTypeIds.Connection, "web01");
+            DataAccessor.PropertiesSet(new PropertiesItemData { ItemId = item.ItemId, PropertiesId = BaseIds.NodeRolePropertyIds.ConnectionProperties, XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(
+                typeof(CloudAdminCommon.DataObjects.ConnectionProperties), new CloudAdminCommon.DataObjects.ConnectionProperties { Protocol = ConnectionProtocols.HTTP, Destination = page }) });
+
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                ConnectionManagerAccessor.ConnectionManager.Connect(item.ItemId);
+                object tab = ConnectionManagerAccessor.ConnectionManager.GetOpenedConnections(item.ItemId).Single();
+
+                // the tab's screenshot button, its save dialog confirmed
+                WhenShown("ScreenshotVideoSaveDialog", f => ((Button)Field(f, "buttonXOk")).PerformClick());
+                ((ToolStripItem)Field(tab, "btnScreenshot")).PerformClick();
+                Assert.Single(Directory.GetFiles(Path.Combine(m_Dir, "screens"), "screen_web01_*.png"));
+
+                // a recording of a few frames, stopped, is encoded into a video
+                ToolStripItem record = (ToolStripItem)Field(tab, "btnRecord");
+                record.PerformClick();
+                ScreenRecorder recorder = (ScreenRecorder)Field(tab, "m_screenRecorder");
+                WaitFor(() => (int)Field(recorder, "m_FrameCount") >= 3);
+                record.PerformClick();
+                WaitFor(() => recorder.Status == ScreenRecorder.ScreenRecordingStatus.RecordingFinished || recorder.Status == ScreenRecorder.ScreenRecordingStatus.RecordingFailed);
+                Assert.Equal(ScreenRecorder.ScreenRecordingStatus.RecordingFinished, recorder.Status);
+                Assert.True(new FileInfo(Directory.GetFiles(Path.Combine(m_Dir, "videos"), "video_web01_*.wmv").Single()).Length > 0);
+                ((Button)Field(Application.OpenForms.Cast<Form>().Single(f => f.GetType().Name == "ScreenshotVideoSaveDialog"), "buttonXOk")).PerformClick();
+                ConnectionManagerAccessor.ConnectionManager.DisconnectAll(false);
+                form.Close();
+            }
+        }
     }
 }
