@@ -414,13 +414,8 @@ namespace CloudAdminConsole.Tests
             }
         }
 
-        [Fact]
-        public void TrayIconMenuOpensAConnection()
-        {
-            OnUi(TrayMenuConnects);
-        }
-
-        private void TrayMenuConnects()
+        /// <summary>Opens the environment with its plug-ins and stores a web connection web01 to a local page titled "Server status".</summary>
+        private BaseItem NewWebConnection()
         {
             OpenEnvironment();
             PlugInAccessor.Initialize();
@@ -429,6 +424,18 @@ namespace CloudAdminConsole.Tests
             BaseItem item = NewItem(DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId, BaseIds.NodeTypeIds.Connection, "web01");
             DataAccessor.PropertiesSet(new PropertiesItemData { ItemId = item.ItemId, PropertiesId = BaseIds.NodeRolePropertyIds.ConnectionProperties, XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(
                 typeof(CloudAdminCommon.DataObjects.ConnectionProperties), new CloudAdminCommon.DataObjects.ConnectionProperties { Protocol = ConnectionProtocols.HTTP, Destination = page }) });
+            return item;
+        }
+
+        [Fact]
+        public void TrayIconMenuOpensAConnection()
+        {
+            OnUi(TrayMenuConnects);
+        }
+
+        private void TrayMenuConnects()
+        {
+            BaseItem item = NewWebConnection();
 
             using (MainForm form = new MainForm())
             {
@@ -456,13 +463,7 @@ namespace CloudAdminConsole.Tests
 
         private void ScreenshotAndVideo()
         {
-            OpenEnvironment();
-            PlugInAccessor.Initialize();
-            string page = Path.Combine(m_Dir, "status.html");
-            File.WriteAllText(page, "<html><head><title>Server status</title></head><body>All services run.</body></html>");
-            BaseItem item = NewItem(DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId, BaseIds.NodeTypeIds.Connection, "web01");
-            DataAccessor.PropertiesSet(new PropertiesItemData { ItemId = item.ItemId, PropertiesId = BaseIds.NodeRolePropertyIds.ConnectionProperties, XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(
-                typeof(CloudAdminCommon.DataObjects.ConnectionProperties), new CloudAdminCommon.DataObjects.ConnectionProperties { Protocol = ConnectionProtocols.HTTP, Destination = page }) });
+            BaseItem item = NewWebConnection();
 
             using (MainForm form = new MainForm())
             {
