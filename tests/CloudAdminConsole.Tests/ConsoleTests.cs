@@ -319,5 +319,94 @@ namespace CloudAdminConsole.Tests
                 form.Close();
             }
         }
+
+        [Fact]
+        public void EnvironmentPasswordProtectionEncryptsTheFileWhichThenOpensOnlyWithThatPassword()
+        {
+            OnUi(EnvironmentPasswordProtection);
+        }
+
+        private void EnvironmentPasswordProtection()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            IBaseItem root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections);
+            NewItem(root.ItemId, BaseIds.NodeTypeIds.Connection, "db01");
+            // the change ends in Application.Restart, which is refused where no entry assembly is set (the runner's test domain)
+            Assert.Null(Assembly.GetEntryAssembly());
+
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                // Environment > Protection mode > Environment password: confirm, then give the new password twice
+                WhenShown("TaskDialogForm", f => f.AcceptButton.PerformClick());
+                WhenShown("DialogChangePwd", f =>
+                {
+                    ((TextBox)Field(f, "m_Password")).Text = "secret";
+                    ((TextBox)Field(f, "m_Confirm")).Text = "secret";
+                    f.AcceptButton.PerformClick();
+                });
+                Call(form, "buttonItemProtModeEnvironmentPwd_Click", Field(form, "buttonItemProtModeEnvironmentPwd"), EventArgs.Empty);
+                Assert.True(((ButtonItem)Field(form, "buttonItemProtModeEnvironmentPwd")).Checked);
+                form.Close();
+            }
+
+            Assert.DoesNotContain("db01", File.ReadAllText(m_File));
+            // read as a plain file it asks for the password, and without one it does not open
+            EnvironmentAccessor.StartCustomEnvironment(m_File, EnvironmentTypes.XML, "Null");
+            WhenShown("PasswordDialog", f => f.CancelButton.PerformClick());
+            Assert.False(DataAccessor.Initialize());
+            // as /SettingsFile opens it: the file tells its protection, the login dialog's password unlocks it
+            EnvironmentAccessor.StartCustomEnvironment(m_File, EnvironmentTypes.XML, string.Empty);
+            Assert.Equal(EnvironmentProtectionTypes.EnvironmentPassword, EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection);
+            Assert.True(DataAccessor.Initialize());
+            Assert.False(DataAccessor.InitializeWithPassword("wrong"));
+            Assert.False(DataAccessor.PwdReadError);
+            Assert.True(DataAccessor.InitializeWithPassword("secret"));
+            Assert.Equal(DialogResult.OK, CloudAdminCommon.User.UserLogin.Login(null, EnvironmentProtectionTypes.EnvironmentPassword, string.Empty, "secret", false, 0, null, null, false));
+            Assert.Contains(DataAccessor.BaseItemGetChilds(DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId), i => i.Text == "db01");
+        }
+
+        [Fact]
+        public void LayoutSavedOnCloseComesBackAndResetLayoutRestoresTheDefault()
+        {
+            OnUi(LayoutComesBack);
+        }
+
+        private void LayoutComesBack()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            // Reset layout ends in Application.Restart, which is refused where no entry assembly is set (the runner's test domain)
+            Assert.Null(Assembly.GetEntryAssembly());
+            for (int start = 0; start < 3; start++)
+                using (MainForm form = new MainForm())
+                {
+                    form.Show();
+                    WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                    TD.SandDock.DockControl messages = (TD.SandDock.DockControl)Field(form, "dockWinMessages");
+                    Bar administration = (Bar)Field(form, "barAdministration");
+                    // the default: navigation on the left, no messages window, every toolbar shown
+                    bool changed = start == 1;
+                    Assert.Equal(changed, messages != null && messages.IsOpen);
+                    Assert.Equal(!changed, administration.Visible);
+                    Assert.True(((TD.SandDock.DockControl)Field(form, "dockWinNavigation")).IsOpen);
+                    if (start == 0)
+                    {
+                        // View > Messages docks the messages window; the administration toolbar is hidden
+                        Call(form, "commandMessagesWindow_Executed", form, EventArgs.Empty);
+                        administration.Visible = false;
+                    }
+                    else if (start == 1)
+                    {
+                        Assert.Equal(TD.SandDock.DockSituation.Docked, messages.DockSituation);
+                        // Tools > Reset layout, confirmed
+                        WhenShown("TaskDialogForm", f => f.AcceptButton.PerformClick());
+                        Call(form, "buttonItemResetLayout_Click", Field(form, "buttonItemResetLayout"), EventArgs.Empty);
+                    }
+                    form.Close();
+                }
+        }
     }
 }
