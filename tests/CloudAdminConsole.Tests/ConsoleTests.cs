@@ -81,6 +81,12 @@ namespace CloudAdminConsole.Tests
             owner.GetType().GetMethod(name, Any).Invoke(owner, args);
         }
 
+        /// <summary>Clicks a menu or toolbar item of the main window as the user does.</summary>
+        private static void ClickItem(MainForm form, string name)
+        {
+            ((ToolStripItem)Field(Field(form, name), "View")).PerformClick();
+        }
+
         private static readonly System.Collections.Concurrent.BlockingCollection<Action> m_Ui = new System.Collections.Concurrent.BlockingCollection<Action>();
 
         /// <summary>Runs the body on the one STA thread that every window of these tests lives on.</summary>
@@ -294,7 +300,7 @@ namespace CloudAdminConsole.Tests
                 // the sort check box off on the folder's General page
                 tree.SelectedNode = servers;
                 WhenShown("CustomPropertiesDialog", f => { ((CheckBox)f.Controls.Find("Sort", true)[0]).Checked = false; f.AcceptButton.PerformClick(); });
-                Call(form, "commandProperties_Executed", form, EventArgs.Empty);
+                ClickItem(form, "buttonItemProperties");
                 servers = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == folder.ItemId);
                 // a down twice with Ctrl+Plus and up once with Ctrl+Minus: b, a, c
                 tree.SelectedNode = servers.Nodes.Cast<Node>().Single(n => n.Text == "a");
@@ -401,7 +407,7 @@ namespace CloudAdminConsole.Tests
             {
                 form.Show();
                 WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
-                ((ToolStripItem)Field(Field(form, "buttonItemReleaseNotes"), "View")).PerformClick();
+                ClickItem(form, "buttonItemReleaseNotes");
 
                 CloudAdminCommon.Interfaces.IConnectionDocument tab = ConnectionManagerAccessor.ConnectionManager.GetOpenedConnections(ConnectionManager.ID_FOR_INTERNAL_WEBLINKS).Single();
                 Gecko.GeckoWebBrowser browser = ((Control)tab.ClientControl).Controls.OfType<Gecko.GeckoWebBrowser>().Single();
@@ -490,6 +496,95 @@ namespace CloudAdminConsole.Tests
                 ConnectionManagerAccessor.ConnectionManager.DisconnectAll(false);
                 form.Close();
             }
+        }
+
+        [Fact]
+        public void EnvironmentPasswordProtectionEncryptsTheFileWhichThenOpensOnlyWithThatPassword()
+        {
+            OnUi(EnvironmentPasswordProtection);
+        }
+
+        private void EnvironmentPasswordProtection()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            IBaseItem root = DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections);
+            NewItem(root.ItemId, BaseIds.NodeTypeIds.Connection, "db01");
+            // the change ends in Application.Restart, which is refused where no entry assembly is set (the runner's test domain)
+            Assert.Null(Assembly.GetEntryAssembly());
+
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                // Environment > Protection mode > Environment password: confirm, then give the new password twice
+                WhenShown("TaskDialogForm", f => f.AcceptButton.PerformClick());
+                WhenShown("DialogChangePwd", f =>
+                {
+                    ((TextBox)Field(f, "m_Password")).Text = "secret";
+                    ((TextBox)Field(f, "m_Confirm")).Text = "secret";
+                    f.AcceptButton.PerformClick();
+                });
+                ClickItem(form, "buttonItemProtModeEnvironmentPwd");
+                Assert.True(((ButtonItem)Field(form, "buttonItemProtModeEnvironmentPwd")).Checked);
+                form.Close();
+            }
+
+            Assert.DoesNotContain("db01", File.ReadAllText(m_File));
+            // read as a plain file it asks for the password, and without one it does not open
+            EnvironmentAccessor.StartCustomEnvironment(m_File, EnvironmentTypes.XML, "Null");
+            WhenShown("PasswordDialog", f => f.CancelButton.PerformClick());
+            Assert.False(DataAccessor.Initialize());
+            // as /SettingsFile opens it: the file tells its protection, the login dialog's password unlocks it
+            EnvironmentAccessor.StartCustomEnvironment(m_File, EnvironmentTypes.XML, string.Empty);
+            Assert.Equal(EnvironmentProtectionTypes.EnvironmentPassword, EnvironmentAccessor.CurrentEnvironment.EnvironmentProtection);
+            Assert.True(DataAccessor.Initialize());
+            Assert.False(DataAccessor.InitializeWithPassword("wrong"));
+            Assert.False(DataAccessor.PwdReadError);
+            Assert.True(DataAccessor.InitializeWithPassword("secret"));
+            Assert.Equal(DialogResult.OK, CloudAdminCommon.User.UserLogin.Login(null, EnvironmentProtectionTypes.EnvironmentPassword, string.Empty, "secret", false, 0, null, null, false));
+            Assert.Contains(DataAccessor.BaseItemGetChilds(DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId), i => i.Text == "db01");
+        }
+
+        [Fact]
+        public void LayoutSavedOnCloseComesBackAndResetLayoutRestoresTheDefault()
+        {
+            OnUi(LayoutComesBack);
+        }
+
+        private void LayoutComesBack()
+        {
+            OpenEnvironment();
+            PlugInAccessor.Initialize();
+            // Reset layout ends in Application.Restart, which is refused where no entry assembly is set (the runner's test domain)
+            Assert.Null(Assembly.GetEntryAssembly());
+            for (int start = 0; start < 3; start++)
+                using (MainForm form = new MainForm())
+                {
+                    form.Show();
+                    WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                    TD.SandDock.DockControl messages = (TD.SandDock.DockControl)Field(form, "dockWinMessages");
+                    Bar administration = (Bar)Field(form, "barAdministration");
+                    // the default: navigation on the left, no messages window, every toolbar shown
+                    bool changed = start == 1;
+                    Assert.Equal(changed, messages != null && messages.IsOpen);
+                    Assert.Equal(!changed, administration.Visible);
+                    Assert.True(((TD.SandDock.DockControl)Field(form, "dockWinNavigation")).IsOpen);
+                    if (start == 0)
+                    {
+                        // View > Messages docks the messages window; the administration toolbar is hidden
+                        ClickItem(form, "buttonItemWindowMessages");
+                        administration.Visible = false;
+                    }
+                    else if (start == 1)
+                    {
+                        Assert.Equal(TD.SandDock.DockSituation.Docked, messages.DockSituation);
+                        // Tools > Reset layout, confirmed
+                        WhenShown("TaskDialogForm", f => f.AcceptButton.PerformClick());
+                        ClickItem(form, "buttonItemResetLayout");
+                    }
+                    form.Close();
+                }
         }
     }
 }
