@@ -305,14 +305,14 @@ namespace CloudAdminConsole.Tests
                 // a down twice with Ctrl+Plus and up once with Ctrl+Minus: b, a, c
                 tree.SelectedNode = servers.Nodes.Cast<Node>().Single(n => n.Text == "a");
                 foreach (Keys key in new[] { Keys.Oemplus, Keys.Oemplus, Keys.OemMinus })
-                    Call(form, "advTree1_KeyDown", tree, new KeyEventArgs(Keys.Control | key));
+                    Call(tree, "OnKeyDown", new KeyEventArgs(Keys.Control | key));
                 // b, then a, copied with Ctrl+C and pasted with Ctrl+V into the folder that sorts
                 foreach (string name in new[] { "b", "a" })
                 {
                     tree.SelectedNode = servers.Nodes.Cast<Node>().Single(n => n.Text == name);
-                    Call(form, "advTree1_KeyDown", tree, new KeyEventArgs(Keys.Control | Keys.C));
+                    Call(tree, "OnKeyDown", new KeyEventArgs(Keys.Control | Keys.C));
                     tree.SelectedNode = connections.Nodes.Cast<Node>().Single(n => (Guid)n.Tag == sorted.ItemId);
-                    Call(form, "advTree1_KeyDown", tree, new KeyEventArgs(Keys.Control | Keys.V));
+                    Call(tree, "OnKeyDown", new KeyEventArgs(Keys.Control | Keys.V));
                 }
                 Assert.Equal(new[] { "a", "b" }, tree.SelectedNode.Nodes.Cast<Node>().Select(n => n.Text));
                 form.Close();

@@ -24,10 +24,11 @@ namespace CloudAdminUI.Dialogs
 
 		public WizardForm()
 		{
+			ClientSize = new Size(528, 420);
 			labelTitle = new Label { Dock = DockStyle.Top, Height = 22, Font = new Font(Font, FontStyle.Bold), Padding = new Padding(8, 6, 0, 0) };
 			labelDescription = new Label { Dock = DockStyle.Top, Height = 34, Padding = new Padding(16, 2, 8, 0) };
 			panelPages = new Panel { Dock = DockStyle.Fill, Padding = new Padding(12) };
-			Panel panelButtons = new Panel { Dock = DockStyle.Bottom, Size = new Size(528, 40) };
+			Panel panelButtons = new Panel { Dock = DockStyle.Bottom, Size = new Size(ClientSize.Width, 40) };
 			buttonBack = new Button { Text = "< Back", Size = new Size(80, 23), Location = new Point(262, 8), Anchor = AnchorStyles.Right | AnchorStyles.Bottom };
 			buttonNext = new Button { Text = "Next >", Size = new Size(80, 23), Location = new Point(346, 8), Anchor = AnchorStyles.Right | AnchorStyles.Bottom };
 			buttonCancel = new Button { Text = "Cancel", Size = new Size(80, 23), Location = new Point(440, 8), Anchor = AnchorStyles.Right | AnchorStyles.Bottom, DialogResult = DialogResult.Cancel };
@@ -38,7 +39,6 @@ namespace CloudAdminUI.Dialogs
 			Controls.Add(panelButtons);
 			Controls.Add(labelDescription);
 			Controls.Add(labelTitle);
-			ClientSize = new Size(528, 420);
 			FormBorderStyle = FormBorderStyle.FixedDialog;
 			MaximizeBox = MinimizeBox = ShowInTaskbar = false;
 			StartPosition = FormStartPosition.CenterParent;
