@@ -53,11 +53,11 @@ namespace CloudAdminUI.Tests
             return item;
         }
 
-        private static IBaseItem AddConnection(Guid parentId, string name, string destination)
+        private static IBaseItem AddConnection(Guid parentId, string name, string destination, ConnectionProtocols protocol = ConnectionProtocols.VNC)
         {
             IBaseItem item = AddItem(parentId, NodeTypeIds.Connection, name);
             DataAccessor.PropertiesSet(new PropertiesItemData { ItemId = item.ItemId, PropertiesId = CloudAdminAPI.BaseIds.NodeRolePropertyIds.ConnectionProperties,
-                XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(ConnectionProperties), new ConnectionProperties { Destination = destination, Protocol = ConnectionProtocols.VNC }) });
+                XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(ConnectionProperties), new ConnectionProperties { Destination = destination, Protocol = protocol }) });
             return item;
         }
 
@@ -254,9 +254,12 @@ namespace CloudAdminUI.Tests
         }
 
         [Fact]
-        public void CsvExportThenImportRoundTripsTwoConnections()
+        public void CsvExportThenImportRoundTripsTwoConnectionsWithThePortOfTheirPlugIn()
         {
-            AddConnection(ConnectionsRoot.ItemId, "web01", "web01.lab");
+            PlugInAccessor.LoadPlugIns(AppDomain.CurrentDomain.BaseDirectory, new List<string> { "CloudAdminCommon.dll", "PlugInRDP.dll" });
+            IBaseItem rdp = AddConnection(ConnectionsRoot.ItemId, "web01", "web01.lab", ConnectionProtocols.RDP);
+            DataAccessor.PropertiesSet(new PropertiesItemData { ItemId = rdp.ItemId, PropertiesId = CloudAdminAPI.BaseIds.NodeRolePropertyIds.RDP_Connection,
+                XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(PlugInRDP.DataObjects.RDPConnectionProperties), new PlugInRDP.DataObjects.RDPConnectionProperties { Port = 3390 }) });
             AddConnection(ConnectionsRoot.ItemId, "db01", "10.0.0.5");
             IBaseItem target = AddItem(ConnectionsRoot.ItemId, NodeTypeIds.FolderConnections, "Imported");
             string file = Path.Combine(m_Env.Dir, "connections.csv");
@@ -274,6 +277,9 @@ namespace CloudAdminUI.Tests
                 Ui.Answer(DialogResult.OK, export);
                 next.PerformClick();
                 Assert.Equal(DialogResult.OK, export.DialogResult);
+                string[][] rows = File.ReadAllLines(file).Select(line => line.Split(';')).ToArray();
+                int port = Array.IndexOf(rows[0], CsvColumns.ConnectionPort), name = Array.IndexOf(rows[0], CsvColumns.ConnectionName);
+                Assert.Equal(new[] { "web01=3390", "db01=" }, rows.Skip(1).Select(row => row[name] + "=" + row[port]).OrderByDescending(row => row).ToArray());
 
                 ImportWizard import = new ImportWizard();
                 import.Show();
@@ -298,7 +304,8 @@ namespace CloudAdminUI.Tests
             Assert.Equal(new[] { "db01", "web01" }, imported.ConvertAll(item => item.Text).ToArray());
             ConnectionParameter web = StandardItemHelper.GetConnection(imported[1].ItemId);
             Assert.Equal("web01.lab", web.ConnectionProperties.Destination);
-            Assert.Equal(ConnectionProtocols.VNC, web.Protocol);
+            Assert.Equal(ConnectionProtocols.RDP, web.Protocol);
+            Assert.Equal(3390, ((PlugInRDP.DataObjects.RDPConnectionProperties)PropertiesHelper.GetPropertyObjectFromList(web.Properties, typeof(PlugInRDP.DataObjects.RDPConnectionProperties))).Port);
         }
 
         private static ConnectionParameter ImportedConnection(string name)

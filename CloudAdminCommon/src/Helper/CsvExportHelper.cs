@@ -64,6 +64,7 @@ namespace CloudAdminCommon.Helper
             if (Is(column, CsvColumns.ConnectionMACAddress)) return props.MacAddress ?? string.Empty;
             if (Is(column, CsvColumns.ConnectionUrl)) return props.Url ?? string.Empty;
             if (Is(column, CsvColumns.ConnectionProtocol)) return props.Protocol.ToString();
+            if (Is(column, CsvColumns.ConnectionPort)) return PlugInAccessor.GetPort(props.Protocol, DataAccessor.PropertiesItemGet(item.ItemId, BaseIds.NodeTypeIds.Connection));
             if (folder != null)
             {
                 if (Is(column, CsvColumns.FolderId)) return folder.ItemId.ToString();
