@@ -92,10 +92,9 @@ namespace UpgradeHelper2012.OldClasses
                         {
                             return false;
                         }
-                        // Password is a byte array, and Equals on an array compares references.
-                        // Two instances holding separate arrays with equal bytes therefore compare
-                        // unequal.
-                        if (!obj2.Equals(obj3))
+                        // Password is a byte array, and Equals on an array compares references,
+                        // so byte arrays are compared element by element.
+                        if ((obj2 is byte[] && obj3 is byte[]) ? !BytesEqual((byte[]) obj2, (byte[]) obj3) : !obj2.Equals(obj3))
                         {
                             return false;
                         }
@@ -108,6 +107,22 @@ namespace UpgradeHelper2012.OldClasses
         public override int GetHashCode()
         {
             return base.GetHashCode();
+        }
+
+        private static bool BytesEqual(byte[] a, byte[] b)
+        {
+            if (a.Length != b.Length)
+            {
+                return false;
+            }
+            for (int i = 0; i < a.Length; i++)
+            {
+                if (a[i] != b[i])
+                {
+                    return false;
+                }
+            }
+            return true;
         }
 
         public string DisplayName
