@@ -296,7 +296,7 @@ namespace UpgradeHelper2012.OldClasses
 
         /// <summary>
         /// Returns null on any failure, including a null connectionString. Keys are matched after
-        /// upper-casing but without trimming, so "Server =x" is not recognised.
+        /// trimming and upper-casing, so "Server =x" is recognised.
         /// </summary>
         public static EnvironmentParams GetConnectionProperties(string connectionString)
         {
@@ -316,13 +316,14 @@ namespace UpgradeHelper2012.OldClasses
                     strSub = str.Split(new char[] { '=' }, 2);
                     if (strSub.Length == 2)
                     {
-                        switch (strSub[0].ToUpper())
+                        switch (strSub[0].Trim().ToUpper())
                         {
                             case "SERVER":
                                 envParam.SQLServer = strSub[1];
                                 break;
                             case "UID":
                             case "USERID":
+                            case "USER ID":
                                 envParam.User = strSub[1];
                                 break;
                             case "PWD":
