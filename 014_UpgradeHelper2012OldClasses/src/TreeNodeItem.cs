@@ -172,13 +172,12 @@ namespace UpgradeHelper2012.OldClasses
             return false;
         }
         /// <summary>
-        /// The hash comes from object identity and not from Id and ObjectType, so two items that
-        /// compare equal can still hash differently. Hash-based collections such as Dictionary or
-        /// HashSet will then not treat them as the same key.
+        /// The hash comes from Id and ObjectType, so two items that compare equal hash the same.
+        /// Hash-based collections such as Dictionary or HashSet then treat them as the same key.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return unchecked(m_Id * 397) ^ m_ObjectType.GetHashCode();
         }
 
         public TreeNodeItem()
