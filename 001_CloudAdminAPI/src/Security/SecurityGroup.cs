@@ -79,7 +79,7 @@ namespace CloudAdminAPI.Security
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return m_GroupId.GetHashCode();
         }
 
         #region IComparable Members
