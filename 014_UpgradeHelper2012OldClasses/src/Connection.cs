@@ -53,7 +53,7 @@ namespace UpgradeHelper2012.OldClasses
                 { 
                     // Keys are matched without regard to case. The key keeps its original spelling
                     // in the output, and only the value is replaced.
-                    switch(items[0].ToUpper())
+                    switch(items[0].Trim().ToUpper())
                     {
                         case "SERVER":
                             items[1] = server;
@@ -61,6 +61,7 @@ namespace UpgradeHelper2012.OldClasses
                             break;
                         case "UID":
                         case "USERID":
+                        case "USER ID":
                             items[1] = user;
                             userIdFound = true;
                             break;
@@ -212,7 +213,7 @@ namespace UpgradeHelper2012.OldClasses
                 string[] items = connectionItem.Split(new char[] { '=' }, 2);
                 if (items.Length == 2)
                 {
-                    switch (items[0].ToUpper())
+                    switch (items[0].Trim().ToUpper())
                     {
                         case "PWD":
                         case "PASSWORD":

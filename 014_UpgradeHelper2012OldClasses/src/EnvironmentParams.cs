@@ -178,13 +178,14 @@ namespace UpgradeHelper2012.OldClasses
                 string[] prop = item.Split(new char[] { '=' }, 2);
                 if (prop.Length == 2)
                 {
-                    switch (prop[0].ToUpper())
+                    switch (prop[0].Trim().ToUpper())
                     {
                         case "SERVER":
                             SQLServer = prop[1];
                             break;
                         case "UID":
                         case "USERID":
+                        case "USER ID":
                             User = prop[1];
                             break;
                         case "PWD":

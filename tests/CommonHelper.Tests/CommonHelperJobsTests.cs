@@ -21,6 +21,7 @@ namespace CommonHelper.Tests
             Assert.StartsWith("Data Source=db01;Initial Catalog=env;User ID=sa;Password=", stored);
             Assert.Equal(plain, ConnectionHelper.DecryptConnectionString(stored));
             Assert.Equal("Data Source=db01;Initial Catalog=env;User ID=sa;;", ConnectionHelper.ConnectionStringWithoutPwd(plain));
+            Assert.Equal("Server=db01;", ConnectionHelper.ConnectionStringWithoutPwd("Server=db01; Password=p@ss"));
         }
 
         [Fact]

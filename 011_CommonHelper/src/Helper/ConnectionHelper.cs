@@ -38,7 +38,7 @@ namespace CommonHelper.Helper
 
                 if (Values.Length == 2)
                 {
-                    switch (Values[0].ToUpper())
+                    switch (Values[0].Trim().ToUpper())
                     {
                         case "SERVER":
                             Values[1] = server;
@@ -46,6 +46,7 @@ namespace CommonHelper.Helper
                             break;
                         case "UID":
                         case "USERID":
+                        case "USER ID":
                             Values[1] = user;
                             bUserFound = true;
                             break;
@@ -217,7 +218,7 @@ namespace CommonHelper.Helper
 
                 if (Values.Length == 2)
                 {
-                    switch (Values[0].ToUpper())
+                    switch (Values[0].Trim().ToUpper())
                     {
                         case "PWD":
                         case "PASSWORD":
