@@ -176,7 +176,7 @@ namespace CloudAdminConsole
                         ButtonItem subItem = new ButtonItem();
                         INodeType nodeSubType = NodeTypesAccessor.GetNodeType(nodeRelation.NodeTypeId);
                         subItem.Text = nodeSubType.Text;
-                        subItem.Image = (Image)ImagesAccessor.GetImage16(nodeSubType.ImageId);
+                        subItem.Image = ImagesAccessor.GetImage16(nodeSubType.ImageId);
                         subItem.Tag = nodeSubType;
                         subItem.Click += new EventHandler(menuItem_Click);
 

@@ -53,7 +53,7 @@ namespace CloudAdminConsole
                             // The usage object was marked NotUsed above, but the call passes null
                             // rather than that object, so the change to UsageType is not handed to
                             // the setter here.
-                            DataAccessor.PropertiesUsageSet((IPropertiesItemUsage)null);
+                            DataAccessor.PropertiesUsageSet(null);
                         }
                     }
                     else if (usage.PropertiesId == NodeRolePropertyIds.CredAssignment)
@@ -63,7 +63,7 @@ namespace CloudAdminConsole
                         {
                             // No access - delete property usage
                             usage.UsageType = PropertiesUsageTypes.Default;
-                            DataAccessor.PropertiesUsageSet((IPropertiesItemUsage)null);
+                            DataAccessor.PropertiesUsageSet(null);
                         }
                     }
                     else if (usage.PropertiesId == NodeRolePropertyIds.BaseSecurity)
@@ -73,14 +73,14 @@ namespace CloudAdminConsole
                         {
                             // No access - delete property usage
                             usage.UsageType = PropertiesUsageTypes.Default;
-                            DataAccessor.PropertiesUsageSet((IPropertiesItemUsage)null);
+                            DataAccessor.PropertiesUsageSet(null);
                         }
                     }
                     else if ((usage.UsageType == PropertiesUsageTypes.Personal) && (!DataAccessor.SecurityItemIsAllowedForIdent(item.ItemId, "_EditPer_")))
                     {
                         // No access - delete property usage
                         usage.UsageType = PropertiesUsageTypes.Default;
-                        DataAccessor.PropertiesUsageSet((IPropertiesItemUsage)null);
+                        DataAccessor.PropertiesUsageSet(null);
                     }
                 }
             }

@@ -825,7 +825,7 @@ namespace CloudAdminConsole
                 if (sandDockManager1.DocumentContainer != null)
                 {
                     // If no context menu is referenced, so no contextmenu is shown.
-                    sandDockManager1.DocumentContainer.ContextMenuStrip = (ContextMenuStrip)null;
+                    sandDockManager1.DocumentContainer.ContextMenuStrip = null;
                 }
             }
 
