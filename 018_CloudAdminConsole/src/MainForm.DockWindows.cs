@@ -36,11 +36,8 @@ namespace CloudAdminConsole
         {
             // Root items carry Guid.Empty as their id and never get a connected image, so
             // restoring one is skipped.
-            Guid itemId;
-
             // if not root item
-            itemId = Guid.Empty;
-            if (!itemId.Equals(connDoc.ConnectionParameter.BaseItem.ItemId))
+            if (!Guid.Empty.Equals(connDoc.ConnectionParameter.BaseItem.ItemId))
 
                 if (ConnectionManagerAccessor.ConnectionManager.GetOpenedConnections(connDoc.ConnectionParameter.BaseItem.ItemId).Count == 1)
                 {
@@ -60,12 +57,10 @@ namespace CloudAdminConsole
         /// <param name="connDoc">The connection-document</param>
         private void OnConnected(IConnectionDocument connDoc)
         {
-            Guid itemId;
             // if not root item and Do not show connected icon is not checked
-            itemId = System.Guid.Empty;
             // The root item (Guid.Empty) and the user setting to hide the connected icon both
             // suppress the tree marker. Going full screen below is decided separately from both.
-            if (!itemId.Equals(connDoc.ConnectionParameter.BaseItem.ItemId) &&
+            if (!Guid.Empty.Equals(connDoc.ConnectionParameter.BaseItem.ItemId) &&
                 !ConfigDataAccessor.ConnectionSettings.DoNotShowConnectedIconInTreeView)
             {
                 ChangeNodeImage(connDoc.ConnectionParameter.BaseItem.ItemId, ImageIds.Connection_Connected);

@@ -851,10 +851,9 @@ namespace CloudAdminConsole
                 // If the option is set, enable switch tree selection on tab selection
                 if (ConfigDataAccessor.ConnectionSettings.ClickOnTabSelectItemInTreeView)
                 {
-                    Guid emptyObjectId = Guid.Empty;
                     // An empty item id means the connection has no tree item, for example a quick
                     // connection, so no tree selection is attempted.
-                    if (!emptyObjectId.Equals(dockControl.ConnectionParameter.BaseItem.ItemId))
+                    if (!Guid.Empty.Equals(dockControl.ConnectionParameter.BaseItem.ItemId))
                     {
                         TreeHelper.SelectNodeById(advTree1, dockControl.ConnectionParameter.BaseItem.ItemId);
                     }
@@ -871,9 +870,8 @@ namespace CloudAdminConsole
                 // If the option is set, enable switch tree selection on tab selection
                 if (ConfigDataAccessor.ConnectionSettings.ClickOnTabSelectItemInTreeView)
                 {
-                    Guid emptyObjectId = Guid.Empty;
                     // Same rule as for connection tabs: an empty id has no tree node to select.
-                    if (!emptyObjectId.Equals(externalAppControl.ExternalAppParams.BaseItem.ItemId))
+                    if (!Guid.Empty.Equals(externalAppControl.ExternalAppParams.BaseItem.ItemId))
                     {
                         TreeHelper.SelectNodeById(advTree1, externalAppControl.ExternalAppParams.BaseItem.ItemId);
                     }

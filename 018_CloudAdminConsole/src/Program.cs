@@ -207,10 +207,9 @@ namespace CloudAdminConsole
                         DataAccessor.SecurityGroupGetAll();
                         DataAccessor.SecurityAssignmentsGroupItemGet(Guid.Empty, Guid.Empty);
                     }
-                    Guid id = Guid.Empty;
                     // An empty SyncId means no valid target was given; the reason is appended to
                     // the output file if one was named, and the job exits with -1.
-                    if (id.Equals(cmdArgs.SyncId))
+                    if (Guid.Empty.Equals(cmdArgs.SyncId))
                     {
                         if (!string.IsNullOrEmpty(cmdArgs.SyncOutputFile))
                             System.IO.File.AppendAllText(cmdArgs.SyncOutputFile, Properties.Resources.AutoSyncNoValidId);
