@@ -148,7 +148,7 @@ namespace CloudAdminConsole
             try
             {
                 // nie außerhalb des Trees draggen (aber copy)
-                Guid foo = (Guid)e.DragNode.Tag;
+                Guid draggedItemId = (Guid)e.DragNode.Tag;
             }
             catch (Exception)
             {
@@ -168,8 +168,8 @@ namespace CloudAdminConsole
             IBaseItem mouseOverItem = DataAccessor.BaseItemGet((Guid)m_LastNodeOver.Tag);
             INodeType mouseOverNodeType = NodeTypesAccessor.GetNodeType(mouseOverItem.NodeTypeId);
 
-            IBaseItem VisibleItem = DataAccessor.BaseItemGet((Guid)selectedNode.Tag);
-            INodeType selectedNodeType = NodeTypesAccessor.GetNodeType(VisibleItem.NodeTypeId);
+            IBaseItem selectedItem = DataAccessor.BaseItemGet((Guid)selectedNode.Tag);
+            INodeType selectedNodeType = NodeTypesAccessor.GetNodeType(selectedItem.NodeTypeId);
 
             // A favorites folder accepts only applications, connections, credentials and existing
             // favorite links. The Link effect shows that a link is created, not the item itself.
@@ -188,7 +188,7 @@ namespace CloudAdminConsole
             else
             {
                 // nicht ins private kopieren
-                if (mouseOverItem.Private && !VisibleItem.Private)
+                if (mouseOverItem.Private && !selectedItem.Private)
                     return;
 
                 // The dragged type must be listed as an allowed child type of the target. A public

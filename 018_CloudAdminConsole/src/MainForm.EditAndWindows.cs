@@ -215,19 +215,19 @@ namespace CloudAdminConsole
                 // the SelectedNodes collection while it is being enumerated.
                 List<Node> nodes = new List<Node>();
 
-                foreach (Node cBOItem in this.advTree1.SelectedNodes)
+                foreach (Node selectedNode in this.advTree1.SelectedNodes)
                 {
-                    nodes.Add(cBOItem);
+                    nodes.Add(selectedNode);
                 }
-                foreach (Node cBoItem in nodes)
+                foreach (Node node in nodes)
                 {
-                    if (cBoItem != null)
+                    if (node != null)
                     {
                         try
                         {
                             // A child may already be gone with its removed parent when both were
                             // selected, so a failure on one node does not stop the rest.
-                            cBoItem.Remove();
+                            node.Remove();
                         }
                         catch (System.Exception ex)
                         {
@@ -253,13 +253,13 @@ namespace CloudAdminConsole
         /// </summary>
         private List<Guid> AddDeleteItems(List<Guid> deleteList, NodeCollection nodes)
         {
-            foreach (Node cBOItem in nodes)
+            foreach (Node node in nodes)
             {
-                if (cBOItem.Nodes != null && cBOItem.Nodes.Count > 0)
+                if (node.Nodes != null && node.Nodes.Count > 0)
                 {
-                    AddDeleteItems(deleteList, cBOItem.Nodes);
+                    AddDeleteItems(deleteList, node.Nodes);
                 }
-                deleteList.Add((Guid)cBOItem.Tag);
+                deleteList.Add((Guid)node.Tag);
             }
             return deleteList;
         }
@@ -317,10 +317,10 @@ namespace CloudAdminConsole
 
         private void commandPaste_Executed(object sender, EventArgs e)
         {
-            IDataObject dota = System.Windows.Forms.Clipboard.GetDataObject();
+            IDataObject dataObject = System.Windows.Forms.Clipboard.GetDataObject();
             // Nothing happens unless the clipboard holds data of type NodesCopyData placed by cut
             // or copy.
-            if (dota == null || !dota.GetDataPresent(typeof(NodesCopyData)))
+            if (dataObject == null || !dataObject.GetDataPresent(typeof(NodesCopyData)))
             {
                 return;
             }
@@ -328,7 +328,7 @@ namespace CloudAdminConsole
             try
             {
                 // A payload that fails to deserialize is ignored without any message.
-                copyData = (NodesCopyData)dota.GetData(typeof(NodesCopyData));
+                copyData = (NodesCopyData)dataObject.GetData(typeof(NodesCopyData));
             }
             catch (System.Exception ee)
             {
