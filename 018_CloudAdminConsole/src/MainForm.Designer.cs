@@ -703,27 +703,27 @@ namespace CloudAdminConsole
         {
             add
             {
-                EventHandler handler = m_FirstEventHandler;
+                EventHandler handler = m_ApplicationActivated;
                 EventHandler current;
 
                 do
                 {
                     current = handler;
                     EventHandler update = (EventHandler)System.Delegate.Combine(current, value);
-                    handler = System.Threading.Interlocked.CompareExchange(ref m_FirstEventHandler, update, current);
+                    handler = System.Threading.Interlocked.CompareExchange(ref m_ApplicationActivated, update, current);
                 } while (handler != current);
             }
 
             remove
             {
-                EventHandler handler = m_FirstEventHandler;
+                EventHandler handler = m_ApplicationActivated;
                 EventHandler current;
 
                 do
                 {
                     current = handler;
                     EventHandler update = (EventHandler)System.Delegate.Remove(current, value);
-                    handler = System.Threading.Interlocked.CompareExchange(ref m_FirstEventHandler, update, current);
+                    handler = System.Threading.Interlocked.CompareExchange(ref m_ApplicationActivated, update, current);
                 } while (handler != current);
             }
         }
@@ -732,26 +732,26 @@ namespace CloudAdminConsole
         {
             add
             {
-                EventHandler handler = m_SecondEventHandler;
+                EventHandler handler = m_ApplicationDeactivated;
                 EventHandler current;
 
                 do
                 {
                     current = handler;
                     EventHandler update = (EventHandler)System.Delegate.Combine(current, value);
-                    handler = System.Threading.Interlocked.CompareExchange(ref m_SecondEventHandler, update, current);
+                    handler = System.Threading.Interlocked.CompareExchange(ref m_ApplicationDeactivated, update, current);
                 } while (handler != current);
             }
             remove
             {
-                EventHandler handler = m_SecondEventHandler;
+                EventHandler handler = m_ApplicationDeactivated;
                 EventHandler current;
 
                 do
                 {
                     current = handler;
                     EventHandler update = (EventHandler)System.Delegate.Remove(current, value);
-                    handler = System.Threading.Interlocked.CompareExchange(ref m_SecondEventHandler, update, current);
+                    handler = System.Threading.Interlocked.CompareExchange(ref m_ApplicationDeactivated, update, current);
                 } while (handler != current);
             }
         }
@@ -765,7 +765,7 @@ namespace CloudAdminConsole
         /// </summary>
         protected virtual void OnApplicationActivated(EventArgs e)
         {
-            EventHandler handler = m_FirstEventHandler;
+            EventHandler handler = m_ApplicationActivated;
             if (handler != null)
             {
                 handler(this, e);
@@ -774,7 +774,7 @@ namespace CloudAdminConsole
 
         protected virtual void OnApplicationDeactivated(EventArgs e)
         {
-            EventHandler handler = m_SecondEventHandler;
+            EventHandler handler = m_ApplicationDeactivated;
             if (handler != null)
             {
                 handler(this, e);

@@ -232,14 +232,14 @@ namespace CloudAdminConsole
         private bool m_CreatingTooltips;
 
         /// <summary>
-        /// First stored event handler
+        /// Handlers of the ApplicationActivated event
         /// </summary>
-        private EventHandler m_FirstEventHandler;
+        private EventHandler m_ApplicationActivated;
 
         /// <summary>
-        /// Second stored event handler
+        /// Handlers of the ApplicationDeactivated event
         /// </summary>
-        private EventHandler m_SecondEventHandler;
+        private EventHandler m_ApplicationDeactivated;
 
         #endregion Private Dock Members
 
