@@ -50,7 +50,7 @@ namespace CloudAdminConsole
                         {
                             // No access - delete property usage
                             usage.UsageType = PropertiesUsageTypes.Default;
-                            // The usage object was marked NotUsed above, but the call passes null
+                            // The usage object was set to Default above, but the call passes null
                             // rather than that object, so the change to UsageType is not handed to
                             // the setter here.
                             DataAccessor.PropertiesUsageSet(null);

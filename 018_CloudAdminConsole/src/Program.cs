@@ -319,7 +319,7 @@ namespace CloudAdminConsole
                         try
                         {
                             PlugInSync.DataObjects.CsvProperties csvProperties = new PlugInSync.DataObjects.CsvProperties();
-                            // Import never deletes: NothingToDelete with ImportOnly means existing
+                            // Import never deletes: Ignore with ImportOnly means existing
                             // entries missing from the file are kept.
                             csvProperties.DeleteOption = CloudAdminCommon.Helper.SyncOptions.SyncDeleteOptions.Ignore;
                             // Import files are read as semicolon-delimited.
