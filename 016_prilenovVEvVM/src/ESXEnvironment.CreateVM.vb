@@ -146,7 +146,6 @@ Partial Public Class ESXEnvironment
             If CreateProperties.Cluster.MyType = VEStructureTypes.Cluster Then
                 '//cluster - ESX is connected by vCenter
 
-                'BZ#482778
                 Try
                     ' The cluster identifier is first looked up as a ComputeResource. If that
                     ' throws for any reason, it is looked up as a ClusterComputeResource, and an
@@ -652,7 +651,6 @@ Partial Public Class ESXEnvironment
                             Dim clustertype As String = Nothing
 
                             If CreateProperties.Cluster.MyType = VEStructureTypes.Cluster Then
-                                'BZ#482778
                                 Try
                                     ' Lookup errors are swallowed here. A name that cannot be read
                                     ' counts as a missing cluster, and both cluster types are

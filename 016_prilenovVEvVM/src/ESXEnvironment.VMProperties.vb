@@ -312,7 +312,6 @@ Partial Public Class ESXEnvironment
                                             If Not aStack.ipRouteConfig Is Nothing AndAlso _
                                                 Not aStack.ipRouteConfig.ipRoute Is Nothing Then
                                                 For Each aRoute As Vim25Api.NetIpRouteConfigInfoIpRoute In aStack.ipRouteConfig.ipRoute
-                                                    'TFS#4201 Gateway-Ermittlung repariert
                                                     If aRoute.gateway.device = strNic Then
                                                         ' A default route has an all-zero network and prefix
                                                         ' 0, and all other routes are ignored. If several
@@ -436,7 +435,7 @@ Partial Public Class ESXEnvironment
                                     End Try
 
                                     'On the Esx for a VM whose parent is the root folder the folder name is "vm"
-                                    'TFS#1627 Die automatisch vom Service eingetragene "Datacenters"-Objekt lautet nicht überall "Datacenters"
+                                    'Die automatisch vom Service eingetragene "Datacenters"-Objekt lautet nicht überall "Datacenters"
                                     If folderName = "vm" AndAlso _
                                         Not grandParent Is Nothing AndAlso _
                                         grandParent.type.ToLower = "datacenter" Then
@@ -566,7 +565,6 @@ Partial Public Class ESXEnvironment
                                     myVM.HostCPUMhz = theHost.HostCPUsDisplayString
                                     myVM.VMHost = theHost
                                 Else
-                                    'TFS#30136 
                                     'wg. potentiell das UI aufhängender Netzwerk-Timeouts
                                     'Properties des zugeordneten Hosts werden nur noch bei Bedarf ermittelt.
                                     Dim undefinedHost As New VEHost
@@ -669,7 +667,6 @@ Partial Public Class ESXEnvironment
                     Case "summary.storage"
                         If aDynProp.val IsNot Nothing Then
 
-                            'TFS#1516 änderungen übernommen aus 6.7
                             Dim storage As Vim25Api.VirtualMachineStorageSummary = CType(aDynProp.val, Vim25Api.VirtualMachineStorageSummary)
 
                             ' Sizes come in bytes and are stored in GiB, rounded to two places
@@ -688,7 +685,7 @@ Partial Public Class ESXEnvironment
                             myVM.UsedCPUMhz = Convert.ToInt32(aDynProp.val)
                         End If
                     Case "summary.guest"
-                        'TFS#1124 Tools-Status in der Summary ist sicherer als "Guest.ToolsStatus", 
+                        'Tools-Status in der Summary ist sicherer als "Guest.ToolsStatus", 
                         'weil letztere in manchen Fällen - Catalog-VM über Windows 2003 SP1 - trotz Verwendung des installierten VMware Tools nicht (mehr) gesetzt ist und lautlos "Unknown" vergibt.
                         'And add further information to the Virtual Machine structure. 
                         If TypeOf aDynProp.val Is Vim25Api.VirtualMachineGuestSummary Then
@@ -717,7 +714,6 @@ Partial Public Class ESXEnvironment
                 End Select
             Next
 
-            'TFS#1516 #1909 Änderungen aus 6.7
             'Some more info we can get if we are provided with the information on the datastore. 
             If Not myVM.VirtualDisks Is Nothing AndAlso myVM.VirtualDisks.Count > 0 Then
                 'myVM.VirtualDisks.Keys to obtain one key at random. It is expected that this VM can only exist on one datastore. 
