@@ -37,21 +37,21 @@ Partial Public Class ESXEnvironment
 			If Sources.Datastore.MyType = VEStructureTypes.DatastoreCluster Then
 				StoragePodMor = GetManagedObject(Sources.Datastore)
 				StoragePodName = Sources.Datastore.Name
-				Dim tudobj As vim2010.ManagedObjectReference() = Nothing
+				Dim podChildEntities As vim2010.ManagedObjectReference() = Nothing
 				Dim podProperties As vim2010.DynamicProperty() = Me.GetProperties(StoragePodMor, New String() {"name", "childEntity", "podStorageDrsEntry.storageDrsConfig.podConfig"})
 				If Not podProperties Is Nothing Then
 					For Each p As vim2010.DynamicProperty In podProperties
 						Select Case p.name
 							Case "name" : StoragePodName = DirectCast(p.val, String)
-							Case "childEntity" : tudobj = p.val
+							Case "childEntity" : podChildEntities = p.val
 							Case "podStorageDrsEntry.storageDrsConfig.podConfig" : DatastoreOrStoragePodIsStoragePod = DirectCast(p.val, vim2010.StorageDrsPodConfigInfo).enabled
 						End Select
 					Next p
 				End If
 				' With Storage DRS off, the first child datastore of the pod is used. An empty
 				' pod leaves DatastoreMor as Nothing, so the clone spec gets no datastore.
-				If Not DatastoreOrStoragePodIsStoragePod AndAlso Not tudobj Is Nothing AndAlso tudobj.Length > 0 Then
-					DatastoreMor = tudobj(0)
+				If Not DatastoreOrStoragePodIsStoragePod AndAlso Not podChildEntities Is Nothing AndAlso podChildEntities.Length > 0 Then
+					DatastoreMor = podChildEntities(0)
 					DatastoreName = DirectCast(GetProperty(DatastoreMor, "name").val, String)
 				End If
 			Else

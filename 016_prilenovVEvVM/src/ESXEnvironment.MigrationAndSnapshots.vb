@@ -35,7 +35,7 @@ Partial Public Class ESXEnvironment
         'Migrate the VM
         Dim hostmor As Vim25Api.ManagedObjectReference
         Dim poolmor As Vim25Api.ManagedObjectReference
-        Dim datastorembamor As Vim25Api.ManagedObjectReference
+        Dim datastoremor As Vim25Api.ManagedObjectReference
 
         hostmor = GetManagedObject(Target.Host)
         poolmor = GetManagedObject(Target.ResourcePool)
@@ -44,7 +44,7 @@ Partial Public Class ESXEnvironment
 
         Dim relocSpec As Vim25Api.VirtualMachineRelocateSpec
         Dim datastoreClusterName As String = String.Empty
-        datastorembamor = Nothing
+        datastoremor = Nothing
         Dim datastorename As String = String.Empty
         Dim datastoresmor As ManagedObjectReference = Nothing
         Dim cluster As VEStructureItem = Nothing
@@ -132,7 +132,7 @@ Partial Public Class ESXEnvironment
 
             ' The VM is pinned to the first datastore of the cluster in two cases: it already sits
             ' on one of the cluster's datastores, or storage DRS is off for the cluster. If DRS is
-            ' on and the VM lives outside the cluster, datastorembamor stays Nothing and the
+            ' on and the VM lives outside the cluster, datastoremor stays Nothing and the
             ' datastore choice is left to the storage recommendation below.
             If isDatastoreFromCluster = True OrElse datastoreMoveNecessary = False Then
 
@@ -144,7 +144,7 @@ Partial Public Class ESXEnvironment
                     ' Changing that collection's type changes which datastore is picked.
                     firstDatastore = cluster.Datastores.Item(cluster.Datastores.Keys(0))
 
-                    datastorembamor = GetManagedObject(firstDatastore)
+                    datastoremor = GetManagedObject(firstDatastore)
                     datastorename = firstDatastore.Name
 
                 End If
@@ -152,10 +152,10 @@ Partial Public Class ESXEnvironment
             End If
 
         Else
-            datastorembamor = GetManagedObject(Target.Datastore)
+            datastoremor = GetManagedObject(Target.Datastore)
             datastorename = Target.Datastore.Name
             Dim dspMoR As ManagedObjectReference = Nothing
-            Dim properties As Vim25Api.DynamicProperty() = GetProperties(datastorembamor, New String() {"name", "parent"})
+            Dim properties As Vim25Api.DynamicProperty() = GetProperties(datastoremor, New String() {"name", "parent"})
 
             If Not properties Is Nothing Then
                 For Each propertie As Vim25Api.DynamicProperty In properties
@@ -193,9 +193,9 @@ Partial Public Class ESXEnvironment
         relocSpec.pool = poolmor
         ' Without a datastore only host and pool are set, so the disks keep their current
         ' location.
-        If Not datastorembamor Is Nothing Then
+        If Not datastoremor Is Nothing Then
 
-            relocSpec.datastore = datastorembamor
+            relocSpec.datastore = datastoremor
 
 
             Dim virtualMachineRelocateSpecDiskList As List(Of Vim25Api.VirtualMachineRelocateSpecDiskLocator) = New List(Of Vim25Api.VirtualMachineRelocateSpecDiskLocator)()
@@ -204,7 +204,7 @@ Partial Public Class ESXEnvironment
                 Dim virtualMachineRelocateSpecDisk As Vim25Api.VirtualMachineRelocateSpecDiskLocator = New Vim25Api.VirtualMachineRelocateSpecDiskLocator()
 
                 virtualMachineRelocateSpecDisk.diskId = disk.key
-                virtualMachineRelocateSpecDisk.datastore = datastorembamor
+                virtualMachineRelocateSpecDisk.datastore = datastoremor
                 Dim pmo As New Vim25Api.VirtualDiskFlatVer2BackingInfo()
                 pmo.diskMode = "persistent"
                 ' Only the datastore is named, with no folder or file. For example, "ds01" becomes
@@ -262,7 +262,7 @@ Partial Public Class ESXEnvironment
                 ' A disk locator gets its own backing, naming the whole cluster, only when no
                 ' single datastore was chosen. Otherwise the backing already set in relocSpec.disk
                 ' applies, and the locator carries just the disk key.
-                If datastorembamor Is Nothing Then
+                If datastoremor Is Nothing Then
                     Dim pmo As New Vim25Api.VirtualDiskFlatVer2BackingInfo()
                     pmo.diskMode = "persistent"
                     pmo.fileName = "[" + datastoreClusterName + "]"

@@ -337,9 +337,9 @@ Partial Public Class ESXEnvironment
                                         Dim filebacking As Vim25Api.VirtualDeviceFileBackingInfo = CType(curDisk.backing, Vim25Api.VirtualDeviceFileBackingInfo)
                                         If Not filebacking.datastore Is Nothing Then
                                             If Not String.IsNullOrEmpty(filebacking.datastore.Value) Then
-                                                Dim FatstoreMor As Vim25Api.ManagedObjectReference = filebacking.datastore
+                                                Dim DatastoreMor As Vim25Api.ManagedObjectReference = filebacking.datastore
                                                 Dim datastoreStruc As New VEStructureItem
-                                                datastoreStruc.Identifier = FatstoreMor.Value
+                                                datastoreStruc.Identifier = DatastoreMor.Value
                                                 Dim summary As Vim25Api.DatastoreSummary = Nothing
                                                 ' The same caching rule applies as for portgroups. A
                                                 ' summary that came back in another form is cached
@@ -347,27 +347,27 @@ Partial Public Class ESXEnvironment
                                                 ' with throwOnError off is cached as a summary whose
                                                 ' name is the error message.
                                                 If managedObjectCache IsNot Nothing AndAlso _
-                                                    managedObjectCache.DatastoreSummaries.ContainsKey(FatstoreMor.Value) Then
-                                                    summary = managedObjectCache.DatastoreSummaries(FatstoreMor.Value)
+                                                    managedObjectCache.DatastoreSummaries.ContainsKey(DatastoreMor.Value) Then
+                                                    summary = managedObjectCache.DatastoreSummaries(DatastoreMor.Value)
                                                 Else
                                                     Try
-                                                        myDatastoreInfo = Me.GetProperty(FatstoreMor, "summary")
+                                                        myDatastoreInfo = Me.GetProperty(DatastoreMor, "summary")
                                                         If Not myDatastoreInfo Is Nothing AndAlso _
                                                             TypeOf myDatastoreInfo.val Is Vim25Api.DatastoreSummary Then
                                                             summary = DirectCast(myDatastoreInfo.val, Vim25Api.DatastoreSummary)
                                                         End If
                                                         If managedObjectCache IsNot Nothing Then
-                                                            managedObjectCache.DatastoreSummaries.Add(FatstoreMor.Value, summary)
+                                                            managedObjectCache.DatastoreSummaries.Add(DatastoreMor.Value, summary)
                                                         End If
                                                     Catch ex As Exception
                                                         If throwOnError Then
                                                             Throw
                                                         Else
                                                             summary = New Vim25Api.DatastoreSummary
-                                                            summary.datastore = FatstoreMor
+                                                            summary.datastore = DatastoreMor
                                                             summary.name = ex.Message
                                                             If managedObjectCache IsNot Nothing Then
-                                                                managedObjectCache.DatastoreSummaries.Add(FatstoreMor.Value, summary)
+                                                                managedObjectCache.DatastoreSummaries.Add(DatastoreMor.Value, summary)
                                                             End If
                                                         End If
                                                     End Try
