@@ -557,7 +557,7 @@ Partial Public Class ESXEnvironment
                                 podItem.CapacityTotal = decTotal
                                 podItem.Name = podSummary.name
                                 podItem.DisplayName = podItem.Name
-                                DirectCast(podItem.Properties, Dictionary(Of String, Object)).Add("summary", podSummary)
+                                podItem.Properties.Add("summary", podSummary)
 
                             ' childEntity is not in the requested path set, so this case does
                             ' nothing.
@@ -566,7 +566,7 @@ Partial Public Class ESXEnvironment
                             Case "podStorageDrsEntry.storageDrsConfig.podConfig"
                                 Dim podConfig As StorageDrsPodConfigInfo = DirectCast(dynProp.val, StorageDrsPodConfigInfo)
                                 podItem.IsDRSEnabled = podConfig.enabled
-                                DirectCast(podItem.Properties, Dictionary(Of String, Object)).Add("podConfig", podConfig)
+                                podItem.Properties.Add("podConfig", podConfig)
                         End Select
                     Next
                 End If

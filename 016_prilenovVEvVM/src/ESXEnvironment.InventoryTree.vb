@@ -245,7 +245,7 @@ Partial Public Class ESXEnvironment
                                     ' VMs are stored by identifier in VMsAndTemplates and are
                                     ' not added to Childs, so Childs holds only groups.
                                     Dim childItem As New VEStructureItem With {.VEType = VirtualEnvironmentType.VMware, .Identifier = vm.Identifier, .Name = vm.Name, .MyType = VEStructureTypes.VirtualMachine, .Networks = New SortedList(Of String, VEStructureItem), .Properties = New Dictionary(Of String, Object)}
-                                    CType(childItem.Properties, Dictionary(Of String, Object)).Add("VirtualMachine", vm)
+                                    childItem.Properties.Add("VirtualMachine", vm)
                                     If item.VMsAndTemplates Is Nothing Then item.VMsAndTemplates = New SortedList(Of String, VEStructureItem)
                                     item.VMsAndTemplates.Add(childItem.Identifier, childItem)
 
@@ -298,7 +298,7 @@ Partial Public Class ESXEnvironment
                                 Dim childContent As VI.ObjectContent = objectContentDictionary(vm.Value)
                                 Dim myVM As VirtualMachine = SetVMProperties(vm.Value, childContent.propSet, ObjectTypes.VirtualMachines, managedObjectCache, False)
                                 Dim childItem As New VEStructureItem With {.VEType = VirtualEnvironmentType.VMware, .Identifier = myVM.Identifier, .Name = myVM.Name, .MyType = VEStructureTypes.VirtualMachine, .Networks = New SortedList(Of String, VEStructureItem), .Properties = New Dictionary(Of String, Object)}
-                                CType(childItem.Properties, Dictionary(Of String, Object)).Add("VirtualMachine", myVM)
+                                childItem.Properties.Add("VirtualMachine", myVM)
                                 If item.VMsAndTemplates Is Nothing Then item.VMsAndTemplates = New SortedList(Of String, VEStructureItem)
                                 item.VMsAndTemplates.Add(childItem.Identifier, childItem)
                             End If
@@ -473,15 +473,15 @@ Partial Public Class ESXEnvironment
                     ' Properties is created on first need and shared by the guest defaults,
                     ' summary and podConfig entries. Each key is added once per object, since
                     ' a property is returned once.
-                    If CType(folderGroup.Properties, Dictionary(Of String, Object)) Is Nothing Then folderGroup.Properties = New Dictionary(Of String, Object)
-                    CType(folderGroup.Properties, Dictionary(Of String, Object)).Add("GuestOsDefaults", guestOsSettings)
+                    If folderGroup.Properties Is Nothing Then folderGroup.Properties = New Dictionary(Of String, Object)
+                    folderGroup.Properties.Add("GuestOsDefaults", guestOsSettings)
 
                 Case "summary"
-                    If CType(folderGroup.Properties, Dictionary(Of String, Object)) Is Nothing Then folderGroup.Properties = New Dictionary(Of String, Object)
-                    CType(folderGroup.Properties, Dictionary(Of String, Object)).Add("summary", CType(propfolder.val, VI.StoragePodSummary))
+                    If folderGroup.Properties Is Nothing Then folderGroup.Properties = New Dictionary(Of String, Object)
+                    folderGroup.Properties.Add("summary", CType(propfolder.val, VI.StoragePodSummary))
                 Case "podStorageDrsEntry.storageDrsConfig.podConfig"
-                    If CType(folderGroup.Properties, Dictionary(Of String, Object)) Is Nothing Then folderGroup.Properties = New Dictionary(Of String, Object)
-                    CType(folderGroup.Properties, Dictionary(Of String, Object)).Add("podConfig", CType(propfolder.val, VI.StorageDrsPodConfigInfo))
+                    If folderGroup.Properties Is Nothing Then folderGroup.Properties = New Dictionary(Of String, Object)
+                    folderGroup.Properties.Add("podConfig", CType(propfolder.val, VI.StorageDrsPodConfigInfo))
 
             End Select
         Next

@@ -763,7 +763,7 @@ Partial Public Class ESXEnvironment
     Public Overrides Function IsExistsVMOrTemplate(ByVal Name As String) As Boolean
         ' This method does not check the connection first, and exceptions reach the caller. Names
         ' are compared ignoring case.
-        For Each kvp As VirtualMachine In GetObjectChilds(CType(Nothing, VEStructureItem), 0).Values
+        For Each kvp As VirtualMachine In GetObjectChilds(Nothing, 0).Values
             If String.Compare(kvp.Name, Name, True) = 0 Then
                 Return True
             End If

@@ -80,10 +80,9 @@ Public Class VMwareLogicHelperClass
                 Exit Try
             End If
             vec.Connect(VMwareEnvironment.ConnectedAddress, CloneTicket, VMIdentifier, ParentControl)
-            ' This runs after the console is already connected. If the cast throws, the general
-            ' handler reports FailedUnexpected.
-            Dim VM = CType(VMwareEnvironment.GetVirtualMachineOrTemplate(VMIdentifier, True), VirtualMachine)
-            Result.VMObject = VM
+            ' This runs after the console is already connected. If the lookup throws, the general
+            ' handler reports ErrorOccurred.
+            Result.VMObject = VMwareEnvironment.GetVirtualMachineOrTemplate(VMIdentifier, True)
             Result.Result = FunctionResults.Complete
         Catch ex As Runtime.InteropServices.COMException
             ' The code 0x80040154 is the COM "class not registered" result, which means the
