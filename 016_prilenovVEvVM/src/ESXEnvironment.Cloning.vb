@@ -104,12 +104,12 @@ Partial Public Class ESXEnvironment
 			vmsource.Value = Sources.VirtualMachineItem.Identifier
 			If Sources.HardDiskFormat >= 0 Then
 				Select Case Sources.HardDiskFormat
-					' Codes 0 and 2 both give a flat transform. Only the per-disk backing
+					' thick and eagerZeroedThick both give a flat transform. Only the per-disk backing
 					' below sets eagerlyScrub and tells them apart.
-					Case 0, 2 'Thick, eager
+					Case VEVirtualDiskFormat.thick, VEVirtualDiskFormat.eagerZeroedThick
 						cloneSpec.location.transform = vim2010.VirtualMachineRelocateTransformation.flat
 						cloneSpec.location.transformSpecified = True
-					Case 1 'Thin
+					Case VEVirtualDiskFormat.thin
 						cloneSpec.location.transform = vim2010.VirtualMachineRelocateTransformation.sparse
 						cloneSpec.location.transformSpecified = True
 				End Select

@@ -229,7 +229,7 @@ Partial Public Class ESXEnvironment
             .ResourcePool = New VEStructureItem(String.Empty, Copy.SourceMachine.ResourcePoolIdentifier, VEStructureTypes.ResourcePool)
             .VMFolder = New VEStructureItem(String.Empty, Copy.SourceMachine.ParentFolderIdentifier, VEStructureTypes.HostFolder)
             .PowerOn = False
-            .HardDiskFormat = 0
+            .HardDiskFormat = VEVirtualDiskFormat.thick
         End With
         Dim strTaskID As String = String.Empty
         Try

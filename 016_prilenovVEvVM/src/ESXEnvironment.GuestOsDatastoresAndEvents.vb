@@ -615,9 +615,9 @@ Partial Public Class ESXEnvironment
                     entitySpec.entity = moRef
                     iType = Convert.ToInt32(Filter.Item(SearchOptions.Entities))
                     Select Case iType
-                        ' 11 limits events to the entity itself. Any other value, including an
+                        ' Entities_OnlyObject limits events to the entity itself. Any other value, including an
                         ' unknown one, takes the whole subtree.
-                        Case 11
+                        Case CInt(SearchOptions.Entities_OnlyObject)
                             ' This point
                             entitySpec.recursion = Vim25Api.EventFilterSpecRecursionOption.self
                         Case Else
@@ -669,11 +669,11 @@ Partial Public Class ESXEnvironment
 
             Select Case Convert.ToInt32(Filter.Item(SearchOptions.ViewType))
 
-                ' Counts per filter type: 22 fetches 200, 21 fetches 50, anything else 20.
-                Case 22
+                ' Counts per filter type: Number_200 fetches 200, Number_50 fetches 50, anything else 20.
+                Case SearchOptions.Number_200
                     ' Only those connected to eventManager
                     nEventsToFetch = 200
-                Case 21
+                Case SearchOptions.Number_50
                     ' Everything from Date of Interest
                     nEventsToFetch = 50
                 Case Else

@@ -395,7 +395,7 @@ Partial Public Class ESXEnvironment
 
             ' create the VM Object (and all the sub objects like datastore...)
             If Not props Is Nothing AndAlso props.Length > 0 Then
-                Return SetVMProperties(VMIdentifier, props, 0, Nothing, False)
+                Return SetVMProperties(VMIdentifier, props, ObjectTypes.All, Nothing, False)
             Else
                 ' Nothing is returned both when the VM has no properties and, below, on any error,
                 ' so callers cannot tell the two apart.
@@ -419,7 +419,7 @@ Partial Public Class ESXEnvironment
             Dim kvp As VirtualMachine
             ' Only the name property is fetched for the scan. The comparison ignores case and the
             ' first match wins; that VM is then read again by its identifier.
-            For Each kvp In GetChilds(Nothing, 0, New String() {"name"}).Values
+            For Each kvp In GetChilds(Nothing, ObjectTypes.All, New String() {"name"}).Values
                 If String.Compare(kvp.Name, VMName, True) = 0 Then
                     Return GetVirtualMachineOrTemplate(kvp.Identifier, AllProperties)
                 End If
@@ -623,7 +623,7 @@ Partial Public Class ESXEnvironment
         End If
 
         'get to know the current power and tools status
-        VMObject = SetVMProperties(VMObject.Identifier, GetProperties(GetManagedObject(New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)), m_strShortVMPathSet), 1, Nothing, False)
+        VMObject = SetVMProperties(VMObject.Identifier, GetProperties(GetManagedObject(New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)), m_strShortVMPathSet), ObjectTypes.VirtualMachines, Nothing, False)
         If VMObject.PowerStatus <> PowerState.PowerOn Then
             Return VEFunctionsResult.PowerStateFailed
         End If
@@ -675,7 +675,7 @@ Partial Public Class ESXEnvironment
         End If
 
         'get to know the current power and tools status
-        VMObject = SetVMProperties(VMObject.Identifier, GetProperties(GetManagedObject(New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)), m_strShortVMPathSet), 1, Nothing, False)
+        VMObject = SetVMProperties(VMObject.Identifier, GetProperties(GetManagedObject(New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)), m_strShortVMPathSet), ObjectTypes.VirtualMachines, Nothing, False)
         If VMObject.PowerStatus <> PowerState.PowerOn Then
             Return VEFunctionsResult.PowerStateFailed
         End If
@@ -725,7 +725,7 @@ Partial Public Class ESXEnvironment
         End If
 
         'get to know the current power and tools status
-        VMObject = SetVMProperties(VMObject.Identifier, GetProperties(GetManagedObject(New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)), m_strShortVMPathSet), 1, Nothing, False)
+        VMObject = SetVMProperties(VMObject.Identifier, GetProperties(GetManagedObject(New VEStructureItem(VMObject.Name, VMObject.Identifier, VEStructureTypes.VirtualMachine)), m_strShortVMPathSet), ObjectTypes.VirtualMachines, Nothing, False)
         If VMObject.PowerStatus <> PowerState.PowerOn Then
             Return VEFunctionsResult.PowerStateFailed
         End If
@@ -763,7 +763,7 @@ Partial Public Class ESXEnvironment
     Public Overrides Function IsExistsVMOrTemplate(ByVal Name As String) As Boolean
         ' This method does not check the connection first, and exceptions reach the caller. Names
         ' are compared ignoring case.
-        For Each kvp As VirtualMachine In GetObjectChilds(Nothing, 0).Values
+        For Each kvp As VirtualMachine In GetObjectChilds(Nothing, ObjectTypes.All).Values
             If String.Compare(kvp.Name, Name, True) = 0 Then
                 Return True
             End If
