@@ -416,12 +416,12 @@ Partial Public Class ESXEnvironment
     ''' <remarks>this function is for ESX only</remarks>
     Public Overrides Function GetVirtualMachineOrTemplateByName(ByVal VMName As String, ByVal AllProperties As Boolean) As VirtualMachine
         Try
-            Dim kvp As VirtualMachine
+            Dim vm As VirtualMachine
             ' Only the name property is fetched for the scan. The comparison ignores case and the
             ' first match wins; that VM is then read again by its identifier.
-            For Each kvp In GetChilds(Nothing, ObjectTypes.All, New String() {"name"}).Values
-                If String.Compare(kvp.Name, VMName, True) = 0 Then
-                    Return GetVirtualMachineOrTemplate(kvp.Identifier, AllProperties)
+            For Each vm In GetChilds(Nothing, ObjectTypes.All, New String() {"name"}).Values
+                If String.Compare(vm.Name, VMName, True) = 0 Then
+                    Return GetVirtualMachineOrTemplate(vm.Identifier, AllProperties)
                 End If
             Next
 
@@ -763,8 +763,8 @@ Partial Public Class ESXEnvironment
     Public Overrides Function IsExistsVMOrTemplate(ByVal Name As String) As Boolean
         ' This method does not check the connection first, and exceptions reach the caller. Names
         ' are compared ignoring case.
-        For Each kvp As VirtualMachine In GetObjectChilds(Nothing, ObjectTypes.All).Values
-            If String.Compare(kvp.Name, Name, True) = 0 Then
+        For Each vm As VirtualMachine In GetObjectChilds(Nothing, ObjectTypes.All).Values
+            If String.Compare(vm.Name, Name, True) = 0 Then
                 Return True
             End If
         Next
