@@ -368,7 +368,7 @@ namespace CloudAdminUI.DockControls
             ChangeToolbarPosition(CloudAdminCommon.Access.ConfigDataAccessor.LayoutSettings.ToolbarPositionWindow);
 
             m_fsController = new FullscreenController(frm);
-            m_fsController.Bar.IconImage = (Image)m_DockControl.TabImage;
+            m_fsController.Bar.IconImage = m_DockControl.TabImage;
 
             m_fsController.Bar.CloseClicked += new EventHandler(Bar_CloseClicked);
             m_fsController.Bar.MinimizeClicked += new EventHandler(Bar_MinimizeClicked);
@@ -508,7 +508,7 @@ namespace CloudAdminUI.DockControls
 
         private void SetIcon(Icon icon)
         {
-            m_DockControl.TabImage = (Image)icon.ToBitmap();
+            m_DockControl.TabImage = icon.ToBitmap();
             m_Icon = icon;
         }
 
@@ -1574,7 +1574,7 @@ namespace CloudAdminUI.DockControls
                     propItemData.ItemId = m_ConnectionParameter.BaseItem.ItemId;
                     propItemData.PropertiesId = NodeRolePropertyIds.CredAssignment;
                     propItemData.XmlData = CommonHelper.Helper.SerializerFunctions.GetXmlStringForObject(typeof(CloudAdminCommon.DataObjects.AssignedCredentialsProperties), credAssign);
-                    CloudAdminCommon.Access.DataAccessor.PropertiesSet((CloudAdminAPI.Interfaces.IPropertiesItemData)propItemData);
+                    CloudAdminCommon.Access.DataAccessor.PropertiesSet(propItemData);
 
                     CloudAdminCommon.Access.DataAccessor.BaseItemRolesAdd(m_ConnectionParameter.BaseItem.ItemId, NodeRoleIds.Credentials);
                 }

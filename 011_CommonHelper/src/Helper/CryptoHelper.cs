@@ -301,7 +301,7 @@ namespace CommonHelper.Helper
           }
 
           MemoryStream inStream = new MemoryStream();
-          inStream.Write(bData, (int)0, (int)bData.Length);
+          inStream.Write(bData, 0, bData.Length);
           inStream.Position = 0;
           CryptoStream decStream = new CryptoStream(
               inStream, pwAlg.CreateDecryptor(), CryptoStreamMode.Read);
@@ -309,7 +309,7 @@ namespace CommonHelper.Helper
 
           int read = decStream.Read(bText, 0, bText.Length);
           UnicodeEncoding encoding = new UnicodeEncoding();
-          string result = encoding.GetString(bText, (int)0, read);
+          string result = encoding.GetString(bText, 0, read);
           decStream.Close();
           inStream.Close();
           
