@@ -607,8 +607,7 @@ namespace CloudAdminDataAccess
         {
             if (!m_IsActive)
                 return null;
-            SecurityGroup receipt = m_SecurityGroups.Find(cp => cp.GroupId == groupId);
-            return receipt;
+            return m_SecurityGroups.Find(cp => cp.GroupId == groupId);
         }
 
         /// <summary>
@@ -706,8 +705,7 @@ namespace CloudAdminDataAccess
 
         public List<SecurityGroupAssignments> SecurityAssignmentsItemGet(Guid itemId)
         {
-            List<SecurityGroupAssignments> groupAssignments = m_SecurityGroupAssignments.FindAll(cp => cp.ItemId == itemId);
-            return groupAssignments;
+            return m_SecurityGroupAssignments.FindAll(cp => cp.ItemId == itemId);
         }
 
         

@@ -637,9 +637,7 @@ namespace CloudAdminUI.DockControls
 
         private Screen GetCurrentScreen()
         {
-            Screen screen = Screen.FromControl(this);
-
-            return screen;
+            return Screen.FromControl(this);
         }
 
         /// <summary>

@@ -1425,8 +1425,7 @@ namespace CommonHelper.Directory
                     if (childEntry.Guid.ToString().Equals(guid.ToString()))
                     {
                         string childPath = childEntry.Path;
-                        string returnPath = childPath.Substring(childPath.IndexOf("/", (childPath.IndexOf("//") + 2)) + 1);
-                        return returnPath;
+                        return childPath.Substring(childPath.IndexOf("/", (childPath.IndexOf("//") + 2)) + 1);
                     }
                 }
             }

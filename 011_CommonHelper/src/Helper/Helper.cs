@@ -462,10 +462,9 @@ namespace CommonHelper.Helper
         /// <returns></returns>
         public static string ReplacePassword(string connectionString, string replaceString, bool decrypt)
         {
-            string sInnerconnectionString = connectionString;
             // Splitting on ';' breaks a password that itself contains ';' or one written in
             // quotes.
-            string[] storageStringParts = sInnerconnectionString.Split(new char[] { ';' });
+            string[] storageStringParts = connectionString.Split(new char[] { ';' });
 
             String oldPassword = null;
             string part = null;
@@ -554,9 +553,7 @@ namespace CommonHelper.Helper
             // is not used.
             Type connType = assembly.GetType(classString, true, true);
             // The type must have a public parameterless constructor, or CreateInstance throws.
-            object connObject = System.Activator.CreateInstance(connType);
-
-            return connObject;
+            return System.Activator.CreateInstance(connType);
         }
     }
 }
