@@ -194,8 +194,7 @@ namespace CloudAdminUI.Dialogs
                 {
                     foreach (IPropertiesItemData _personal in personalProps)
                     {
-                        List<IPropertiesItemData> props1 = defaultProps;
-                        IPropertiesItemData _default = props1.Find(delegate(IPropertiesItemData p) { return p.PropertiesId.Equals(_personal.PropertiesId); });
+                        IPropertiesItemData _default = defaultProps.Find(delegate(IPropertiesItemData p) { return p.PropertiesId.Equals(_personal.PropertiesId); });
 
                         // A personal entry counts only when a default with the same PropertiesId
                         // exists and its XmlData is equal. Personal entries without a default are
@@ -243,11 +242,10 @@ namespace CloudAdminUI.Dialogs
 
                     foreach (IPropertiesItemData props in propsCurrentBaseItem)
                     {
-                        List<IPropertiesItemData> propsinner = propsParentBaseItem;
                         // The parent entry must match both PropertiesId and UserId, so defaults
                         // are compared with defaults and personal entries with the same user's
                         // entry.
-                        IPropertiesItemData propsparent = propsinner.Find(delegate(IPropertiesItemData p) { return p.PropertiesId.Equals(props.PropertiesId) && p.UserId == props.UserId; });
+                        IPropertiesItemData propsparent = propsParentBaseItem.Find(delegate(IPropertiesItemData p) { return p.PropertiesId.Equals(props.PropertiesId) && p.UserId == props.UserId; });
 
                         if (propsparent != null && props.XmlData == propsparent.XmlData)
                         {                            
