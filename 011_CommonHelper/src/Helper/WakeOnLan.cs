@@ -119,13 +119,13 @@ namespace CommonHelper.Helper
             byte[] magicPacket = new byte[102];
 
             //Creating the Header 
-            for (int i = 0; i < 6; i++)
+            for (int i = 0; i < HEADER; i++)
                 magicPacket[i] = Byte.Parse("FF", System.Globalization.NumberStyles.HexNumber);
 
             //Creating the payloud  
-            for (int i = 0; i < 16; i++)
-                for (int j = 0; j < 6; j++)
-                    magicPacket[i * 6 + j + 6] = bytMacAddress[j];
+            for (int i = 0; i < MAGICPACKETLENGTH; i++)
+                for (int j = 0; j < BYTELENGHT; j++)
+                    magicPacket[i * BYTELENGHT + j + HEADER] = bytMacAddress[j];
 
             // Bytes 0-5 are 0xFF and bytes 6-101 hold the MAC 16 times, so MAC copy i starts at
             // byte 6 + i * 6.

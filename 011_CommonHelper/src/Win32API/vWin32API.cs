@@ -34,7 +34,7 @@ namespace CommonHelper.Win32API
             // objects.
             try
             {
-                if (iDomainsCount > 0 && iErrorCode == 0)
+                if (iDomainsCount > 0 && iErrorCode == NO_ERROR)
                 {
                     DS_DOMAIN_TRUSTS lDomainTrusts;
                     DsDomainTrust[] Trusts = new DsDomainTrust[iDomainsCount];
