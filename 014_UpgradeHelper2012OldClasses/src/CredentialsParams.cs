@@ -49,22 +49,22 @@ namespace UpgradeHelper2012.OldClasses
 
         public object Clone()
         {
-            // MemberwiseClone leaves params2.SecurityParams pointing at the same list as
+            // MemberwiseClone leaves copy.SecurityParams pointing at the same list as
             // this.SecurityParams. So whenever the source list exists, the copy gets a new list
             // before the items are added. The items themselves are shared, not cloned.
-            CredentialsParams params2 = (CredentialsParams) base.MemberwiseClone();
+            CredentialsParams copy = (CredentialsParams) base.MemberwiseClone();
             if (this.SecurityParams != null)
             {
-                if (params2.SecurityParams != null)
+                if (copy.SecurityParams != null)
                 {
-                    params2.SecurityParams = new System.Collections.Generic.List<SecurityGroupAssignments>();
+                    copy.SecurityParams = new System.Collections.Generic.List<SecurityGroupAssignments>();
                 }
                 foreach (SecurityGroupAssignments assignments in this.SecurityParams)
                 {
-                    params2.SecurityParams.Add(assignments);
+                    copy.SecurityParams.Add(assignments);
                 }
             }
-            return params2;
+            return copy;
         }
 
         public override bool Equals(object obj)
@@ -80,21 +80,21 @@ namespace UpgradeHelper2012.OldClasses
             {
                 if (info.Name != "SecurityParams")
                 {
-                    object obj2 = info.GetValue(this);
-                    object obj3 = info.GetValue(obj);
-                    if ((obj2 != null) || (obj3 != null))
+                    object thisValue = info.GetValue(this);
+                    object otherValue = info.GetValue(obj);
+                    if ((thisValue != null) || (otherValue != null))
                     {
-                        if ((obj2 == null) && (obj3 != null))
+                        if ((thisValue == null) && (otherValue != null))
                         {
                             return false;
                         }
-                        if ((obj2 != null) && (obj3 == null))
+                        if ((thisValue != null) && (otherValue == null))
                         {
                             return false;
                         }
                         // Password is a byte array, and Equals on an array compares references,
                         // so byte arrays are compared element by element.
-                        if ((obj2 is byte[] && obj3 is byte[]) ? !BytesEqual((byte[]) obj2, (byte[]) obj3) : !obj2.Equals(obj3))
+                        if ((thisValue is byte[] && otherValue is byte[]) ? !BytesEqual((byte[]) thisValue, (byte[]) otherValue) : !thisValue.Equals(otherValue))
                         {
                             return false;
                         }

@@ -55,11 +55,11 @@ namespace UpgradeHelper2012.OldClasses
         /// </summary>
         public int CompareTo(object obj)
         {
-            ExternalAppParams obj1 = obj as ExternalAppParams;
+            ExternalAppParams other = obj as ExternalAppParams;
             // With SortAlpha set on this instance, the order is by DisplayName; otherwise it is by
-            // OrderNum. A non-ExternalAppParams or null argument makes obj1 null and throws here.
-            if (this.SortAlpha) return this.DisplayName.CompareTo(obj1.DisplayName);
-            return this.OrderNum.CompareTo(obj1.OrderNum);
+            // OrderNum. A non-ExternalAppParams or null argument makes other null and throws here.
+            if (this.SortAlpha) return this.DisplayName.CompareTo(other.DisplayName);
+            return this.OrderNum.CompareTo(other.OrderNum);
         }
 
         #region ICloneable impl

@@ -51,17 +51,17 @@ namespace UpgradeHelper2012.OldClasses
         /// </summary>
         public object Clone()
         {
-            FolderParams params2 = (FolderParams) base.MemberwiseClone();
-            params2.SyncParams = (FolderSyncParams) this.SyncParams.Clone();
+            FolderParams copy = (FolderParams) base.MemberwiseClone();
+            copy.SyncParams = (FolderSyncParams) this.SyncParams.Clone();
             if (this.SecurityParams != null)
             {
-                params2.SecurityParams = new System.Collections.Generic.List<SecurityGroupAssignments>();
+                copy.SecurityParams = new System.Collections.Generic.List<SecurityGroupAssignments>();
                 foreach (SecurityGroupAssignments assignments in this.SecurityParams)
                 {
-                    params2.SecurityParams.Add((SecurityGroupAssignments) assignments.Clone());
+                    copy.SecurityParams.Add((SecurityGroupAssignments) assignments.Clone());
                 }
             }
-            return params2;
+            return copy;
         }
 
         public override bool Equals(object obj)

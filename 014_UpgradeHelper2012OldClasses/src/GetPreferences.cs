@@ -186,13 +186,13 @@ namespace UpgradeHelper2012.OldClasses
                 m_config = new Hashtable();
             }
             // Throws NullReferenceException when the document has no root element.
-            XmlNode node2 = xmlDoc.DocumentElement["Preferences"];
-            if (node2 == null)
+            XmlNode preferencesNode = xmlDoc.DocumentElement["Preferences"];
+            if (preferencesNode == null)
             {
-                node2 = xmlDoc.DocumentElement.AppendChild(xmlDoc.CreateElement("Preferences"));
-                AddValueToConfigs(xmlDoc, node2, PreferencesTypes.ProtectionMode.ToString(), protectionMode.ToString(), true);
+                preferencesNode = xmlDoc.DocumentElement.AppendChild(xmlDoc.CreateElement("Preferences"));
+                AddValueToConfigs(xmlDoc, preferencesNode, PreferencesTypes.ProtectionMode.ToString(), protectionMode.ToString(), true);
             }
-            foreach (XmlAttribute attribute in node2.Attributes)
+            foreach (XmlAttribute attribute in preferencesNode.Attributes)
             {
                 if (!m_config.Contains(attribute.Name))
                 {

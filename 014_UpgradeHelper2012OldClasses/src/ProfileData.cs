@@ -191,7 +191,7 @@ namespace UpgradeHelper2012.OldClasses
             // v opacnom pripade nastavime englisth
             if (!retval.ContainsKey(ProfileKeys.LCID.ToString()))
             {
-                string s1 = string.Empty;
+                string lcid = string.Empty;
 
                 try
                 {
@@ -200,23 +200,23 @@ namespace UpgradeHelper2012.OldClasses
                     if (regKey != null)
                     {
                         // The value is read from the current user's installer key when present.
-                        s1 = Convert.ToString(regKey.GetValue("Installer Language", false));
+                        lcid = Convert.ToString(regKey.GetValue("Installer Language", false));
                     }
                 }
                 catch (Exception)
                 {
                 }
 
-                if (string.IsNullOrEmpty(s1))
+                if (string.IsNullOrEmpty(lcid))
                 {
-                    s1 = Thread.CurrentThread.CurrentUICulture.LCID.ToString();
+                    lcid = Thread.CurrentThread.CurrentUICulture.LCID.ToString();
                     // Without a registry value, only German (1031) is kept from the UI culture.
                     // Any other culture falls back to 1033.
-                    if (s1 != "1031") s1 = "1033";
+                    if (lcid != "1031") lcid = "1033";
                 }
                 // Default values are also written into the XML and saved to disk, so the first
                 // load creates or updates the file.
-                SetValue(retval, ProfileKeys.LCID, s1);
+                SetValue(retval, ProfileKeys.LCID, lcid);
             }
 
             if (!retval.ContainsKey(ProfileKeys.ImportExportDelimiter.ToString()))

@@ -99,9 +99,9 @@ namespace UpgradeHelper2012.OldClasses
             if (this.SecurityIdents != null)
             {
                 assignments.SecurityIdents = new System.Collections.Generic.List<string>();
-                foreach (string str in this.SecurityIdents)
+                foreach (string securityIdent in this.SecurityIdents)
                 {
-                    assignments.SecurityIdents.Add(str);
+                    assignments.SecurityIdents.Add(securityIdent);
                 }
             }
             return assignments;
@@ -154,9 +154,9 @@ namespace UpgradeHelper2012.OldClasses
                 {
                     return false;
                 }
-                foreach (string str in assignments.SecurityIdents)
+                foreach (string securityIdent in assignments.SecurityIdents)
                 {
-                    if (!this.SecurityIdents.Contains(str))
+                    if (!this.SecurityIdents.Contains(securityIdent))
                     {
                         return false;
                     }

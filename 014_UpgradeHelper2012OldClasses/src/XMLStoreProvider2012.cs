@@ -1480,11 +1480,11 @@ namespace UpgradeHelper2012.OldClasses
 
             folderParamsList = GetSubFolders(parentItemId, FolderTypes.ConnectionFolder);
 
-            foreach (FolderParams folderParams1 in folderParamsList)
+            foreach (FolderParams folderParams in folderParamsList)
             {
-                if (folderParams1.CredentialsUsage == CredentialsUsage.Inherit)
+                if (folderParams.CredentialsUsage == CredentialsUsage.Inherit)
                 {
-                    connList.AddRange(GetInheritedSubConnections(folderParams1.Id));
+                    connList.AddRange(GetInheritedSubConnections(folderParams.Id));
                 }
             }
 
