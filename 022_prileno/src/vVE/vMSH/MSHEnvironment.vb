@@ -961,15 +961,15 @@ Namespace vVE.vMSH
 
             Try
                 VmSCVMM = GetFirstPSObject(CommandString, p_PowershellHelper)
-            Catch ex2 As System.Management.Automation.RemoteException
+            Catch ex As System.Management.Automation.RemoteException
                 Select Case True
-                    Case ex2.ErrorRecord.FullyQualifiedErrorId.Contains("System.InvalidCastException")
+                    Case ex.ErrorRecord.FullyQualifiedErrorId.Contains("System.InvalidCastException")
                         ' warning
                         ' This is currently the default behaviour of the SCVMM-CmdLets, if the ComputerName-Parameter is set.
                         ' This case will be checked in InfraPowerShellHelper.ExecuteCommand() before an exception will be thrown.
                         ' Command executed with errors: For-Each-Object : Cannot convert the "" value of type "System.String" to type "Microsoft.VirtualManager.DB.VirtualMachine".
 
-                    Case ex2.ErrorRecord.FullyQualifiedErrorId.Contains("2915") ' machine not found
+                    Case ex.ErrorRecord.FullyQualifiedErrorId.Contains("2915") ' machine not found
                         'return VM not found
                     Case Else
                         ' analyze more errors ...
@@ -989,9 +989,9 @@ Namespace vVE.vMSH
 
             Try
                 VmSCVMM = GetFirstPSObject(CommandString, p_PowershellHelper)
-            Catch ex2 As System.Management.Automation.RemoteException
+            Catch ex As System.Management.Automation.RemoteException
                 Select Case True
-                    Case ex2.ErrorRecord.FullyQualifiedErrorId.Contains("System.InvalidCastException")
+                    Case ex.ErrorRecord.FullyQualifiedErrorId.Contains("System.InvalidCastException")
                         ' warning
                         ' This is currently the default behaviour of the SCVMM-CmdLets, if the ComputerName-Parameter is set.
                         ' This case will be checked in InfraPowerShellHelper.ExecuteCommand() before an exception will be thrown.
@@ -999,9 +999,9 @@ Namespace vVE.vMSH
                         ' Command executed with errors: For-Each-Object : Cannot convert the "" value of type "System.String" to type "Microsoft.VirtualManager.DB.VMTemplate".
                         Throw
 
-                    Case ex2.ErrorRecord.FullyQualifiedErrorId.Contains("2915") ' machine not found
+                    Case ex.ErrorRecord.FullyQualifiedErrorId.Contains("2915") ' machine not found
                         ' return Template not found
-                    Case ex2.ErrorRecord.FullyQualifiedErrorId.Contains("801") ' Internal error ... Could not start workflow Get-SCVMTemplate.
+                    Case ex.ErrorRecord.FullyQualifiedErrorId.Contains("801") ' Internal error ... Could not start workflow Get-SCVMTemplate.
                         ' return Template not found
                     Case Else
                         ' analyze more errors ...
@@ -1936,13 +1936,13 @@ Namespace vVE.vMSH
 
                                                 'connect to environment of cloned vm
 
-                                                Dim positshellHelper As New CPowershellHelper(vmNewItem.VMVirtualEnvironment)
+                                                Dim powershellHelper As New CPowershellHelper(vmNewItem.VMVirtualEnvironment)
                                                 Try
-                                                    positshellHelper.PrepareForSCVMM()
-                                                    jobnbr = positshellHelper.ExecuteCommand(strCommand, False)
+                                                    powershellHelper.PrepareForSCVMM()
+                                                    jobnbr = powershellHelper.ExecuteCommand(strCommand, False)
                                                 Finally
-                                                    If Not positshellHelper Is Nothing Then
-                                                        positshellHelper.Dispose()
+                                                    If Not powershellHelper Is Nothing Then
+                                                        powershellHelper.Dispose()
                                                     End If
                                                 End Try
 
