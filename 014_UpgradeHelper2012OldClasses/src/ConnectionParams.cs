@@ -477,7 +477,7 @@ namespace UpgradeHelper2012.OldClasses
 					return false;
 				}
 
-				if (!((ConnectionParams)newParams).CredentialsParams.Equals(CredentialsParams))
+				if (!newParams.CredentialsParams.Equals(CredentialsParams))
 				{
 					return false;
 				}

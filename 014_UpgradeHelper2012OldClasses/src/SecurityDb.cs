@@ -180,8 +180,8 @@ namespace UpgradeHelper2012.OldClasses
 
                 while (prov.ReadNextRow())
                 {
-                    int tempDataId = (int)prov.GetInt32FromReader("DataId");
-                    int tempGroupId = (int)prov.GetInt32FromReader("GroupId");
+                    int tempDataId = prov.GetInt32FromReader("DataId");
+                    int tempGroupId = prov.GetInt32FromReader("GroupId");
                     ObjectTypes tempObjectType = (ObjectTypes)prov.GetInt32FromReader("ObjectType");
                     string tempExternalId = prov.GetStringFromReader("ExternalId");
 
@@ -333,7 +333,7 @@ namespace UpgradeHelper2012.OldClasses
 
                     foreach (DataRow row in securitySidTable.Rows)
                     {
-                        int secGroupId = (int)Helper.GetIntFromDataRow(row, "GroupId");
+                        int secGroupId = Helper.GetIntFromDataRow(row, "GroupId");
                         // Group id 0 is skipped and ids already found in earlier batches are not
                         // added again.
                         if (secGroupId != 0 && !retVal.Contains(secGroupId))
@@ -372,7 +372,7 @@ namespace UpgradeHelper2012.OldClasses
 
                 while (prov.ReadNextRow())
                 {
-                    int secGroupId = (int)prov.GetInt32FromReader("GroupId");
+                    int secGroupId = prov.GetInt32FromReader("GroupId");
                     // Group id 0 is skipped and duplicates are dropped, as for the SID lookup.
                     if (secGroupId != 0)
                     {

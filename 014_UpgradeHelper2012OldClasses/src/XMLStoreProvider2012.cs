@@ -519,12 +519,12 @@ namespace UpgradeHelper2012.OldClasses
                 // and new folders read back the same way.
                 AddNewElement(xmlnodeFolder, "SynchType", XmlConvert.ToString((int)FolderSyncType.None));
                 AddNewElement(xmlnodeFolder, "SynchMethod", XmlConvert.ToString((int)FolderSyncMethod.Manual));
-                AddNewElement(xmlnodeFolder, "SynchCredId", XmlConvert.ToString((int)0));
+                AddNewElement(xmlnodeFolder, "SynchCredId", XmlConvert.ToString(0));
                 AddNewElement(xmlnodeFolder, "SynchField", string.Empty);
                 AddNewElement(xmlnodeFolder, "SynchSource", string.Empty);
                 AddNewElement(xmlnodeFolder, "SynchExcludes", string.Empty);
                 AddNewElement(xmlnodeFolder, "SynchDeleteOption", XmlConvert.ToString((int)FolderSyncDeleteOptions.Delete));
-                AddNewElement(xmlnodeFolder, "SynchStructure", XmlConvert.ToString((int)0));
+                AddNewElement(xmlnodeFolder, "SynchStructure", XmlConvert.ToString(0));
                 AddNewElement(xmlnodeFolder, "ExternalIdent", string.Empty);
             }
 
@@ -614,12 +614,12 @@ namespace UpgradeHelper2012.OldClasses
                 //Synchronisierung
                 AddNewElement(rootElem, "SynchType", XmlConvert.ToString((int)FolderSyncType.None));
                 AddNewElement(rootElem, "SynchMethod", XmlConvert.ToString((int)FolderSyncMethod.Manual));
-                AddNewElement(rootElem, "SynchCredId", XmlConvert.ToString((int)0));
+                AddNewElement(rootElem, "SynchCredId", XmlConvert.ToString(0));
                 AddNewElement(rootElem, "SynchField", string.Empty);
                 AddNewElement(rootElem, "SynchSource", string.Empty);
                 AddNewElement(rootElem, "SynchExcludes", string.Empty);
                 AddNewElement(rootElem, "SynchDeleteOption", XmlConvert.ToString((int)FolderSyncDeleteOptions.Delete));
-                AddNewElement(rootElem, "SynchStructure", XmlConvert.ToString((int)0));
+                AddNewElement(rootElem, "SynchStructure", XmlConvert.ToString(0));
                 AddNewElement(rootElem, "ExternalIdent", string.Empty);
 
                 m_XmlDoc.DocumentElement["Folders"].AppendChild(rootElem);

@@ -92,7 +92,7 @@ namespace PlugInHttp.Controls
             {
                 this.browserControl = browserControl;
                 this.IE = browserControl.ActiveXInstance as SHDocVw.InternetExplorer;
-                IServiceProvider ISP = (IServiceProvider)this.IE as IServiceProvider;
+                IServiceProvider ISP = (IServiceProvider)this.IE;
                 IProfferService ipfs = null;
                 IntPtr psvc = IntPtr.Zero;
                 uint cookie = 0;

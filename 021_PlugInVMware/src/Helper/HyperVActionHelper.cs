@@ -75,23 +75,23 @@ namespace PlugInVMware.Helper
                     {
                         case HyperVActionTypes.PauseVM:
                             actionName = "PauseVM";
-                            reply = environment.PauseVM((VirtualMachine)vm, false);
+                            reply = environment.PauseVM(vm, false);
                             break;
                         case HyperVActionTypes.ResetVM:
                             actionName = "ResetVM";
-                            reply = environment.ResetVM((VirtualMachine)vm, false);
+                            reply = environment.ResetVM(vm, false);
                             break;
                         case HyperVActionTypes.ShutdownVM:
                             actionName = "ShutdownVM";
-                            reply = environment.GuestSystemShutdown((VirtualMachine)vm, false);
+                            reply = environment.GuestSystemShutdown(vm, false);
                             break;
                         case HyperVActionTypes.StartVM:
                             actionName = "StartVM";
-                            reply = environment.StartVM((VirtualMachine)vm, false);
+                            reply = environment.StartVM(vm, false);
                             break;
                         case HyperVActionTypes.StopVM:
                             actionName = "StopVM";
-                            reply = environment.StopVM((VirtualMachine)vm, false);
+                            reply = environment.StopVM(vm, false);
                             break;
                     }
 
