@@ -135,8 +135,7 @@ namespace UpgradeHelper2012.OldClasses
                 {
                     return string.Empty;
                 }
-                string str = string.Empty;
-                return str;
+                return string.Empty;
             }
         }
 

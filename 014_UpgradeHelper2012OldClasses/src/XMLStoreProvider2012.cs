@@ -1135,7 +1135,6 @@ namespace UpgradeHelper2012.OldClasses
             int itemId;
             ConnectionParams connParams;
             XmlNode node;
-            string str;
 
             itemId = XmlConvert.ToInt32(currConn.Attributes["Id"].Value);
             try
