@@ -39,29 +39,29 @@ namespace PlugInVNC.Controls
                 // Lock-free add: the new delegate list is combined from a snapshot and published
                 // only if the field still holds that snapshot, otherwise the loop retries with the
                 // current value.
-                ClientEventHandlerDelegate h = this.m_ConnectedEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_ConnectedEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Combine(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_ConnectedEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Combine(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_ConnectedEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
             remove
             {
                 // Lock-free remove with the same compare-and-retry loop as the add accessor.
                 // Removing a handler that is not subscribed leaves the list unchanged.
-                ClientEventHandlerDelegate h = this.m_ConnectedEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_ConnectedEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Remove(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_ConnectedEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Remove(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_ConnectedEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
         }
         public event ClientEventHandlerDelegate OnDisconnected
@@ -69,27 +69,27 @@ namespace PlugInVNC.Controls
             add
             {
                 // Same compare-and-swap add pattern as OnConnected.
-                ClientEventHandlerDelegate h = this.m_DisconnectedEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_DisconnectedEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Combine(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_DisconnectedEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Combine(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_DisconnectedEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
             remove
             {
-                ClientEventHandlerDelegate h = this.m_DisconnectedEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_DisconnectedEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Remove(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_DisconnectedEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Remove(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_DisconnectedEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
         }
         public event ClientEventHandlerDelegate OnRequestLeaveFullScreen
@@ -97,27 +97,27 @@ namespace PlugInVNC.Controls
             add
             {
                 // Same compare-and-swap add pattern as OnConnected.
-                ClientEventHandlerDelegate h = this.m_RequestLeaveFullScreenEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_RequestLeaveFullScreenEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Combine(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestLeaveFullScreenEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Combine(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestLeaveFullScreenEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
             remove
             {
-                ClientEventHandlerDelegate h = this.m_RequestLeaveFullScreenEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_RequestLeaveFullScreenEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Remove(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestLeaveFullScreenEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Remove(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestLeaveFullScreenEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
         }
         public event ClientEventHandlerDelegate OnRequestGoFullScreen
@@ -125,27 +125,27 @@ namespace PlugInVNC.Controls
             add
             {
                 // Same compare-and-swap add pattern as OnConnected.
-                ClientEventHandlerDelegate h = this.m_RequestGoFullScreenEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_RequestGoFullScreenEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Combine(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestGoFullScreenEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Combine(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestGoFullScreenEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
             remove
             {
-                ClientEventHandlerDelegate h = this.m_RequestGoFullScreenEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_RequestGoFullScreenEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Remove(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestGoFullScreenEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Remove(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestGoFullScreenEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
         }
         public event ClientEventHandlerDelegate OnRequestContainerMinimize
@@ -153,27 +153,27 @@ namespace PlugInVNC.Controls
             add
             {
                 // Same compare-and-swap add pattern as OnConnected.
-                ClientEventHandlerDelegate h = this.m_RequestContainerMinimizeEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_RequestContainerMinimizeEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Combine(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestContainerMinimizeEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Combine(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestContainerMinimizeEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
             remove
             {
-                ClientEventHandlerDelegate h = this.m_RequestContainerMinimizeEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_RequestContainerMinimizeEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Remove(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestContainerMinimizeEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Remove(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_RequestContainerMinimizeEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
         }
         public event ClientEventHandlerDelegate OnConfirmClose
@@ -181,27 +181,27 @@ namespace PlugInVNC.Controls
             add
             {
                 // Same compare-and-swap add pattern as OnConnected.
-                ClientEventHandlerDelegate h = this.m_ConfirmCloseEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_ConfirmCloseEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Combine(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_ConfirmCloseEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Combine(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_ConfirmCloseEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
             remove
             {
-                ClientEventHandlerDelegate h = this.m_ConfirmCloseEvent;
-                ClientEventHandlerDelegate h2;
+                ClientEventHandlerDelegate current = this.m_ConfirmCloseEvent;
+                ClientEventHandlerDelegate snapshot;
                 do
                 {
-                    h2 = h;
-                    ClientEventHandlerDelegate value2 = (ClientEventHandlerDelegate)System.Delegate.Remove(h2, value);
-                    h = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_ConfirmCloseEvent, value2, h2);
+                    snapshot = current;
+                    ClientEventHandlerDelegate updated = (ClientEventHandlerDelegate)System.Delegate.Remove(snapshot, value);
+                    current = System.Threading.Interlocked.CompareExchange<ClientEventHandlerDelegate>(ref this.m_ConfirmCloseEvent, updated, snapshot);
                 }
-                while (h != h2);
+                while (current != snapshot);
             }
         }
 
