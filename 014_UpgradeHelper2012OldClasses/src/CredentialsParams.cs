@@ -2,6 +2,7 @@ namespace UpgradeHelper2012.OldClasses
 {
     using System;
     using System.Collections.Generic;
+    using System.Linq;
     using System.Reflection;
     using System.Xml.Serialization;
 
@@ -94,7 +95,7 @@ namespace UpgradeHelper2012.OldClasses
                         }
                         // Password is a byte array, and Equals on an array compares references,
                         // so byte arrays are compared element by element.
-                        if ((thisValue is byte[] && otherValue is byte[]) ? !BytesEqual((byte[]) thisValue, (byte[]) otherValue) : !thisValue.Equals(otherValue))
+                        if ((thisValue is byte[] && otherValue is byte[]) ? !((byte[]) thisValue).SequenceEqual((byte[]) otherValue) : !thisValue.Equals(otherValue))
                         {
                             return false;
                         }
@@ -107,22 +108,6 @@ namespace UpgradeHelper2012.OldClasses
         public override int GetHashCode()
         {
             return base.GetHashCode();
-        }
-
-        private static bool BytesEqual(byte[] a, byte[] b)
-        {
-            if (a.Length != b.Length)
-            {
-                return false;
-            }
-            for (int i = 0; i < a.Length; i++)
-            {
-                if (a[i] != b[i])
-                {
-                    return false;
-                }
-            }
-            return true;
         }
 
         public string DisplayName
