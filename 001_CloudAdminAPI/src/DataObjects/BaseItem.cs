@@ -167,7 +167,7 @@ namespace CloudAdminAPI.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return m_ItemId.GetHashCode();
         }
 
 
