@@ -75,9 +75,9 @@ namespace CloudAdminAPI.DataObjects {
 				 return false;
 			 }
 
-			 // A null XmlData on this instance throws here; XmlData on the other instance may be
+			 // XmlData on this instance may be null; XmlData on the other instance may be
 			 // null.
-			 return this.XmlData.Equals(x.XmlData);
+			 return string.Equals(this.XmlData, x.XmlData);
 		 }
 
 		#region ICloneable Members
