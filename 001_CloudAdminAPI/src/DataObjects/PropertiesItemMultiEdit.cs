@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using CloudAdminAPI.Interfaces;
 
 namespace CloudAdminAPI.DataObjects
@@ -58,9 +59,10 @@ namespace CloudAdminAPI.DataObjects
             var entry = (PropertiesItemMultiEdit)obj;
             if (UserId != entry.UserId || PropertiesId != entry.PropertiesId)
                 return false;
-            // List.Equals is reference equality, so only items that share the same tag list
-            // instance are equal; a null tag list here throws.
-            return MultiEditTags.Equals(entry.MultiEditTags);
+            // Tag lists are compared by contents; two null tag lists are equal.
+            if (MultiEditTags == null || entry.MultiEditTags == null)
+                return MultiEditTags == entry.MultiEditTags;
+            return MultiEditTags.SequenceEqual(entry.MultiEditTags);
         }
 
 
