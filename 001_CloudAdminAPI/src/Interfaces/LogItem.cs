@@ -31,7 +31,7 @@ namespace CloudAdminAPI.Interfaces {
 		}
 
 		public override int GetHashCode() {
-			return base.GetHashCode();
+			return this.LogId.GetHashCode();
 		}
    
 		#region IComparable Members
