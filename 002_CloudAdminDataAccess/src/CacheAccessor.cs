@@ -581,12 +581,12 @@ namespace CloudAdminDataAccess
         }
 
         /// <summary>
-        /// The old list is cleared before it is replaced. Anyone still holding the list returned by
+        /// The old list, unless it is the one passed in, is cleared before it is replaced. Anyone still holding the list returned by
         /// ConsoleUserGetAll will see it empty. Passing null leaves the cache with a null list.
         /// </summary>
         public void ConsoleUserSetList(List<ConsoleUser> users)
         {
-            if (m_ConsoleUsers != null)
+            if (m_ConsoleUsers != null && m_ConsoleUsers != users)
                 m_ConsoleUsers.Clear();
 
             m_ConsoleUsers = users;
@@ -616,7 +616,7 @@ namespace CloudAdminDataAccess
         /// </summary>
         public void SecurityGroupSetList(List<SecurityGroup> groups)
         {
-            if (m_SecurityGroups != null)
+            if (m_SecurityGroups != null && m_SecurityGroups != groups)
                 m_SecurityGroups.Clear();
             m_SecurityGroups = groups;
         }
