@@ -136,7 +136,8 @@ namespace CloudAdminDataAccess
 
         /// <summary>
         /// Returns true whenever the main file exists, even if it could not be read and no ".bak"
-        /// file sits next to it; only a declined backup prompt yields false and sets NoFileRead.
+        /// file sits next to it (NoFileRead is then set and InitializedSuccessfully cleared); only
+        /// a declined backup prompt yields false and sets NoFileRead.
         /// </summary>
         private bool Init(bool doNotReadContent)
         {
@@ -167,6 +168,8 @@ namespace CloudAdminDataAccess
                             return false;
                         }
                     }
+                    NoFileRead = true;
+                    InitializedSuccessfully = false;
                 }
                 return true;
             }
@@ -1324,10 +1327,12 @@ namespace CloudAdminDataAccess
 		public void ClearAll(Guid currentUserId)
         {
             xmlData.BaseItems.Clear();
-            xmlData.Logs.Clear();
+            if (xmlData.Logs != null)
+                xmlData.Logs.Clear();
             xmlData.Properties.Clear();
             xmlData.PropertiesUsage.Clear();
             xmlData.Roles.Clear();
+            SaveXml();
         }
 
         /// <summary>
