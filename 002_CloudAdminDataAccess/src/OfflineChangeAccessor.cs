@@ -46,7 +46,7 @@ namespace CloudAdminDataAccess
                 if (sw != null)
                     sw.Close();
             }
-            return true;
+            return m_Exception == null;
         }
 
         public bool ReadOfflineChanges()
