@@ -136,8 +136,14 @@ namespace CloudAdminDataAccess
 					m_Connection = null;
 				}
 			}
-			catch (Exception)
+			catch (Exception ex)
 			{
+				ReportSqlError(ex, null);
+				if (m_Connection != null)
+				{
+					m_Connection.Close();
+					m_Connection = null;
+				}
 			}
 		}
 
@@ -271,14 +277,14 @@ namespace CloudAdminDataAccess
 				SqlDataReader dr = command.ExecuteReader();
 				if (dr.Read())
 				{
-					GetDateTimeFromReader(dr, "myDate");
+					ret = GetDateTimeFromReader(dr, "myDate");
 				}
 			}
 			finally
 			{
 				m_Connection.Close();
 			}
-			return DateTime.Now;
+			return ret;
 		}
 
 		public DateTime GetCurrentDate()
@@ -1200,7 +1206,7 @@ namespace CloudAdminDataAccess
 					// A new usage object is started when ItemId or RolePropertyId differs from the
 					// kept values. UserId and UsageType are then overwritten by each row read for
 					// that object, so the last row wins.
-					if (oldItemId != GetGuidFromReader(dr, "ItemId") || oldPropertiesId != GetGuidFromReader(dr, "RolePropertyId"))
+					if (usage == null || oldItemId != GetGuidFromReader(dr, "ItemId") || oldPropertiesId != GetGuidFromReader(dr, "RolePropertyId"))
 					{
 						if (usage != null)
 						{
@@ -1209,6 +1215,8 @@ namespace CloudAdminDataAccess
 						usage = new CloudAdminAPI.DataObjects.PropertiesItemUsage();
 						usage.ItemId = GetGuidFromReader(dr, "ItemId");
 						usage.PropertiesId = GetGuidFromReader(dr, "RolePropertyId");
+						oldItemId = usage.ItemId;
+						oldPropertiesId = usage.PropertiesId;
 					}
 					usage.UserId = GetGuidFromReader(dr, "UserId");
 					usage.UsageType = (CloudAdminAPI.DataObjects.PropertiesUsageTypes)GetInt32FromReader(dr, "Usage");
