@@ -1137,8 +1137,16 @@ namespace CloudAdminUI.Dialogs
             ScriptExecuteResults errorCode = (ScriptExecuteResults)buttonXErrorDetails.Tag;
             ErrorDetailsDialog errorDetailsDialog = new ErrorDetailsDialog();
             errorDetailsDialog.MessageType = MessageTypes.Error;
-            errorDetailsDialog.Message = m_ScriptExecuter.ExecutionException.Message;
-            errorDetailsDialog.Stacktrace = m_ScriptExecuter.ExecutionException.StackTrace;
+            if (m_ScriptExecuter != null && m_ScriptExecuter.ExecutionException != null)
+            {
+                errorDetailsDialog.Message = m_ScriptExecuter.ExecutionException.Message;
+                errorDetailsDialog.Stacktrace = m_ScriptExecuter.ExecutionException.StackTrace;
+            }
+            else
+            {
+                errorDetailsDialog.Message = labelExecutionStatus.Text + " (" + errorCode.ToString() + ")";
+                errorDetailsDialog.Stacktrace = string.Empty;
+            }
             errorDetailsDialog.ShowDialog(this);
         }
 
