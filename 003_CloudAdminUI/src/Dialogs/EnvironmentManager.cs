@@ -256,10 +256,13 @@ namespace CloudAdminUI.Dialogs
                 if (wz.ShowDialog() == DialogResult.OK)
                 {
                     // An edit is a remove of the old entry followed by an add of the wizard's
-                    // result. If the add fails, the old entry is already gone. The list is
+                    // result. If the add fails, the old entry is added back. The list is
                     // reloaded from storage, so it shows what is actually stored.
                     EnvironmentAccessor.RemoveEnvironment(envDataOld);
-                    EnvironmentAccessor.AddEnvironment(wz.CurrentEnvironment);
+                    if (!EnvironmentAccessor.AddEnvironment(wz.CurrentEnvironment))
+                    {
+                        EnvironmentAccessor.AddEnvironment(envDataOld);
+                    }
                     ListEnvironmentsInListView(EnvironmentAccessor.ReadAllEnvironments());
                 }
             }
@@ -270,7 +273,10 @@ namespace CloudAdminUI.Dialogs
                 if (wz.ShowDialog() == DialogResult.OK)
                 {
                     EnvironmentAccessor.RemoveEnvironment(envDataOld);
-                    EnvironmentAccessor.AddEnvironment(wz.CurrentEnvironment);
+                    if (!EnvironmentAccessor.AddEnvironment(wz.CurrentEnvironment))
+                    {
+                        EnvironmentAccessor.AddEnvironment(envDataOld);
+                    }
                     ListEnvironmentsInListView(EnvironmentAccessor.ReadAllEnvironments());
                 }
             }
