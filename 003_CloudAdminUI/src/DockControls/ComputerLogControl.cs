@@ -371,6 +371,7 @@ namespace CloudAdminUI.DockControls
 			if (m_CurrentItemId.Equals(Guid.Empty))
 			{
 				textBoxItemCurrent.Text = string.Empty;
+				dataGridViewX1.DataSource = null;
 				buttonXAddLog.Enabled = false;
 				buttonItemDeleteAll.Enabled = false;
 				buttonItemDeleteSelected.Enabled = false;
