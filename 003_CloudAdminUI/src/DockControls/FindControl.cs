@@ -109,7 +109,10 @@ namespace CloudAdminUI.DockControls
 
 			// Timer
 			m_Timer = new System.Windows.Forms.Timer();
-			m_Timer.Interval = CloudAdminCommon.Access.ProfileAccessor.Profile.SearchBufferExpireTimeout;
+			if(CloudAdminCommon.Access.ProfileAccessor.Profile.SearchBufferExpireTimeout > 0)
+			{
+				m_Timer.Interval = CloudAdminCommon.Access.ProfileAccessor.Profile.SearchBufferExpireTimeout;
+			}
 			m_Timer.Tick += m_Timer_Tick;
 		}
 
