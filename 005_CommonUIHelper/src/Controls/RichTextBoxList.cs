@@ -80,7 +80,7 @@ namespace CommonUIHelper.Controls
                 currentString += RTFNOUNDERLINE + "; " + RTFUNDERLINE;
             else
                 currentString += RTFUNDERLINE;
-            currentString += item;
+            currentString += item.Replace("\\", "\\\\").Replace("{", "\\{").Replace("}", "\\}");
             currentString += RTFENDTEXT;
             Rtf = currentString;
             // Setting Rtf grows the text, so OnTextChanged does not run its removal check for this
@@ -101,8 +101,7 @@ namespace CommonUIHelper.Controls
             {
                 //Verify that the string is in the form <itemName>;(<itemName;>)*
                 string[] items = this.Text.Split(m_SeparationChars);
-                // Start of the current item in the live text. It does not advance after a removal,
-                // because the following text shifts left into that position.
+                // Start of the current item in the live text.
                 int currentIndex = 0;
                 foreach (string item in items)
                 {
@@ -130,6 +129,8 @@ namespace CommonUIHelper.Controls
                             this.SelectionLength = item.Length;
                         }
                         this.SelectedText = String.Empty;
+                        // The removal re-enters OnTextChanged, which checks the remaining text.
+                        break;
                     }
                     //Remove "ghost" ; signs
                     else if (item.Length == 0)
@@ -137,6 +138,7 @@ namespace CommonUIHelper.Controls
                         this.SelectionStart = currentIndex;
                         this.SelectionLength = 1;
                         this.SelectedText = String.Empty;
+                        break;
                     }
                     else
                     {
@@ -166,6 +168,7 @@ namespace CommonUIHelper.Controls
             }
             // Updated on every change, so the next change is measured against the current text.
             m_textBefore = this.Text;
+            base.OnTextChanged(e);
         }
         /// <summary>
         /// Typed characters never reach the text; items are added through AddItemToList instead.
