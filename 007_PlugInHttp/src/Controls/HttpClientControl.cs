@@ -282,6 +282,8 @@ namespace PlugInHttp.Controls
                 else
                 {
                     InitializeGeckoClient();
+                    if (geckoWebBrowser == null)
+                        return false;
                 }
 
                 m_BrowserInitialized = true;
