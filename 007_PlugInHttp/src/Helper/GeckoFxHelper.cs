@@ -85,7 +85,7 @@ namespace PlugInHttp.Helper
             Gecko.nsString.Set(authInfo.SetUsernameAttribute, User);
             Gecko.nsString.Set(authInfo.SetPasswordAttribute, Pass);
             // 16 == UNKNOWN_FAILURE = previous authentification failed
-            if (authInfo.GetFlagsAttribute() <= 16u)
+            if (authInfo.GetFlagsAttribute() <= 16u || (authInfo.GetFlagsAttribute() & 16u) != 0)
             {
                 // on the first try we return to the base implementation
                 // since we don't know here if the user/pass for this url should be changed
@@ -93,7 +93,7 @@ namespace PlugInHttp.Helper
             }
             else
             {
-                // Flags above 16 accept the stored credentials without showing a prompt.
+                // Flags above 16 without the failure bit accept the stored credentials without showing a prompt.
                 return true;
             }
         }
