@@ -235,6 +235,9 @@ public class LocalResourcesPropertiesControl : UserControl, IPropertiesControl, 
             if (multiEditTags.Contains("RdpDiskDrives"))
                 oldProps.LocalDrives = customProps.LocalDrives;
 
+            if (multiEditTags.Contains("RdpPlugAndPlay"))
+                oldProps.PlugAndPlayDevices = customProps.PlugAndPlayDevices;
+
             if (multiEditTags.Contains("RdpSerialPorts"))
                 oldProps.Serial = customProps.Serial;
 
