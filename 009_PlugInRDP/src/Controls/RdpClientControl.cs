@@ -790,11 +790,11 @@ namespace PlugInRDP.Controls
                     m_rdpControl.Domain = credParams.CredentialsProperties.Domain;
                 else
                 {
-                    // For a local-computer account the domain is the destination name when it has
-                    // no dot, else ".". "srv01" gives domain "srv01", while "srv01.corp.local"
-                    // gives ".". This reads Destination directly, even when the host name came
-                    // from IpAddress or the item text.
-                    if (!connParams.ConnectionProperties.Destination.Contains("."))
+                    // For a local-computer account the domain is the destination name when it is
+                    // set and has no dot, else ".". "srv01" gives domain "srv01", while
+                    // "srv01.corp.local" gives ".". This reads Destination directly, even when the
+                    // host name came from IpAddress or the item text.
+                    if (!String.IsNullOrEmpty(connParams.ConnectionProperties.Destination) && !connParams.ConnectionProperties.Destination.Contains("."))
                         m_rdpControl.Domain = connParams.ConnectionProperties.Destination; 
                     else
                         m_rdpControl.Domain = ".";
