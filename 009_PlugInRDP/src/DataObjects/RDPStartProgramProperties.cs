@@ -24,8 +24,8 @@ namespace PlugInRDP.DataObjects
             RDPStartProgramProperties target = (RDPStartProgramProperties)obj;
 
             return StartProgram.Equals(target.StartProgram) &&
-                   ExecutablePath.Equals(target.ExecutablePath) &&
-                   StartFolder.Equals(target.StartFolder);
+                   string.Equals(ExecutablePath, target.ExecutablePath) &&
+                   string.Equals(StartFolder, target.StartFolder);
         }
      
         public override int GetHashCode()
