@@ -35,10 +35,14 @@ namespace PlugInRDP.Helper
                     continue;
 
                 // The key is the text before the first colon and the value is the text after the
-                // last colon, both lowercased. Example: "server port:i:3389" gives key "server
+                // second colon (or after the first when there is only one), both lowercased.
+                // Example: "server port:i:3389" gives key "server
                 // port" and value "3389". Host names and folders therefore arrive in lowercase.
                 firstVar = line.Substring(0, line.IndexOf(":")).ToLower();
-                lastVar = line.Substring(line.LastIndexOf(":") + 1, line.Length - line.LastIndexOf(":") - 1).ToLower();
+                int valueStart = line.IndexOf(":", line.IndexOf(":") + 1);
+                if (valueStart < 0)
+                    valueStart = line.IndexOf(":");
+                lastVar = line.Substring(valueStart + 1).ToLower();
 
                 // Keys not listed here are ignored. When a key appears more than once, the last
                 // line wins.
