@@ -708,10 +708,10 @@ namespace PlugInRDP.RDPControl {
 			{
 				int intValue, lParamValue;
 				IntPtr ptrValue = m.WParam;
-				// ToInt32 on a 64-bit IntPtr throws if the value does not fit in 32 bits.
-				intValue = ptrValue.ToInt32();
+				// Only the low 32 bits are kept: ToInt32 would throw on a 64-bit value that does not fit.
+				intValue = unchecked((int)ptrValue.ToInt64());
 				IntPtr lParamPtr = m.LParam;
-				lParamValue = lParamPtr.ToInt32();
+				lParamValue = unchecked((int)lParamPtr.ToInt64());
 
 				string methodName = "NotifyRedirectDeviceChange";
 				bool bNonScriptable = true;
@@ -2226,13 +2226,13 @@ namespace PlugInRDP.RDPControl {
 			get {
 				// This property has been replaced by AdvancedSettings6.RedirectClipboard but got some
 				// ill effects when it was removed. 
-				if (rdpClient7 != null || rdpClient6 != null)
+				if (rdpClient9 != null || rdpClient8 != null || rdpClient7 != null || rdpClient6 != null)
 					return GetValueAsBool("AdvancedSettings6.RedirectClipboard");
 				else
 					return !GetValueAsIntBool("AdvancedSettings2.DisableRdpdr");
 			}
 			set {
-				if (rdpClient7 != null || rdpClient6 != null)
+				if (rdpClient9 != null || rdpClient8 != null || rdpClient7 != null || rdpClient6 != null)
 					SetValue("AdvancedSettings6.RedirectClipboard", value);
 				else
 					SetValue("AdvancedSettings2.DisableRdpdr", value ? 0 : 1);
