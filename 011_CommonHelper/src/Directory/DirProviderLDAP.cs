@@ -491,8 +491,13 @@ namespace CommonHelper.Directory
 
                 if ( findAll ) 
                 {
-                    // FindAll replaces the previous collection without disposing it.
+                    // FindAll replaces the previous collection, which is disposed first.
                     // m_objSearchResultOne is cleared so the getters read from the collection.
+                    if (m_objSearchResult != null)
+                    {
+                        m_objSearchResult.Dispose();
+                        m_objSearchResult = null;
+                    }
                     m_objSearchResult = ds.FindAll();
                     m_objSearchResultOne = null;
                 }
@@ -772,9 +777,10 @@ namespace CommonHelper.Directory
         /// <param name="accountLockedOut">AD: ist das gesuchte User-Account durch Boolean ADS_UF_LOCKOUT gesperrt.</param>
         public override void GetSearchObjectAccountInfo( out bool pwdNeverExpires, out bool accountDisabled, out bool accountLockedOut )
         {
-            // Only works after a FindAll search with at least one hit. A FindOne result or an
-            // empty result makes this line throw.
-            int Aval = (int) m_objSearchResult[m_currentSearchResultIndex-1].Properties["userAccountControl"][0];
+            // Works after a FindAll search with at least one hit or a FindOne hit. An empty
+            // result makes this line throw.
+            SearchResult accountResult = m_objSearchResult != null ? m_objSearchResult[m_currentSearchResultIndex-1] : m_objSearchResultOne;
+            int Aval = (int) accountResult.Properties["userAccountControl"][0];
             pwdNeverExpires = (ADS_UF_DONT_EXPIRE_PASSWD & Aval) > 0;
             accountDisabled = (ADS_UF_ACCOUNTDISABLE & Aval) > 0;
             accountLockedOut = (ADS_UF_LOCKOUT & Aval) > 0;
@@ -1208,9 +1214,8 @@ namespace CommonHelper.Directory
         /// <returns>Eigenschaftswert wenn vorhanden, wenn nicht Null.</returns>
         public override int GetPropertyCountForSearchObject(string propName)
         {
-            // Requires a FindAll result. After a FindOne search m_objSearchResult is null and this
-            // line throws.
-            SearchResult searchResult = m_objSearchResult[m_currentSearchResultIndex - 1];
+            // Uses the FindAll result if present, otherwise the single FindOne hit.
+            SearchResult searchResult = m_objSearchResult != null ? m_objSearchResult[m_currentSearchResultIndex - 1] : m_objSearchResultOne;
             if (searchResult.Properties.Contains(propName))
             {
                 DirectoryEntry dirEntry = null;
@@ -1919,9 +1924,9 @@ namespace CommonHelper.Directory
         /// <returns>string with primFroup</returns>
         private static string GetPrimaryGroupForObjectHelper(string primGroupId, string userSid, string groupSid, GlobalDirEntry gd)
         {
-            // The cache key is the domain's DirRootPath only, so the first primary group resolved
-            // for a domain is returned for every later object in that domain.
-            object cachedPrimGroup = GlobalDirEntry.m_PrimaryGroupsTable[gd.DirRootPath];
+            // The cache key is the primary group's SID, so each resolved primary group is reused
+            // only for objects with that same primary group.
+            object cachedPrimGroup = GlobalDirEntry.m_PrimaryGroupsTable[groupSid];
             if (cachedPrimGroup != null)
             {
                 return (string)cachedPrimGroup;
@@ -1939,9 +1944,9 @@ namespace CommonHelper.Directory
                         // add to table
                         lock (GlobalDirEntry.m_PrimaryGroupsTable.SyncRoot)
                         {
-                            if (!GlobalDirEntry.m_PrimaryGroupsTable.Contains(gd.DirRootPath))
+                            if (!GlobalDirEntry.m_PrimaryGroupsTable.Contains(groupSid))
                             {
-                                GlobalDirEntry.m_PrimaryGroupsTable.Add(gd.DirRootPath, tmpString);
+                                GlobalDirEntry.m_PrimaryGroupsTable.Add(groupSid, tmpString);
                             }
                         }
                         return tmpString;
