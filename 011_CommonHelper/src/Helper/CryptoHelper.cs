@@ -428,8 +428,8 @@ namespace CommonHelper.Helper
           // From SID_AND_ATTRIBUTES without the pointer.
 
 
-          byte[] oByte = new byte[(int)(tokenInformationLength - 8)];
-          Array.Copy(tokenInformation, 8, oByte, 0, (int)tokenInformationLength - 8);
+          byte[] oByte = new byte[(int)(tokenInformationLength - IntPtr.Size * 2)];
+          Array.Copy(tokenInformation, IntPtr.Size * 2, oByte, 0, (int)tokenInformationLength - IntPtr.Size * 2);
 
 
           return oByte;
