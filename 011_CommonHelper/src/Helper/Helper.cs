@@ -230,9 +230,8 @@ namespace CommonHelper.Helper
             }
             else
             {
-                // The column must hold a string, so a column of Guid type throws
-                // InvalidCastException.
-                return new Guid((string)dr[column]);
+                // A column of Guid type is returned as is; any other column must hold a string.
+                return dr[column] is Guid ? (Guid)dr[column] : new Guid((string)dr[column]);
             }
         }
 
@@ -500,6 +499,11 @@ namespace CommonHelper.Helper
                         // String.Replace changes every match in the part, so a password that also
                         // appears in the key name, such as "P", changes the key as well.
                         newPassword = s.Replace(oldPassword, replaceString);
+                        break;
+                    }
+
+                    if (oldPassword.Length == 0)
+                    {
                         break;
                     }
 
