@@ -16,6 +16,10 @@ namespace CommonHelper.Helper
 
                 for (int i = 0; i < addr.Length; i++)
                 {
+                    if (i > 0)
+                    {
+                        strAdress += ",";
+                    }
                     strAdress += addr[i].ToString();
                 }
 
