@@ -170,7 +170,7 @@ namespace CommonHelper.Helper
         public bool WakeUp()
         {
             // Sending to the broadcast address from a UDP socket may need SO_BROADCAST on some
-            // systems, which this socket does not set.
+            // systems, so this socket sets it.
             int sentBytes;
             Socket sckSender = null;
 
@@ -178,6 +178,7 @@ namespace CommonHelper.Helper
             {
                 //using the same UDP Client as the sender 
                 sckSender = new Socket(m_ippMyPoint.AddressFamily, SocketType.Dgram, ProtocolType.Udp);
+                sckSender.EnableBroadcast = true;
                 // Connect on a datagram socket only fixes the default destination, so it succeeds
                 // even when no host answers.
                 sckSender.Connect(m_ippMyPoint);
@@ -200,8 +201,8 @@ namespace CommonHelper.Helper
         /// <param name="macAddress">Enter MAC Address without ":"</param>
         public static bool SendWakeOnLan(string macAddress)
         {
-            // If the address is not exactly 12 characters the array stays all zero and a packet is
-            // still sent.
+            // If the address is not exactly 12 characters the method returns false and nothing is
+            // sent.
             byte[] macBytes = new byte[6];
 
             if (macAddress.Length == 12) // only a MAC address of 12 characters is converted
@@ -218,6 +219,10 @@ namespace CommonHelper.Helper
                 {
                     return false; // bytes couldn't be generated
                 }
+            }
+            else
+            {
+                return false;
             }
             // The UdpClient is never closed or disposed here.
             UdpClient client = new UdpClient();
