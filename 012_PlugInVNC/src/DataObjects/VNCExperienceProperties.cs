@@ -39,6 +39,7 @@ namespace PlugInVNC.DataObjects
                 AutoSizeMode.Equals(vobj.AutoSizeMode)&&
                 ViewOnly.Equals(vobj.ViewOnly)&&
                 ColorMode8Bit.Equals(vobj.ColorMode8Bit)&&
+                ColorDepth.Equals(vobj.ColorDepth)&&
                 CustomCompression.Equals(vobj.CustomCompression)&&
                 CustomJpegQuality.Equals(vobj.CustomJpegQuality)&&
                 CustomCompressionValue.Equals(vobj.CustomCompressionValue)&&
