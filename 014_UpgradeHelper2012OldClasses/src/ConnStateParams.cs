@@ -58,7 +58,7 @@ namespace UpgradeHelper2012.OldClasses
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return ItemId.GetHashCode() ^ (CredId.GetHashCode() * 397);
         }
     }
 }
