@@ -74,10 +74,10 @@ namespace UpgradeHelper2012.OldClasses
                             else
                                 items[1] = pwd;
 
-                            // With an empty new password, items[1] is empty and the '=' below
+                            // When items[1] ends up empty, the '=' below
                             // would not be written. The flag appends it so the key still reads as
                             // "pwd=" rather than a bare "pwd".
-                            if (string.IsNullOrEmpty(pwd))
+                            if (string.IsNullOrEmpty(items[1]))
                                 emptyPwdFound = true;
 
                             passwordFound = true;
@@ -102,7 +102,7 @@ namespace UpgradeHelper2012.OldClasses
                     // The delimiter is empty until the first item is written, so the result never
                     // starts with ';'.
                     newConnectionString += connectionStringsDelimiter + items[0];
-                    if(items.Length>1 && items[1].Length>0)
+                    if(items.Length>1 && !string.IsNullOrEmpty(items[1]))
                         newConnectionString += "=" + items[1];
                     // This runs only for the password item, because the flag is set nowhere else
                     // and is cleared here straight after use.
@@ -334,7 +334,7 @@ namespace UpgradeHelper2012.OldClasses
         /// <returns>A hash code for the current System.Object.</returns>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return UniqueID.GetHashCode();
         }
     }
 
