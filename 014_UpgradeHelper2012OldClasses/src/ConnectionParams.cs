@@ -583,7 +583,7 @@ namespace UpgradeHelper2012.OldClasses
                 cp.SecurityParams = new List<SecurityGroupAssignments>();
                 foreach (SecurityGroupAssignments item in this.SecurityParams)
                 {
-                    cp.SecurityParams.Add(item);
+                    cp.SecurityParams.Add((SecurityGroupAssignments)item.Clone());
                 }
             }
             
