@@ -129,6 +129,10 @@ namespace UpgradeHelper2012.OldClasses
             {
                 string csTemp = ConnectionString;
                 int start = csTemp.ToLower().IndexOf("database=");
+                if (start < 0)
+                {
+                    return csTemp;
+                }
                 int lenght = csTemp.IndexOf(";", start) - start;
                 if (lenght < 0)
                 {
@@ -197,7 +201,7 @@ namespace UpgradeHelper2012.OldClasses
                             break;
                         case "INTEGRATED SECURITY":
                         case "TRUSTED_CONNECTION":
-                            Integrated=true;
+                            Integrated = prop[1].Trim().ToUpper() != "FALSE" && prop[1].Trim().ToUpper() != "NO";
                                 break;
                     }
                     
