@@ -100,9 +100,9 @@ namespace UpgradeHelper2012.OldClasses
                 // it is skipped here.
                 if (fi.Name == "SecurityParams") continue;
 
-                // A null field on this side, such as DisplayName or a string set to null, throws;
-                // LastUpdate is compared to the tick.
-                if (!fi.GetValue(this).Equals(fi.GetValue(obj))) return false;
+                // A null field on either side, such as DisplayName or a string set to null, is
+                // compared without throwing; LastUpdate is compared to the tick.
+                if (!object.Equals(fi.GetValue(this), fi.GetValue(obj))) return false;
             }
 
             return SecurityParamHelper.Equals(this.SecurityParams, ((ExternalAppParams)obj).SecurityParams);
