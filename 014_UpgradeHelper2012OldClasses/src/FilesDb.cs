@@ -57,10 +57,9 @@ namespace UpgradeHelper2012.OldClasses
 
                 if (File.Exists(fileName))
                 {
-                    // The comparisons are exact equality, so the attributes are reset only when
-                    // ReadOnly or Archive is the sole flag set. A combination such as
-                    // ReadOnly|Archive is left as it is.
-                    if (File.GetAttributes(fileName) == FileAttributes.ReadOnly ||
+                    // ReadOnly is tested as a bit, so any combination including it is reset.
+                    // Archive is reset only when it is the sole flag set.
+                    if ((File.GetAttributes(fileName) & FileAttributes.ReadOnly) == FileAttributes.ReadOnly ||
                         File.GetAttributes(fileName) == FileAttributes.Archive)
                     {
                         File.SetAttributes(fileName, FileAttributes.Normal);
