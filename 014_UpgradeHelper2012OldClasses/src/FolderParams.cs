@@ -72,9 +72,8 @@ namespace UpgradeHelper2012.OldClasses
             }
             foreach (FieldInfo info in typeof(FolderParams).GetFields())
             {
-                // Throws NullReferenceException when any field on this instance is null, such as a
-                // string field set to null.
-                if ((info.Name != "SecurityParams") && !info.GetValue(this).Equals(info.GetValue(obj)))
+                // A null field, such as a string field set to null, equals only a null field.
+                if ((info.Name != "SecurityParams") && !object.Equals(info.GetValue(this), info.GetValue(obj)))
                 {
                     return false;
                 }
