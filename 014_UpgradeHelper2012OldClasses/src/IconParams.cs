@@ -114,18 +114,18 @@ namespace UpgradeHelper2012.OldClasses
                         CommonUIHelper.IconGenerator.ColorFromHex(m_BgColor2), GetFont16(), CommonUIHelper.IconGenerator.ColorFromHex(m_FontColor));
                 else if (m_CreateFromPath)
                 {
-                    // Opened without FileAccess.Read, so this needs write access to the icon file,
-                    // unlike the image path below.
-                    FileStream iconStream = new FileStream(m_Filename, FileMode.Open);
+                    // Opened with FileAccess.Read, so read access to the icon file is enough,
+                    // as on the image path below.
+                    FileStream iconStream = new FileStream(m_Filename, FileMode.Open, FileAccess.Read);
                     Icon temp = new Icon(iconStream, 16, 16);
                     iconStream.Close();
                     m_Icon16 = temp;
                 }
                 else
                 {
-                    // Reads the field directly, not the BinaryData property, so bytes are not
-                    // fetched from FilesDb here; a null field throws and falls to the placeholder.
-                    MemoryStream iconStream = new MemoryStream(m_BinaryData);
+                    // Reads through the BinaryData property, so missing bytes are fetched from
+                    // FilesDb here; null data throws and falls to the placeholder.
+                    MemoryStream iconStream = new MemoryStream(BinaryData);
                     Icon temp = new Icon(iconStream, 16, 16);
                     iconStream.Close();
                     m_Icon16 = temp;
@@ -143,14 +143,14 @@ namespace UpgradeHelper2012.OldClasses
                         CommonUIHelper.IconGenerator.ColorFromHex(m_BgColor2), GetFont24(), CommonUIHelper.IconGenerator.ColorFromHex(m_FontColor));
                 else if (m_CreateFromPath)
                 {
-                    FileStream iconStream = new FileStream(m_Filename, FileMode.Open);
+                    FileStream iconStream = new FileStream(m_Filename, FileMode.Open, FileAccess.Read);
                     Icon temp = new Icon(iconStream, 24, 24);
                     iconStream.Close();
                     m_Icon24 = temp;
                 }
                 else
                 {
-                    MemoryStream iconStream = new MemoryStream(m_BinaryData);
+                    MemoryStream iconStream = new MemoryStream(BinaryData);
                     Icon temp = new Icon(iconStream, 24, 24);
                     iconStream.Close();
                     m_Icon24 = temp;
@@ -168,14 +168,14 @@ namespace UpgradeHelper2012.OldClasses
                         CommonUIHelper.IconGenerator.ColorFromHex(m_BgColor2), GetFont32(), CommonUIHelper.IconGenerator.ColorFromHex(m_FontColor));
                 else if (m_CreateFromPath)
                 {
-                    FileStream iconStream = new FileStream(m_Filename, FileMode.Open);
+                    FileStream iconStream = new FileStream(m_Filename, FileMode.Open, FileAccess.Read);
                     Icon temp = new Icon(iconStream, 32, 32);
                     iconStream.Close();
                     m_Icon32 = temp;
                 }
                 else
                 {
-                    MemoryStream iconStream = new MemoryStream(m_BinaryData);
+                    MemoryStream iconStream = new MemoryStream(BinaryData);
                     Icon temp = new Icon(iconStream, 32, 32);
                     iconStream.Close();
                     m_Icon32 = temp;
@@ -204,7 +204,7 @@ namespace UpgradeHelper2012.OldClasses
                 }
                 else
                 {
-                    MemoryStream iconStream = new MemoryStream(m_BinaryData);
+                    MemoryStream iconStream = new MemoryStream(BinaryData);
                     Icon temp = new Icon(iconStream, 16, 16);
                     iconStream.Close();
                     m_Image16 = temp.ToBitmap();
@@ -229,7 +229,7 @@ namespace UpgradeHelper2012.OldClasses
                 }
                 else
                 {
-                    MemoryStream iconStream = new MemoryStream(m_BinaryData);
+                    MemoryStream iconStream = new MemoryStream(BinaryData);
                     Icon temp = new Icon(iconStream, 24, 24);
                     iconStream.Close();
                     m_Image24 = temp.ToBitmap();
@@ -254,7 +254,7 @@ namespace UpgradeHelper2012.OldClasses
                 }
                 else
                 {
-                    MemoryStream iconStream = new MemoryStream(m_BinaryData);
+                    MemoryStream iconStream = new MemoryStream(BinaryData);
                     Icon temp = new Icon(iconStream, 32, 32);
                     iconStream.Close();
                     m_Image32 = temp.ToBitmap();
@@ -564,8 +564,9 @@ namespace UpgradeHelper2012.OldClasses
             ip.FontUnderline16 = FontUnderline16;
             ip.FontUnderline24 = FontUnderline24;
             ip.FontUnderline32 = FontUnderline32;
-            // The clone keeps the same Id, so it Equals the source. CreateFromPath is not copied
-            // and stays true on the clone.
+            // The clone keeps the same Id, so it Equals the source. CreateFromPath is copied
+            // from the source.
+            ip.CreateFromPath = CreateFromPath;
             ip.Id = Id;
             ip.Name = Name;
             ip.Text = Text;
