@@ -62,7 +62,7 @@ namespace UpgradeHelper2012.OldClasses
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return ((((this.m_server == null) ? 0 : this.m_server.GetHashCode()) * 397) ^ (this.m_protocol.GetHashCode() * 31)) ^ this.m_credId;
         }
 
         public int CredId
