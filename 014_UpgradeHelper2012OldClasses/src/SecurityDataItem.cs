@@ -64,7 +64,13 @@ namespace UpgradeHelper2012.OldClasses
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            unchecked
+            {
+                int hash = this.Id;
+                hash = (hash * 397) ^ this.ObjectType.GetHashCode();
+                hash = (hash * 397) ^ (this.ExternalId == null ? 0 : this.ExternalId.GetHashCode());
+                return hash;
+            }
         }
     }
 }
