@@ -370,6 +370,7 @@ namespace UpgradeHelper2012.OldClasses
                             {
                                 // Load errors are reported as a format failure instead of the
                                 // generic Fail from the outer catch.
+                                m_XmlDoc = null;
                                 return SPResult.Fail_FileFormat;
                             }
                         }
@@ -1424,12 +1425,12 @@ namespace UpgradeHelper2012.OldClasses
             int connId;
 
             xmlnodeConns = m_XmlDoc.DocumentElement["Connections"].
-                SelectNodes(string.Format("Connection[@CredId=\"{0}\"]",
+                SelectNodes(string.Format("Connection[CredId=\"{0}\"]",
                         XmlConvert.ToString(credentialsId)));
 
             foreach (XmlNode xmlnode in xmlnodeConns)
             {
-                credsUsage = (CredentialsUsage)XmlConvert.ToInt32(xmlnode.Attributes["CredsUsage"].Value);
+                credsUsage = (CredentialsUsage)XmlConvert.ToInt32(GetElementText(xmlnode, "CredsUsage"));
                 connId = XmlConvert.ToInt32(xmlnode.Attributes["Id"].Value);
 
                 if (credsUsage == CredentialsUsage.Personal)
@@ -1439,12 +1440,12 @@ namespace UpgradeHelper2012.OldClasses
             }
 
             xmlnodeFolders = m_XmlDoc.DocumentElement["Folders"].
-                SelectNodes(string.Format("Folder[@CredId=\"{0}\"]",
+                SelectNodes(string.Format("Folder[CredId=\"{0}\"]",
                         XmlConvert.ToString(credentialsId)));
 
             foreach (XmlNode xmlnode in xmlnodeFolders)
             {
-                credsUsage = (CredentialsUsage)XmlConvert.ToInt32(xmlnode.Attributes["CredsUsage"].Value);
+                credsUsage = (CredentialsUsage)XmlConvert.ToInt32(GetElementText(xmlnode, "CredsUsage"));
                 int folderId = XmlConvert.ToInt32(xmlnode.Attributes["Id"].Value);
 
                 if (credsUsage == CredentialsUsage.Personal)
