@@ -122,11 +122,11 @@ namespace CommonHelper.Directory
         }
 
         /// <summary>
-        /// This is the only overload that passes findAll as false. The others pass true.
+        /// Like the other overloads, this one passes findAll as true.
         /// </summary>
         public int SearchDirObject(string filter, string searchBase, DirSearchType searchType)
         {
-            return SearchDirObject(filter, searchBase, searchType, null, false);
+            return SearchDirObject(filter, searchBase, searchType, null, true);
         }
 
         public int SearchDirObject(string filter, string searchBase, DirSearchType searchType, string[] propToLoad)
