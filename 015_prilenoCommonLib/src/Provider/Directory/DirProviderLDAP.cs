@@ -887,9 +887,13 @@ namespace prileno.CommonLib.Provider.Directory
 
 		public override string GetSidStringForSearchObject(string propName)
 		{
-			if (this.m_objSearchResult[this.m_currentSearchResultIndex - 1].Properties.Contains(propName))
+			if (this.m_objSearchResult != null && this.m_objSearchResult[this.m_currentSearchResultIndex - 1].Properties.Contains(propName))
 			{
 				return Win32API.ConvertByteToStringSid((byte[])m_objSearchResult[this.m_currentSearchResultIndex - 1].Properties[propName][0]);
+			}
+			else if (this.m_objSearchResultOne != null && this.m_objSearchResultOne.Properties.Contains(propName))
+			{
+				return Win32API.ConvertByteToStringSid((byte[])this.m_objSearchResultOne.Properties[propName][0]);
 			}
 			else
 			{
@@ -1511,7 +1515,8 @@ namespace prileno.CommonLib.Provider.Directory
 
 		private static string GetPrimaryGroupForObjectHelper(string primGrpID, string userSid, string groupSid, GlobalDirEntry gd)
 		{			
-			object cachedValue = GlobalDirEntry.m_PrimaryGroupsTable[gd.DirRootPath];
+			string cacheKey = gd.DirRootPath + ";" + primGrpID;
+			object cachedValue = GlobalDirEntry.m_PrimaryGroupsTable[cacheKey];
 			if (cachedValue != null)
 			{
 				return (string)cachedValue;
@@ -1527,9 +1532,9 @@ namespace prileno.CommonLib.Provider.Directory
 
 					lock (GlobalDirEntry.m_PrimaryGroupsTable.SyncRoot)
 					{
-						if (!GlobalDirEntry.m_PrimaryGroupsTable.Contains(gd.DirRootPath))
+						if (!GlobalDirEntry.m_PrimaryGroupsTable.Contains(cacheKey))
 						{
-							GlobalDirEntry.m_PrimaryGroupsTable.Add(gd.DirRootPath, distingName);
+							GlobalDirEntry.m_PrimaryGroupsTable.Add(cacheKey, distingName);
 						}
 					}
 					return distingName;
