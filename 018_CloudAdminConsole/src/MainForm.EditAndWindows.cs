@@ -163,7 +163,10 @@ namespace CloudAdminConsole
         /// </summary>
         private void bgwDelItems_ProgressChanged(object sender, ProgressChangedEventArgs e)
         {
-            progressWindow.SetProgress(String.Format(Properties.Resources.DeleteItem, (string)e.UserState), e.ProgressPercentage);
+            if (progressWindow != null)
+            {
+                progressWindow.SetProgress(String.Format(Properties.Resources.DeleteItem, (string)e.UserState), e.ProgressPercentage);
+            }
         }
 
         private void bgwDelItems_DoWork(object sender, DoWorkEventArgs e)
@@ -429,9 +432,10 @@ namespace CloudAdminConsole
 
                     int oldIndex = -1;
                     Node oldParentNode = TreeHelper.GetNodeById(advTree1.Nodes, oldprntId);
-                    // Assumes the old parent node exists in the tree; a moved top-level item whose
-                    // parent has no node would fail here.
-                    foreach (Node oldNode in oldParentNode.Nodes)
+                    // A moved top-level item whose parent has no node is looked up among the
+                    // tree's root nodes.
+                    NodeCollection oldSiblings = oldParentNode != null ? oldParentNode.Nodes : advTree1.Nodes;
+                    foreach (Node oldNode in oldSiblings)
                     {
                         if ((Guid)oldNode.Tag == (Guid)node.Tag)
                         {
@@ -442,7 +446,7 @@ namespace CloudAdminConsole
                     {
                         // Removal happens only after the loop, so the collection being enumerated
                         // is never changed during the enumeration.
-                        oldParentNode.Nodes.RemoveAt(oldIndex);
+                        oldSiblings.RemoveAt(oldIndex);
                     }
                 }
             }
