@@ -556,7 +556,7 @@ namespace CloudAdminConsole
                 if (ConfigDataAccessor.ConnectionSettings.DeactivateDocking == true)
                 {
                     DockControl dock = (DockControl)sender;
-                    if (dock.DockingRules.AllowFloat == false)
+                    if (dock.DockingRules.AllowFloat == true)
                     {
                         dock.DockingRules.AllowFloat = false;
                     }
@@ -568,9 +568,7 @@ namespace CloudAdminConsole
 
         /// <summary>
         /// Reports whether the window's Guid occurs in the SandDock layout string. The test is true
-        /// when exactly one of the first and last search hits is found. Both searches run on the
-        /// same string, so they are either both -1 or both non-negative, and this expression
-        /// therefore always returns false.
+        /// when either the first or the last search hit is found.
         /// </summary>
         private bool IsWindowInLayout(Guid guid)
         {
@@ -580,7 +578,7 @@ namespace CloudAdminConsole
             string value = guid.ToString().ToLower();
             int index1 = lower.IndexOf(value);
             int index2 = lower.LastIndexOf(value);
-            return ((index1 > -1) != (index2 > -1));
+            return ((index1 > -1) || (index2 > -1));
         }
 
         /// <summary>
