@@ -41,9 +41,13 @@ namespace CloudAdminConsole
 
         TD.SandDock.DockControl FindNextOrPreviousTab(bool prev)
         {
-            // Only the tabs in the layout system of the active tabbed document are cycled. This
-            // throws if no document is active.
+            // Only the tabs in the layout system of the active tabbed document are cycled. If no
+            // document is active, nothing is returned.
             TD.SandDock.DockControl activeControl = this.sandDockManager1.ActiveTabbedDocument;
+            if (activeControl == null)
+            {
+                return null;
+            }
             TD.SandDock.ControlLayoutSystem cls = activeControl.LayoutSystem;
             TD.SandDock.ControlLayoutSystem.DockControlCollection dc = cls.Controls;
             TD.SandDock.DockControl selectedCC = cls.SelectedControl;
@@ -395,10 +399,12 @@ namespace CloudAdminConsole
 
         private void timeOfflineReconnect_Tick(object sender, EventArgs e)
         {
-            // Each tick starts the background reconnect attempt; RunWorkerAsync throws if the
-            // previous attempt is still running, so the interval must be longer than one reconnect
-            // attempt takes.
-            backgroundWorkerOfflineReconnect.RunWorkerAsync();
+            // Each tick starts the background reconnect attempt; a tick that arrives while the
+            // previous attempt is still running is skipped.
+            if (!backgroundWorkerOfflineReconnect.IsBusy)
+            {
+                backgroundWorkerOfflineReconnect.RunWorkerAsync();
+            }
         }
 
         private void backgroundWorkerOfflineReconnect_RunWorkerCompleted(object sender, RunWorkerCompletedEventArgs e)
