@@ -17,6 +17,19 @@ namespace CloudAdminConsole
                     try
                     {                        
                         String pwdCheckEncoded = String.Empty;
+                        CloudAdminCommon.Dialogs.DialogChangePwd dlgChange = null;
+
+                        if ((val == CloudAdminCommon.Config.EnvironmentProtectionTypes.UsernamePassword) || (val == CloudAdminCommon.Config.EnvironmentProtectionTypes.EnvironmentPassword))
+                        {
+                            // Ask user for a new password
+                            dlgChange = new CloudAdminCommon.Dialogs.DialogChangePwd();
+                            dlgChange.AllowEmptyPwd = false;
+
+                            if (dlgChange.ShowDialog() != DialogResult.OK)
+                            {
+                                return;
+                            }
+                        }
 
                         if (!CloudAdminCommon.Access.DataAccessor.ChangeLoginPwdBefore())
                         {
@@ -39,14 +52,7 @@ namespace CloudAdminConsole
                         }
                         else if ((val == CloudAdminCommon.Config.EnvironmentProtectionTypes.UsernamePassword) || (val == CloudAdminCommon.Config.EnvironmentProtectionTypes.EnvironmentPassword))
                         {                            
-                            // Ask user for a new password and save it encrypted
-                            CloudAdminCommon.Dialogs.DialogChangePwd dlgChange = new CloudAdminCommon.Dialogs.DialogChangePwd();
-                            dlgChange.AllowEmptyPwd = false;
-
-                            if (dlgChange.ShowDialog() != DialogResult.OK)
-                            {
-                                return;
-                            }
+                            // Save the new password encrypted
                             
                             prileno.vSIT2.vSecureIT2.InitializeWithPwd(dlgChange.NewPassword);
                             pwdCheckEncoded = System.Convert.ToBase64String(prileno.vSIT2.vSecureIT2.SetClearTextPassword("MyPwdCheck"));
