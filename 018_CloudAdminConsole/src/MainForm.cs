@@ -762,7 +762,10 @@ namespace CloudAdminConsole
                 // The menu is shown relative to the parent of the content control because
                 // e.Position is taken in that coordinate space; the cast assumes every
                 // IDockContextMenu is a UserControl.
-                dockControl.ContextMenuStrip.Show(((UserControl)dockControl).Parent, e.Position);
+                if (dockControl.ContextMenuStrip != null)
+                {
+                    dockControl.ContextMenuStrip.Show(((UserControl)dockControl).Parent, e.Position);
+                }
             }
         }
 
