@@ -165,8 +165,8 @@ namespace PlugInSSHTelnet.Controls
 
         /// <summary>
         /// Starts putty.exe from the application's startup folder with no arguments, so no host or
-        /// credentials are passed on. WaitForExit blocks the UI thread until the external client
-        /// closes.
+        /// credentials are passed on. WaitForExit runs on a thread-pool thread, so the UI thread is
+        /// not blocked while the external client runs.
         /// </summary>
         private void StartPutty()
         {
@@ -175,7 +175,7 @@ namespace PlugInSSHTelnet.Controls
             puttyProcessInfo.FileName = System.IO.Path.Combine(Application.StartupPath, "putty.exe");
             // Process.Start throws if putty.exe is not in the startup folder.
             puttyProcess = System.Diagnostics.Process.Start(puttyProcessInfo);
-            puttyProcess.WaitForExit();
+            System.Threading.ThreadPool.QueueUserWorkItem(state => { puttyProcess.WaitForExit(); puttyProcess.Dispose(); });
         }
        
         #region IRemoteSessionControl Members
