@@ -462,13 +462,15 @@ namespace PlugInSync.Helper
                   // the same list as this level.
                   if (props.FlatSync) //Don't add Folders if FlatSync selected
                   {
-                    CreateADSourceStructureList(newProps, ref syncList);
+                    if (!CreateADSourceStructureList(newProps, ref syncList))
+                      return false;
                   }
                   else
                   {
                     syncList.Add(sp);
                     sp.Childs = new List<SyncParameter>();
-                    CreateADSourceStructureList(newProps, ref sp.Childs);
+                    if (!CreateADSourceStructureList(newProps, ref sp.Childs))
+                      return false;
                   }
                 }
               }
