@@ -572,9 +572,11 @@ namespace PlugInVMware.Controls
                 m_Properties = new EsxSyncProperties();
 
             m_Properties.EsxHost = textBoxEsxHost.Text;
-            // Needs a selected credential node whose Tag holds a Guid, and a selected
-            // KeyValueIntString in each combo below; otherwise these casts throw.
-            m_Properties.CredId = (Guid)comboTreeCredentials.SelectedNode.Tag;
+            // Without a selected credential node CredId keeps its current value; a selected node's
+            // Tag must hold a Guid, and each combo below needs a selected KeyValueIntString;
+            // otherwise these casts throw.
+            if (comboTreeCredentials.SelectedNode != null)
+                m_Properties.CredId = (Guid)comboTreeCredentials.SelectedNode.Tag;
             m_Properties.DeleteOption = (SyncOptions.SyncDeleteOptions)((KeyValueIntString)comboBoxExDeleteObjects.SelectedItem).Key;
             m_Properties.SyncType = (SyncType)((KeyValueIntString)comboBoxExSyncType.SelectedItem).Key;
             m_Properties.Mapping = (SyncMapping)((KeyValueIntString)comboBoxExMapping.SelectedItem).Key;
