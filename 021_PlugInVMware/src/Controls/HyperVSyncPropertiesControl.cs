@@ -100,9 +100,12 @@ namespace PlugInVMware.Controls
                 m_Properties = new HyperVSyncProperties();
             }
             m_Properties.HyperVHost = textBoxHyperVHost.Text;
-            // Expects a selected credential node whose Tag is a Guid, and a selected item in both
-            // combo boxes.
-            m_Properties.CredId = (Guid)comboTreeCredentials.SelectedNode.Tag;
+            // CredId keeps its value when no credential node is selected; a selected node's Tag
+            // must be a Guid, and both combo boxes need a selected item.
+            if (comboTreeCredentials.SelectedNode != null)
+            {
+                m_Properties.CredId = (Guid)comboTreeCredentials.SelectedNode.Tag;
+            }
             m_Properties.DeleteOption = (SyncDeleteOptions) (comboBoxExDeleteObjects.SelectedItem as KeyValueIntString).Key;
             m_Properties.SyncType = (SyncType)(comboBoxExSyncType.SelectedItem as KeyValueIntString).Key;
             
