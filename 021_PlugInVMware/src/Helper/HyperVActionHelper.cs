@@ -51,7 +51,7 @@ namespace PlugInVMware.Helper
                     var environment = new MSHEnvironment();
                     var virtualEnvironment = GetVirtualEnvironment(connectionId);
                     // GetVirtualEnvironment has already posted a warning when it returns null.
-                    if (virtualEnvironment == null) return;
+                    if (virtualEnvironment == null) continue;
 
                     environment.ConnectEnvironment4Job(virtualEnvironment);
 
