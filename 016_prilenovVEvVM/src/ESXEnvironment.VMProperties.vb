@@ -720,11 +720,13 @@ Partial Public Class ESXEnvironment
                 Dim tmp As VEVirtualDisk = myVM.VirtualDisks.Item(myVM.VirtualDisks.Keys(0))
                 ' The datastore fields at VM level come from the disk at Keys(0) of VirtualDisks.
                 Dim vmDatastore As VEStructureItem = tmp.Datastore
-                myVM.DatastoreIdentifier = vmDatastore.Identifier
-                myVM.DatastoreType = vmDatastore.MyType
-                myVM.DatastoreCapacity = vmDatastore.CapacityTotal
-                myVM.DatastoreFreeSpace = vmDatastore.CapacityFree
-                myVM.DatastoreName = vmDatastore.Name
+                If Not vmDatastore Is Nothing Then
+                    myVM.DatastoreIdentifier = vmDatastore.Identifier
+                    myVM.DatastoreType = vmDatastore.MyType
+                    myVM.DatastoreCapacity = vmDatastore.CapacityTotal
+                    myVM.DatastoreFreeSpace = vmDatastore.CapacityFree
+                    myVM.DatastoreName = vmDatastore.Name
+                End If
 
                 ' The configuration file datastore is matched by name among the disks' datastores
                 ' and copied, so the VM does not share the disk's instance.
