@@ -644,9 +644,8 @@ Partial Public Class ESXEnvironment
     End Sub
 
     Private Sub m_service_Destroy_TaskCompleted(ByVal sender As Object, ByVal e As Vim25Api.Destroy_TaskCompletedEventArgs) Handles m_service.Destroy_TaskCompleted
-        ' Every exception raised inside the polling loop is swallowed here. A failure while
-        ' reading task state ends the handler without raising any error or deletion
-        ' notification.
+        ' An exception raised inside the polling loop ends the handler and is reported as a
+        ' task error notification.
         Try
             ' The completion event only reports that the destroy task was created on the
             ' server. This loop polls that task's TaskInfo until it reports error or success,
@@ -664,12 +663,12 @@ Partial Public Class ESXEnvironment
                     ' m_lstTaskDescs maps a task description id to display text. When the id
                     ' has no entry, strInfo stays empty and the error is reported with an
                     ' empty task label.
-                    If m_lstTaskDescs.ContainsKey(tinfo.descriptionId) Then
+                    If tinfo IsNot Nothing AndAlso m_lstTaskDescs.ContainsKey(tinfo.descriptionId) Then
                         strInfo = m_lstTaskDescs(tinfo.descriptionId)
                     End If
                     ' The message comes from the task's own error, not from the event
                     ' arguments, because the event reported only the task's creation.
-                    EventTaskErrorOccurred(strInfo, tinfo.error.localizedMessage, CType(e.UserState, VirtualMachine).Identifier, Nothing, Me.ConnectedAddress)
+                    EventTaskErrorOccurred(strInfo, If(tinfo Is Nothing, String.Empty, tinfo.error.localizedMessage), CType(e.UserState, VirtualMachine).Identifier, Nothing, Me.ConnectedAddress)
                     Return
                 ElseIf tinfo.state = Vim25Api.TaskInfoState.success Then
                     ' A deleted child is reported only after the server task has reached
@@ -683,7 +682,8 @@ Partial Public Class ESXEnvironment
                 End If
             End While
         Catch ex As Exception
-
+            Dim err As Exception = If(e.Error, ex)
+            EventTaskErrorOccurred(err.Source, err.Message, CType(e.UserState, VirtualMachine).Identifier, Nothing, Me.ConnectedAddress)
         End Try
     End Sub
 
