@@ -267,7 +267,7 @@ Partial Public Class ESXEnvironment
 			End While
 			m_bgwMonitoringTask.ReportProgress(100)
 		Catch ex As Exception
-
+			EventTaskErrorOccurred(ex.Source, ex.Message, Nothing, Nothing, ConnectedAddress)
 		End Try
 	End Sub
 
