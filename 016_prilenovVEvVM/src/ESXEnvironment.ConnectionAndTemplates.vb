@@ -68,7 +68,7 @@ Partial Public Class ESXEnvironment
         End With
 
         Me.m_service = New Vim25Api.VimService
-        Me.m_service.Url = String.Concat("https://", EnvironmentAddress, "/sdk")
+        Me.m_service.Url = String.Concat("https://", EnvironmentAddress, If(Port > 0, ":" & Port.ToString(), String.Empty), "/sdk")
         Me.m_service.CookieContainer = New System.Net.CookieContainer
         Me.m_service.AllowAutoRedirect = True
         'create service reference, not World wide ConnectionEntities object!
@@ -220,6 +220,10 @@ Partial Public Class ESXEnvironment
             Return Copy
         End If
         Copy.SourceMachine = Me.GetVirtualMachineOrTemplate(SourceIdentifier, True)
+        If Copy.SourceMachine Is Nothing Then
+            Copy.Result = CloneCreateResults.SourceVMMissing
+            Return Copy
+        End If
         Dim NewProperties As New PropertiesToCommit(VirtualEnvironmentType.VMware)
         With NewProperties
             .VMName = NewName
@@ -239,7 +243,7 @@ Partial Public Class ESXEnvironment
             Copy.ErrorDescription = ex.Message
             Copy.Result = CloneCreateResults.ErrorOccurred
         End Try
-        If Asynchron Then
+        If Asynchron OrElse String.IsNullOrEmpty(strTaskID) Then
             Return Copy
         End If
         Dim oMOR As Vim25Api.ManagedObjectReference = Me.GetManagedObjectByType(VEStructureTypes.Task, strTaskID)
