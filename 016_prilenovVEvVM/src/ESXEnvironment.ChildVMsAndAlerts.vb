@@ -168,10 +168,12 @@ Partial Public Class ESXEnvironment
                         End If
                     End With
 
-                    With dicAlarmInfos(state.alarm.Value)
-                        alarm.AlarmDescription = .description
-                        alarm.AlarmName = .name
-                    End With
+                    If dicAlarmInfos.ContainsKey(state.alarm.Value) Then
+                        With dicAlarmInfos(state.alarm.Value)
+                            alarm.AlarmDescription = .description
+                            alarm.AlarmName = .name
+                        End With
+                    End If
 
                     lstAlarms.Add(intIndex, DirectCast(alarm.Clone(), VEAlarm))
                     intIndex += 1
@@ -411,6 +413,33 @@ Partial Public Class ESXEnvironment
         dcToDsf.selectSet = New SelectionSpec() {New SelectionSpec()}
         dcToDsf.selectSet(0).name = "visitFolders"
 
+        Dim crToH As New TraversalSpec()
+        crToH.name = "crToH"
+        crToH.type = "ComputeResource"
+        crToH.path = "host"
+        crToH.skip = False
+        crToH.skipSpecified = True
+        crToH.selectSet = New SelectionSpec() {New SelectionSpec()}
+        crToH.selectSet(0).name = "HToVm"
+
+        Dim dcToVmf As New TraversalSpec()
+        dcToVmf.name = "dcToVmf"
+        dcToVmf.type = "Datacenter"
+        dcToVmf.path = "vmFolder"
+        dcToVmf.skip = False
+        dcToVmf.skipSpecified = True
+        dcToVmf.selectSet = New SelectionSpec() {New SelectionSpec()}
+        dcToVmf.selectSet(0).name = "visitFolders"
+
+        Dim HToVm As New TraversalSpec()
+        HToVm.name = "HToVm"
+        HToVm.type = "HostSystem"
+        HToVm.path = "vm"
+        HToVm.skip = False
+        HToVm.skipSpecified = True
+        HToVm.selectSet = New SelectionSpec() {New SelectionSpec()}
+        HToVm.selectSet(0).name = "visitFolders"
+
         Dim visitFolders As New TraversalSpec()
         visitFolders.name = "visitFolders"
         visitFolders.type = "Folder"
@@ -426,7 +455,7 @@ Partial Public Class ESXEnvironment
         visitFolders.selectSet(5).name = "HToVm"
         visitFolders.selectSet(6).name = "rpToVm"
 
-        Dim selectionSpecs() As SelectionSpec = New SelectionSpec() {visitFolders, dcToDsf, dspToDs, crToRp, rpToRp, rpToVm}
+        Dim selectionSpecs() As SelectionSpec = New SelectionSpec() {visitFolders, dcToDsf, dspToDs, crToRp, rpToRp, rpToVm, dcToVmf, crToH, HToVm}
 
         Dim propSpec As New PropertySpec()
         propSpec.type = "VirtualMachine"
@@ -600,11 +629,13 @@ Partial Public Class ESXEnvironment
             ' SetDatastoreProperties stores.
             decLargest = 0
 
-            For Each dsEntry As VEStructureItem In podItem.Datastores.Values
-                decLargest = Math.Max(decLargest, dsEntry.CapacityFree)
-            Next
+            If podItem IsNot Nothing Then
+                For Each dsEntry As VEStructureItem In podItem.Datastores.Values
+                    decLargest = Math.Max(decLargest, dsEntry.CapacityFree)
+                Next
 
-            podItem.CapacityFreeLargest = decLargest
+                podItem.CapacityFreeLargest = decLargest
+            End If
         End If
 
         Return podItem
