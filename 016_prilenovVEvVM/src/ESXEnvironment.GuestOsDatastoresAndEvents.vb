@@ -412,9 +412,7 @@ Partial Public Class ESXEnvironment
 
                     ' The literal "{0}" passed as the sixth argument survives this Format as a
                     ' placeholder, so the third pass below can fill in the largest member free
-                    ' space with a second Format. Because DisplayName is formatted twice,
-                    ' braces in the pod name or in the localized strings are read as format
-                    ' items on that second pass.
+                    ' space by replacing that text.
                     item.DisplayName = String.Format("{0} ({1}, {2}) {3} {4}: {5}; {6} {7}: {8} ({9}) {10}", _
                                                      item.Name, _
                                                      EnvironmentSpecificStrings.GetString("DatastoreCluster"), _
@@ -478,7 +476,7 @@ Partial Public Class ESXEnvironment
                 Next
                 dsc.CapacityFreeLargest = largest
                 ' Fills the "{0}" that the first pass left in DisplayName.
-                dsc.DisplayName = String.Format(dsc.DisplayName, largest.ToString)
+                dsc.DisplayName = dsc.DisplayName.Replace("{0}", largest.ToString)
             Next
         End If
 
