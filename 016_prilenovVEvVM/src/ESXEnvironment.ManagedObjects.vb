@@ -30,12 +30,13 @@ Partial Public Class ESXEnvironment
     Private Function GetFolder(ByVal ParentObject As VimApi.ManagedObjectReference) As VEStructureItem
         ' get the name of the folder
         Dim aryProperties As VimApi.DynamicProperty() = GetProperties(ParentObject, New String() {"name", "childEntity"})
+        If aryProperties Is Nothing Then aryProperties = New VimApi.DynamicProperty() {}
         Dim strName As String = String.Empty
         ' The order of the returned properties is not tied to the order requested, so both
         ' positions are checked for "name".
-        If aryProperties(0).name = "name" Then
+        If aryProperties.Length > 0 AndAlso aryProperties(0).name = "name" Then
             strName = aryProperties(0).val.ToString
-        ElseIf aryProperties(1).name = "name" Then
+        ElseIf aryProperties.Length > 1 AndAlso aryProperties(1).name = "name" Then
             strName = aryProperties(1).val.ToString
         End If
         ' The folder named "vm" is shown with the localized root folder text instead of its
@@ -94,6 +95,7 @@ Partial Public Class ESXEnvironment
             ' With no properties (no connection or unknown object), the path built so far is
             ' returned.
             If aryProperty Is Nothing Then Exit Do
+            IsTopReached = True
             For Each oProperty As VimApi.DynamicProperty In aryProperty
                 Select Case oProperty.name.ToLower
                     Case "name"
@@ -120,7 +122,7 @@ Partial Public Class ESXEnvironment
                         ChildObject = oProperty.val
                         ' A missing parent ends the loop after the current property set is
                         ' finished.
-                        If ChildObject Is Nothing Then IsTopReached = True
+                        IsTopReached = (ChildObject Is Nothing)
                 End Select
             Next
         Loop While Not IsTopReached
@@ -378,7 +380,7 @@ Partial Public Class ESXEnvironment
 
         ' get all networks for the host
         Dim HostProperty As Vim25Api.DynamicProperty = GetProperty(New Vim25Api.ManagedObjectReference With {.type = "HostSystem", .Value = ParentIdentifier}, "network")
-        If HostProperty.val IsNot Nothing Then
+        If HostProperty IsNot Nothing AndAlso HostProperty.val IsNot Nothing Then
             For Each dvSwitch As Vim25Api.ManagedObjectReference In HostProperty.val
                 ' One item is reused for every network, so Clear must run first or values from
                 ' the previous network would carry over. Only clones go into the result.
