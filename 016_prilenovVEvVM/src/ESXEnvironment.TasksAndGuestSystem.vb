@@ -198,7 +198,7 @@ Partial Public Class ESXEnvironment
 
         If Not td Is Nothing AndAlso Not td.state Is Nothing Then
             For Each ed As Vim25Api.ElementDescription In td.state
-                m_lstTaskStates.Add(ed.key, ed.summary)
+                m_lstTaskStates(ed.key) = ed.summary
             Next
         End If
 
@@ -210,7 +210,7 @@ Partial Public Class ESXEnvironment
             For Each ed As Vim25Api.ElementDescription In td.methodInfo
                 ' Keys are the method ids that GetTasks looks up by TaskInfo.descriptionId. The
                 ' label is stored as the readable task description.
-                m_lstTaskDescs.Add(ed.key, ed.label)
+                m_lstTaskDescs(ed.key) = ed.label
             Next
         End If
 
