@@ -148,7 +148,10 @@ Partial Public Class ESXEnvironment
             Try
                 If Not ret Is Nothing Then
                     If Not sic Is Nothing Then
-                        ret.Logout(sic.sessionManager)
+                        Try
+                            ret.Logout(sic.sessionManager)
+                        Catch
+                        End Try
                     End If
                     ret.Dispose()
                 End If
