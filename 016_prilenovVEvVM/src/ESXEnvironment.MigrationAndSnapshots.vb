@@ -439,10 +439,10 @@ Partial Public Class ESXEnvironment
                     End If
                     ' vmName holds the description text looked up by the task's descriptionId. It
                     ' stays empty when the id is unknown.
-                    If m_lstTaskDescs.ContainsKey(currentTaskInfo.descriptionId) Then
+                    If Not currentTaskInfo Is Nothing AndAlso m_lstTaskDescs.ContainsKey(currentTaskInfo.descriptionId) Then
                         vmName = m_lstTaskDescs(currentTaskInfo.descriptionId)
                     End If
-                    EventTaskErrorOccurred(vmName, currentTaskInfo.[error].localizedMessage, VM.Identifier, Nothing, ConnectedAddress)
+                    EventTaskErrorOccurred(vmName, If(currentTaskInfo Is Nothing, String.Empty, currentTaskInfo.[error].localizedMessage), VM.Identifier, Nothing, ConnectedAddress)
                     Exit While
                 End If
 
@@ -457,7 +457,7 @@ Partial Public Class ESXEnvironment
                 System.Threading.Thread.Sleep(500)
             End While
         Catch ex As Exception
-
+            EventTaskErrorOccurred(String.Empty, ex.Message, VM.Identifier, Nothing, ConnectedAddress)
         End Try
 
 
