@@ -102,8 +102,8 @@ Public Class VMwareLogicHelperClass
             ' installed client leads on to the interop file checks below.
             If IsProductInstalled(vec.vSphereClientProductCode, DisplayVersion, ProductGuid, InstallDate) Then
                 'The required vSphere client is installed but some files are missing. Check if the expected interop files exist
-                Dim ASSEMBLYFILE = String.Format("{0}\{1}\AxInterop.VMwareRemoteConsoleTypeLib.dll", Environment.CurrentDirectory, vec.VSphereInteropAssemblyFolder)
-                Dim INTEROPFILE = String.Format("{0}\{1}\Interop.VMwareRemoteConsoleTypeLib.dll", Environment.CurrentDirectory, vec.VSphereInteropAssemblyFolder)
+                Dim ASSEMBLYFILE = String.Format("{0}\{1}\AxInterop.VMwareRemoteConsoleTypeLib.dll", Application.StartupPath, vec.VSphereInteropAssemblyFolder)
+                Dim INTEROPFILE = String.Format("{0}\{1}\Interop.VMwareRemoteConsoleTypeLib.dll", Application.StartupPath, vec.VSphereInteropAssemblyFolder)
                 If Not System.IO.File.Exists(ASSEMBLYFILE) Then
                     Result.ErrorDescription = String.Format(MainResources.GetString("ErrorMissingFile"), ASSEMBLYFILE)
                     Result.MissingFile = ASSEMBLYFILE
