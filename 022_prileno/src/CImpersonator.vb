@@ -87,6 +87,9 @@ Public Class CImpersonator
             If tokenDuplicate <> IntPtr.Zero Then
                 CloseHandle(tokenDuplicate)
             End If
+            If tempWindowsIdentity IsNot Nothing Then
+                tempWindowsIdentity.Dispose()
+            End If
         End Try
     End Sub
 
