@@ -127,7 +127,9 @@ Public Class CPowershellHelper : Implements IDisposable
     Public Property PSRunspace(Optional RSIndex As Integer = 0) As Runspace
         Get
             Dim strKey As String = m_Servername & m_Username & m_Password
-            Return m_colRunspaces.Item(strKey)
+            Dim rs As Runspace = Nothing
+            m_colRunspaces.TryGetValue(strKey, rs)
+            Return rs
         End Get
         Private Set(ByVal value As Runspace)
             Dim strKey As String = m_Servername & m_Username & m_Password
@@ -296,7 +298,7 @@ Public Class CPowershellHelper : Implements IDisposable
                 ' Wait 5 seconds to recheck runspace
                 System.Threading.Thread.Sleep(5000)
             End If
-            If IsPowerShellAvailable() Then
+            If PSRunspace(0).RunspaceStateInfo.State = RunspaceState.Opened Then
                 Return
             Else
                 ' Connect new runspace
@@ -368,7 +370,8 @@ Public Class CPowershellHelper : Implements IDisposable
         If Not String.IsNullOrEmpty(ScriptContents) Then
             Using PowerShell As PowerShell = PowerShell.Create()
                 PowerShell.RunspacePool = PSRunspacePool
-                Assembly.GetExecutingAssembly.GetManifestResourceStream("prileno.Version.xml")
+                Using VersionStream As System.IO.Stream = Assembly.GetExecutingAssembly.GetManifestResourceStream("prileno.Version.xml")
+                End Using
 
                 PowerShell.Commands.AddScript(String.Format(My.Resources.PSSC_ImportModule, "virtualmachinemanager"))
                 PowerShell.Commands.AddScript(String.Join("|", ScriptContents))
@@ -397,8 +400,8 @@ Public Class CPowershellHelper : Implements IDisposable
                     ' there is none.
                     Retval(index) = DirectCast(ResultValue.BaseObject, String)
                 Catch ex As Exception
-                    For Each Prop As PSNoteProperty In ResultValue.Properties
-                        If Prop.TypeNameOfValue = "System.String" Then
+                    For Each Prop As PSPropertyInfo In ResultValue.Properties
+                        If TypeOf Prop Is PSNoteProperty AndAlso Prop.TypeNameOfValue = "System.String" Then
                             Retval(index) = DirectCast(Prop.Value, String)
                             Exit For
                         End If
