@@ -54,7 +54,7 @@ Public Class CreatePropertiesToCommit
 	Public SCVMMPinToPath As Boolean = False
 
 	''' <summary>
-	''' Clear() leaves this field alone; only Initialize4VEType sets it within this class.
+	''' Clear() leaves this field alone; only Initialize4VEType and Clone set it within this class.
 	''' LoadProperties passes it to CreateDiskOptions, so set it before loading any disk rows.
 	''' </summary>
 	Public VEType As VirtualEnvironmentType
@@ -213,6 +213,7 @@ Public Class CreatePropertiesToCommit
 			.SCVMMAddPathToList = Me.SCVMMAddPathToList
 			.SCVMMPinToPath = Me.SCVMMPinToPath
 
+			.VEType = Me.VEType
 			.VEVersion = Me.VEVersion
 
 		End With
@@ -475,7 +476,7 @@ Public Class CreatePropertiesToCommit
 		myDataRow("VEType") = VEType
 		myDataRow("ObjectID") = ObjectID
 		myDataRow("SettingID") = VESettings.CreateTemplateGuestType
-		myDataRow("SettingValue") = Me.GuestOsFamilyID.ToString
+		myDataRow("SettingValue") = If(Me.GuestOsFamilyID, String.Empty)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		Table.Rows.Add(myDataRow)
 		myID += 1
@@ -783,6 +784,47 @@ Public Class CreatePropertiesToCommit
 		myDataRow("SettingID") = VESettings.VEVersion
 		' Stored by name, to match the Enum.Parse in LoadProperties.
 		myDataRow("SettingValue") = VEVersion.ToString
+		myDataRow("ModifiedFrom") = currentUserFullName
+		Table.Rows.Add(myDataRow)
+
+		'MicrosoftSpecific settings
+		myID += 1
+		myDataRow = Table.NewRow
+		myDataRow("ID") = myID
+		myDataRow("VEType") = VEType
+		myDataRow("ObjectID") = ObjectID
+		myDataRow("SettingID") = VESettings.SCVMMStoreInLibrary
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.SCVMMStoreInLibrary)
+		myDataRow("ModifiedFrom") = currentUserFullName
+		Table.Rows.Add(myDataRow)
+
+		myID += 1
+		myDataRow = Table.NewRow
+		myDataRow("ID") = myID
+		myDataRow("VEType") = VEType
+		myDataRow("ObjectID") = ObjectID
+		myDataRow("SettingID") = VESettings.SCVMMAddPathToList
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.SCVMMAddPathToList)
+		myDataRow("ModifiedFrom") = currentUserFullName
+		Table.Rows.Add(myDataRow)
+
+		myID += 1
+		myDataRow = Table.NewRow
+		myDataRow("ID") = myID
+		myDataRow("VEType") = VEType
+		myDataRow("ObjectID") = ObjectID
+		myDataRow("SettingID") = VESettings.SCVMMPinToPath
+		myDataRow("SettingValue") = VELogicHelperClass.BooleanToString(Me.SCVMMPinToPath)
+		myDataRow("ModifiedFrom") = currentUserFullName
+		Table.Rows.Add(myDataRow)
+
+		myID += 1
+		myDataRow = Table.NewRow
+		myDataRow("ID") = myID
+		myDataRow("VEType") = VEType
+		myDataRow("ObjectID") = ObjectID
+		myDataRow("SettingID") = VESettings.SCVMMFilePath
+		myDataRow("SettingValue") = If(Me.SCVMMFilePath, String.Empty)
 		myDataRow("ModifiedFrom") = currentUserFullName
 		Table.Rows.Add(myDataRow)
 
