@@ -114,10 +114,13 @@ Namespace GuestCustomization
                 If Me.NetworkAdapterIpSettings Is Nothing Then
                     .NetworkAdapterIpSettings = Nothing
                 Else
-                    ' Array.Clone makes a shallow copy. The copy gets its own array, but each
-                    ' element still refers to the same NetworkAdapterIpSetting object, so changing
-                    ' an adapter's fields through the copy also changes the original.
+                    ' The copy gets its own array, and each element is replaced by its own
+                    ' NetworkAdapterIpSetting object with its own gateway arrays, so changing
+                    ' an adapter's fields through the copy never changes the original.
                     .NetworkAdapterIpSettings = DirectCast(Me.NetworkAdapterIpSettings.Clone(), NetworkAdapterIpSetting())
+                    For i As Integer = 0 To .NetworkAdapterIpSettings.Length - 1
+                        .NetworkAdapterIpSettings(i) = CopyAdapterSetting(Me.NetworkAdapterIpSettings(i))
+                    Next
                 End If
 
             End With
@@ -137,6 +140,19 @@ Namespace GuestCustomization
             ' This is a typed wrapper around Clone, so it has the same copy depth.
             Return DirectCast(Me.Clone(), GuestCustomizationProperties)
 
+        End Function
+
+        Private Shared Function CopyAdapterSetting(ByVal src As NetworkAdapterIpSetting) As NetworkAdapterIpSetting
+            If src Is Nothing Then Return Nothing
+            Dim dst As New NetworkAdapterIpSetting
+            dst.MacAddress = src.MacAddress
+            dst.IPv4Address = src.IPv4Address
+            dst.IPv4SubnetMask = src.IPv4SubnetMask
+            If src.IPv4Gateways IsNot Nothing Then dst.IPv4Gateways = DirectCast(src.IPv4Gateways.Clone(), String())
+            dst.IPv6Address = src.IPv6Address
+            dst.IPv6SubnetMask = src.IPv6SubnetMask
+            If src.IPv6Gateways IsNot Nothing Then dst.IPv6Gateways = DirectCast(src.IPv6Gateways.Clone(), String())
+            Return dst
         End Function
 
     End Class
