@@ -593,6 +593,8 @@ Public Class PropertiesToCommit
 
                 For Each nao In .Networks.Values
                     cloneTemplateNetworkControllerCount += 1
+                    ' Only four controller settings exist, so adapters past the fourth are not written.
+                    If cloneTemplateNetworkControllerCount > 4 Then Exit For
                     id += 1
                     row = Table.NewRow
                     row("ID") = id
