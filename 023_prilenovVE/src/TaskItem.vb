@@ -115,7 +115,7 @@ Public Class TaskItemComplete
     Public Overrides Function ToString() As String
         Dim Builder As New System.Text.StringBuilder
         Builder.Append(MyBase.ToString)
-        Builder.Append("EntityName:")
+        Builder.Append(",EntityName:")
         Builder.Append(EntityName)
         Builder.Append(",StateDescription:")
         Builder.Append(StateDescription)
@@ -127,7 +127,7 @@ Public Class TaskItemComplete
         Builder.Append(QueuedTime.ToString)
         Builder.Append(",EndTime:")
         Builder.Append(EndTime.ToString)
-        Builder.Append("ReasonUsername:")
+        Builder.Append(",ReasonUsername:")
         Builder.Append(ReasonUsername)
         Return Builder.ToString
     End Function
