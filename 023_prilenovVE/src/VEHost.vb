@@ -67,6 +67,7 @@ Public Class VEHost
             .CPUCount = Me.CPUCount
             .CPUMhz = Me.CPUMhz
             .Memory = Me.Memory
+            If Me.ExtendedProperties IsNot Nothing Then .ExtendedProperties = New Dictionary(Of String, String)(Me.ExtendedProperties)
         End With
 
         Return MyObjCopy
