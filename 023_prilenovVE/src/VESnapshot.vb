@@ -56,6 +56,7 @@ Public Class VESnapshot
             .Name = Me.Name
             .Description = Me.Description
             .Identifier = Me.Identifier
+            .CreationTime = Me.CreationTime
 
             ' Each child is copied recursively, so the copy shares no nodes with the source. A
             ' tree that contains itself would make this recurse without end.
