@@ -296,6 +296,7 @@ Public Class VirtualMachine
         IsTemplate = False
         ToolsStatus = VMToolsStatus.Unknown
         Memory = 0
+        vCPU = 0
         Name = String.Empty
         NetworkAdapter = New SortedList(Of Integer, prileno.WinCommonLib.Networking.NetworkAdapter)
         VMConfigFileDatastore = Nothing
@@ -378,6 +379,7 @@ Public Class VirtualMachine
             .IsTemplate = Me.IsTemplate
             .ToolsStatus = Me.ToolsStatus
             .Memory = Me.Memory
+            .vCPU = Me.vCPU
             .Name = Me.Name
 
             'NetworkAdapter Copy
@@ -491,6 +493,7 @@ Public Class VirtualMachine
             Me.IsTemplate = .IsTemplate
             Me.ToolsStatus = .ToolsStatus
             Me.Memory = .Memory
+            Me.vCPU = .vCPU
             Me.Name = .Name
 
             'NetworkAdapter Copy
