@@ -101,7 +101,7 @@ namespace CloudAdminAPI.DataObjects {
 
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			return m_ItemId.GetHashCode();
 		}
 
 		}

@@ -79,7 +79,7 @@ namespace CloudAdminAPI.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return m_PropertiesId.GetHashCode();
         }
     }
 }

@@ -79,7 +79,7 @@ namespace CloudAdminAPI.DataObjects {
 
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			return this.ItemId.GetHashCode();
 		}
 
 		#region ICloneable Members

@@ -32,11 +32,11 @@ namespace CloudAdminAPI.Security {
 		}
 
 		/// <summary>
-		/// Reference hash, so equal users can differ in hash.
+		/// Hashes Username only, so equal users share a hash.
 		/// </summary>
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			return Username == null ? 0 : Username.GetHashCode();
 		}
 	}
 }

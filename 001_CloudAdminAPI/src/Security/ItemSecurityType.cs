@@ -204,7 +204,7 @@ namespace CloudAdminAPI.Security
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return m_GroupText == null ? 0 : m_GroupText.GetHashCode();
         }
     }
 }

@@ -50,7 +50,7 @@ namespace CloudAdminAPI.Security {
 		}
 
 		public override int GetHashCode() {
-			return base.GetHashCode();
+			return this.ItemId.GetHashCode();
 		}
 
 		#region ICloneable Members

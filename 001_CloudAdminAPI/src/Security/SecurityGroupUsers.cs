@@ -33,11 +33,11 @@ namespace CloudAdminAPI.Security {
 		}
 
 		/// <summary>
-		/// Hash stays reference based, so equal instances can land in different hash buckets.
+		/// Hashes Username only, so equal instances land in the same hash bucket.
 		/// </summary>
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			return Username == null ? 0 : Username.GetHashCode();
 		}
 	}
 }
