@@ -43,9 +43,7 @@ namespace PlugInICA.DataObjects
 
         public override int GetHashCode()
         {
-            // Reference-based hash, so two instances that are Equal usually hash differently;
-            // hashed collections will not match them by value.
-            return base.GetHashCode();
+            return Port == null ? 0 : Port.GetHashCode();
         }
         #endregion
 
