@@ -109,8 +109,8 @@ namespace CloudAdminDataAccess
                 m_Properties.Clear();
             if (m_PropertiesUsage != null)
                 m_PropertiesUsage.Clear();
-            if (m_SecurityGroups != null)
-                m_SecurityGroups.Clear();
+            // The file store hands out its own group list, so it is replaced here, not cleared.
+            m_SecurityGroups = new List<SecurityGroup>();
             if (m_SecurityGroupAssignments != null)
                 m_SecurityGroupAssignments.Clear();
             // ConsoleUserSetList can store a null list, so this one is re-created before it is
