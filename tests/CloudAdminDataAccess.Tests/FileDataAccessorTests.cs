@@ -84,6 +84,16 @@ public class FileDataAccessorTests : IDisposable
     }
 
     [Fact]
+    public void DamagedFileWithoutBackupIsNotRead()
+    {
+        new FileDataAccessor(File1);
+        File.WriteAllText(File1, "<SettingsData><Data>broken");
+        FileDataAccessor store = new FileDataAccessor(File1);
+        Assert.True(store.NoFileRead);
+        Assert.False(store.InitializedSuccessfully);
+    }
+
+    [Fact]
     public void CacheExportRoundTripsThroughSettingsFile()
     {
         CacheAccessor cache = new CacheAccessor { IsActive = true };
