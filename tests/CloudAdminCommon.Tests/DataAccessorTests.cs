@@ -261,5 +261,17 @@ namespace CloudAdminCommon.Tests
             Assert.Contains("delete?", text);
             Assert.Equal(2, handler.GetAllMessages().Count);
         }
+
+        [Fact]
+        public void SecurityGroupsOfAFileEnvironmentSurviveARefresh()
+        {
+            XmlDataStruct data = new XmlDataStruct();
+            data.SecurityGroups.Add(new SecurityGroup() { GroupId = Guid.NewGuid(), Groupname = "Admins" });
+            OpenFile("groups.roCCenv", "Null", data);
+            DataAccessor.SecurityGroupGetAll();
+
+            DataAccessor.ClearCache();
+            Assert.Equal("Admins", Assert.Single(DataAccessor.SecurityGroupGetAll()).Groupname);
+        }
     }
 }
