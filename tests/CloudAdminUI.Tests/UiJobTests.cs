@@ -244,5 +244,12 @@ namespace CloudAdminUI.Tests
                 form.Close();
             });
         }
+
+        [Fact]
+        public void FindControlIsBuiltWithTheSearchBufferSwitchedOff()
+        {
+            ProfileAccessor.Profile.SearchBufferExpireTimeout = 0;
+            Ui.Run(() => new FindControl().Dispose());
+        }
     }
 }
