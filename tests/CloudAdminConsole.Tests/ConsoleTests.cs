@@ -547,6 +547,36 @@ namespace CloudAdminConsole.Tests
         }
 
         [Fact]
+        public void CancelledNewPasswordLeavesTheEnvironmentPasswordFileEncrypted()
+        {
+            OnUi(CancelledProtectionChange);
+        }
+
+        private void CancelledProtectionChange()
+        {
+            new CloudAdminDataAccess.FileDataAccessor(m_File, "secret");
+            EnvironmentAccessor.StartCustomEnvironment(m_File, EnvironmentTypes.XML, "EnvironmentPassword");
+            Assert.True(DataAccessor.InitializeWithPassword("secret"));
+            Assert.Equal(DialogResult.OK, CloudAdminCommon.User.UserLogin.Login(null, EnvironmentProtectionTypes.EnvironmentPassword, string.Empty, "secret", false, 0, null, null, false));
+            PlugInAccessor.Initialize();
+            NewItem(DataAccessor.GetRootItem(BaseIds.NodeTypeIds.FolderConnections).ItemId, BaseIds.NodeTypeIds.Connection, "db01");
+
+            using (MainForm form = new MainForm())
+            {
+                form.Show();
+                WaitFor(() => (bool)Field(form, "CurrentEnvironmentLoaded"));
+                // Environment > Protection mode > Username and password: confirm, then cancel the new password
+                WhenShown("TaskDialogForm", f => f.AcceptButton.PerformClick());
+                WhenShown("DialogChangePwd", f => f.CancelButton.PerformClick());
+                ClickItem(form, "buttonItemProtModeUsernamePwd");
+                Assert.True(((ButtonItem)Field(form, "buttonItemProtModeEnvironmentPwd")).Checked);
+                form.Close();
+            }
+
+            Assert.DoesNotContain("db01", File.ReadAllText(m_File));
+        }
+
+        [Fact]
         public void LayoutSavedOnCloseComesBackAndResetLayoutRestoresTheDefault()
         {
             OnUi(LayoutComesBack);
