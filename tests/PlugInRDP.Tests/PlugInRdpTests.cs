@@ -40,7 +40,7 @@ namespace PlugInRDP.Tests
             });
         }
 
-        private IClientControl Connect(int port, List<string> events)
+        private IClientControl Connect(int port, List<string> events, ConnectionProperties address = null, CredentialsParameter credentials = null)
         {
             IClientControl client = m_PlugIn.GetClientControl(ConnectionProtocols.RDP);
             client.OnConnected += () => events.Add("connected");
@@ -49,12 +49,12 @@ namespace PlugInRDP.Tests
             ConnectionParameter param = new ConnectionParameter
             {
                 BaseItem = new BaseItem { ItemId = Guid.NewGuid(), Text = "server" },
-                ConnectionProperties = new ConnectionProperties { Destination = "127.0.0.1" },
+                ConnectionProperties = address ?? new ConnectionProperties { Destination = "127.0.0.1" },
                 DisplayProperties = new DisplayProperties(),
                 Properties = new List<object> { new RDPConnectionProperties { Port = port }, new RDPExperienceProperties(), new RDPGatewayProperties(),
                     new RDPLocalResourcesProperties(), new RDPStartProgramProperties() },
             };
-            Assert.True(client.Connect(param, null));
+            Assert.True(client.Connect(param, credentials));
             return client;
         }
 
@@ -74,6 +74,20 @@ namespace PlugInRDP.Tests
             Assert.Equal(new[] { "connected", "disconnected" }, events);
             // A server that ends the session is a normal end: nothing is reported.
             Assert.Empty(PlugInTestHost.Messages.Texts);
+        }
+
+        [Fact]
+        public void AddressOnlyConnectionWithLocalComputerAccountConnects()
+        {
+            TcpListener listener = new TcpListener(IPAddress.Loopback, 0);
+            listener.Start();
+            List<string> events = new List<string>();
+            CredentialsParameter local = new CredentialsParameter { CredentialsProperties = new CredentialsProperties { Username = "admin", UseLocalComputer = true, AlwaysPromptForPassword = true } };
+            IClientControl client = Connect(((IPEndPoint)listener.LocalEndpoint).Port, events, new ConnectionProperties { Destination = null, IpAddress = "127.0.0.1" }, local);
+            PlugInTestHost.WaitFor(() => events.Count > 0);
+            Assert.Equal(new[] { "connected" }, events);
+            client.Disconnect();
+            listener.Stop();
         }
 
         [Fact]
