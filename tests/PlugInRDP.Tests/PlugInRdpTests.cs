@@ -1,6 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.IO;
+using System.Linq;
 using System.Net;
 using System.Net.Sockets;
 using CloudAdminAPI.DataObjects;
@@ -40,7 +41,8 @@ namespace PlugInRDP.Tests
             });
         }
 
-        private IClientControl Connect(int port, List<string> events, ConnectionProperties address = null, CredentialsParameter credentials = null)
+        private IClientControl Connect(int port, List<string> events, ConnectionProperties address = null, CredentialsParameter credentials = null,
+            RDPLocalResourcesProperties resources = null)
         {
             IClientControl client = m_PlugIn.GetClientControl(ConnectionProtocols.RDP);
             client.OnConnected += () => events.Add("connected");
@@ -52,7 +54,7 @@ namespace PlugInRDP.Tests
                 ConnectionProperties = address ?? new ConnectionProperties { Destination = "127.0.0.1" },
                 DisplayProperties = new DisplayProperties(),
                 Properties = new List<object> { new RDPConnectionProperties { Port = port }, new RDPExperienceProperties(), new RDPGatewayProperties(),
-                    new RDPLocalResourcesProperties(), new RDPStartProgramProperties() },
+                    resources ?? new RDPLocalResourcesProperties(), new RDPStartProgramProperties() },
             };
             Assert.True(client.Connect(param, credentials));
             return client;
@@ -88,6 +90,17 @@ namespace PlugInRDP.Tests
             Assert.Equal(new[] { "connected" }, events);
             client.Disconnect();
             listener.Stop();
+        }
+
+        [Fact]
+        public void ClipboardOffLeavesTheOtherDevicesRedirected()
+        {
+            List<string> events = new List<string>();
+            IClientControl client = Connect(PlugInTestHost.FreePort(), events, resources: new RDPLocalResourcesProperties { ClipBoard = false });
+            PlugInTestHost.WaitFor(() => events.Count > 0);
+            AxMSTSCLib.AxMsRdpClientNotSafeForScripting rdp = ((PlugInRDP.Controls.RdpClientControl)client).RdpControl.Controls.OfType<AxMSTSCLib.AxMsRdpClientNotSafeForScripting>().Single();
+            Assert.False(rdp.AdvancedSettings6.RedirectClipboard);
+            Assert.Equal(0, rdp.AdvancedSettings2.DisableRdpdr);
         }
 
         [Fact]
