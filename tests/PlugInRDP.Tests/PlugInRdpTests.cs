@@ -41,6 +41,14 @@ namespace PlugInRDP.Tests
             });
         }
 
+        [Fact]
+        public void MultiEditTakesThePlugAndPlaySetting()
+        {
+            object merged = new PlugInRDP.Controls.LocalResourcesPropertiesControl().CustomizePropertiesWithMultiEditTags(new RDPLocalResourcesProperties(),
+                new RDPLocalResourcesProperties { PlugAndPlayDevices = true }, new List<string> { "RdpPlugAndPlay" });
+            Assert.True(((RDPLocalResourcesProperties)merged).PlugAndPlayDevices);
+        }
+
         private IClientControl Connect(int port, List<string> events, ConnectionProperties address = null, CredentialsParameter credentials = null,
             RDPLocalResourcesProperties resources = null)
         {
