@@ -25,6 +25,15 @@ namespace CommonHelper.Tests
         }
 
         [Fact]
+        public void GuidColumnIsReadFromDataRow()
+        {
+            System.Data.DataTable table = new System.Data.DataTable();
+            table.Columns.Add("GroupId", typeof(Guid));
+            Guid id = Guid.NewGuid();
+            Assert.Equal(id, Helper.Helper.GetGuidFromDataRow(table.Rows.Add(id), "GroupId"));
+        }
+
+        [Fact]
         public void LicenceAndItsTimeBombAreRead()
         {
             LicenseClass license = LicenseHandler.readLicense(LicenseXml);
