@@ -296,6 +296,11 @@ namespace prileno.CommonLib.Provider.Directory
 
 				if (findAll)
 				{
+					if (this.m_objSearchResult != null)
+					{
+						this.m_objSearchResult.Dispose();
+						this.m_objSearchResult = null;
+					}
 					this.m_objSearchResult = obSearcher.FindAll();
 					this.m_objSearchResultOne = null;
 				}
@@ -488,7 +493,8 @@ namespace prileno.CommonLib.Provider.Directory
 
 		public override void GetSearchObjectAccountInfo(out bool pwdNeverExpires, out bool accountDisabled, out bool accountLockedOut)
 		{
-			int flags = (int)this.m_objSearchResult[this.m_currentSearchResultIndex - 1].Properties["userAccountControl"][0];
+			SearchResult result = this.m_objSearchResult != null ? this.m_objSearchResult[this.m_currentSearchResultIndex - 1] : this.m_objSearchResultOne;
+			int flags = (int)result.Properties["userAccountControl"][0];
 			pwdNeverExpires = ((ADS_UF_DONT_EXPIRE_PASSWD & flags) > 0);
 			accountDisabled = ((ADS_UF_ACCOUNTDISABLE & flags) > 0);
 			accountLockedOut = ((ADS_UF_LOCKOUT & flags) > 0);
@@ -903,7 +909,7 @@ namespace prileno.CommonLib.Provider.Directory
 
 		public override int GetPropertyCountForSearchObject(string propName)
 		{
-			SearchResult result = this.m_objSearchResult[this.m_currentSearchResultIndex - 1];
+			SearchResult result = this.m_objSearchResult != null ? this.m_objSearchResult[this.m_currentSearchResultIndex - 1] : this.m_objSearchResultOne;
 			if (result.Properties.Contains(propName))
 			{
 				DirectoryEntry obEntry = null;
