@@ -195,12 +195,14 @@ namespace PlugInVMware.Tests
         /// Opens the plug-in's context menu on the connection as the main window does, with the node selected in the
         /// tree, and clicks the entry, answering the confirmation with Yes.
         /// </summary>
-        private void ClickContextMenu(IBaseItem connection, string entry)
+        private void ClickContextMenu(IBaseItem connection, string entry, IBaseItem selectedBefore = null)
         {
             AdvTree tree = new AdvTree();
             Node node = new Node { Text = connection.Text, Tag = connection.ItemId };
             tree.Nodes.Add(node);
             tree.SelectedNode = node;
+            if (selectedBefore != null)
+                tree.SelectedNodes.Insert(0, new Node { Text = selectedBefore.Text, Tag = selectedBefore.ItemId });
             ButtonItem menu = PlugInAccessor.GetExtensionMenuItemsForNode(connection, tree, null).Single();
             ButtonItem item = menu.SubItems.Cast<DevComponents.DotNetBar.BaseItem>().OfType<ButtonItem>().Single(b => b.Name == entry);
 
@@ -259,6 +261,22 @@ namespace PlugInVMware.Tests
             Assert.Equal("Running", server.Find("VM", "db01").Properties["Status"].Value.ToString());
             ClickContextMenu(db01, "buttonItemHyperVStop");
             Assert.Equal("PowerOff", server.Find("VM", "db01").Properties["Status"].Value.ToString());
+        }
+
+        [Fact]
+        public void HyperVActionGoesOnAfterAMachineWithoutCredentials()
+        {
+            ScvmmServer server = Scvmm();
+            HyperVSync("secret");
+            Assert.Equal(1, PlugInAccessor.SyncSilent(m_Folder.ItemId, "HV"));
+            List<IBaseItem> machines = Machines("hv01");
+            // web01 now belongs to a host without credentials
+            Guid host = Guid.NewGuid();
+            SetProperties(host, NodeRolePropertyIds.HyperV_Folder_Sync, new HyperVSyncProperties { HyperVHost = m_Server });
+            SetProperties(machines[1].ItemId, NodeRolePropertyIds.HyperV_Connection, new HyperVMachineProperties { HyperVHostId = host });
+
+            ClickContextMenu(machines[0], "buttonItemHyperVStart", machines[1]);
+            Assert.Equal("Running", server.Find("VM", "db01").Properties["Status"].Value.ToString());
         }
 
         [Fact]
