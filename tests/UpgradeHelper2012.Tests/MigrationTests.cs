@@ -212,5 +212,15 @@ namespace UpgradeHelper2012.Tests
             Assert.True(appProps.WaitForExit);
             Assert.Equal(7, appProps.MaxWaitTimeExit);
         }
+
+        [Fact]
+        public void OldSettingsFileFindsConnectionsOfCredentials()
+        {
+            string oldFile = Path.Combine(m_Dir, "settings.xml");
+            OldSettings().Save(oldFile);
+            OldClasses.XMLStoreProvider2012 store = new OldClasses.XMLStoreProvider2012(oldFile, true, false);
+            Assert.Equal(OldClasses.SPResult.Ok, store.OpenConnection());
+            Assert.Equal(new[] { 3 }, store.GetConnectionsOfCredentials(5));
+        }
     }
 }
