@@ -118,7 +118,7 @@ Partial Public Class ESXEnvironment
                 Password = m_clsEnvironment.Password
             End If
             ret = New Vim25Api.VimService
-            ret.Url = "https://" & EnvironmentAddress & "/sdk"
+            ret.Url = "https://" & EnvironmentAddress & If(Port > 0, ":" & Port.ToString(), String.Empty) & "/sdk"
             ret.CookieContainer = New System.Net.CookieContainer()
 
             'support self-signed certificates
