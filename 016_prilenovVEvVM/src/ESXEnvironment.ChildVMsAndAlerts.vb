@@ -93,7 +93,10 @@ Partial Public Class ESXEnvironment
                     m_lstRoleList.Clear()
                 End If
 
-                m_service.Logout(m_sic.sessionManager)
+                Try
+                    m_service.Logout(m_sic.sessionManager)
+                Catch
+                End Try
                 m_service.Dispose()
             Catch ex As Exception
             End Try
