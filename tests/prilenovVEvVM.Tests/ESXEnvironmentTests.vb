@@ -10,22 +10,24 @@ Public Class ESXEnvironmentTests
     Private ReadOnly m_env As ESXEnvironment
     Private ReadOnly m_inv As VimInventory
     Private ReadOnly m_web As ManagedObjectReference
+    Private ReadOnly m_server As String = "vc-" & Guid.NewGuid().ToString("N") & ".test"
+    Private ReadOnly m_host As ManagedObjectReference
+    Private ReadOnly m_prod As ManagedObjectReference
 
     Public Sub New()
-        Dim server As String = "vc-" & Guid.NewGuid().ToString("N") & ".test"
         m_inv = New VimInventory("5.5.0") With {.UserName = "admin", .Password = "secret"}
         m_inv.AddRole(-1, "Admin", "System.View", "VirtualMachine.Interact.PowerOn", "VirtualMachine.Interact.PowerOff", _
                       "VirtualMachine.State.CreateSnapshot", "VirtualMachine.State.RevertToSnapshot", "VirtualMachine.Provisioning.MarkAsTemplate")
         m_inv.AddPermission(m_inv.RootFolder, -1)
         Dim dc = m_inv.AddDatacenter("DC1")
-        Dim host = m_inv.AddHost(dc, "esx1.test")
-        m_inv.AddDatastore(host, "ds1", 100L << 30, 60L << 30)
-        Dim prod = m_inv.AddFolder(m_inv.VmFolder(dc), "Prod")
-        m_web = m_inv.AddVM(prod, host, "web01", VirtualMachinePowerState.poweredOff)
-        m_inv.SetGuest(m_inv.AddVM(prod, host, "db01", VirtualMachinePowerState.poweredOn), "Debian GNU/Linux", "db01", "10.0.0.5")
-        VimInventory.Register(server, m_inv)
+        m_host = m_inv.AddHost(dc, "esx1.test")
+        m_inv.AddDatastore(m_host, "ds1", 100L << 30, 60L << 30)
+        m_prod = m_inv.AddFolder(m_inv.VmFolder(dc), "Prod")
+        m_web = m_inv.AddVM(m_prod, m_host, "web01", VirtualMachinePowerState.poweredOff)
+        m_inv.SetGuest(m_inv.AddVM(m_prod, m_host, "db01", VirtualMachinePowerState.poweredOn), "Debian GNU/Linux", "db01", "10.0.0.5")
+        VimInventory.Register(m_server, m_inv)
         m_env = New ESXEnvironment()
-        Assert.True(m_env.ConnectEnvironment4Job(New VirtualEnvironment With {.ServerAddress = server, .Username = "admin", .Password = "secret"}))
+        Assert.True(m_env.ConnectEnvironment4Job(New VirtualEnvironment With {.ServerAddress = m_server, .Username = "admin", .Password = "secret"}))
     End Sub
 
     Private Function Web() As VirtualMachine
@@ -72,6 +74,22 @@ Public Class ESXEnvironmentTests
         VEConnector.LastErrorDescription = String.Empty
         Assert.Equal(VEFunctionsResult.ErrorOccurred, m_env.StartVM(Web(), False))
         Assert.Contains("not supported", VEConnector.LastErrorDescription)
+    End Sub
+
+    <Fact>
+    Public Sub ConnectsToTheGivenPort()
+        Dim server As String = "vc-" & Guid.NewGuid().ToString("N") & ".test"
+        VimInventory.Register(server & ":8443", m_inv)
+        Assert.True(New ESXEnvironment().ConnectEnvironment(server, "admin", "secret", 8443))
+    End Sub
+
+    <Fact>
+    Public Sub VmWhoseDiskHasNoDatastoreIsListed()
+        Dim service As New VimService With {.Url = "https://" & m_server & "/sdk"}
+        service.Login(m_inv.Content.sessionManager, "admin", "secret", "en")
+        Dim disk As New VirtualDeviceConfigSpec With {.operation = VirtualDeviceConfigSpecOperation.add, .device = New VirtualDisk With {.key = 2000}}
+        service.CreateVM_Task(m_prod, New VirtualMachineConfigSpec With {.name = "raw01", .deviceChange = {disk}}, Nothing, m_host)
+        Assert.Contains("raw01", m_env.GetVirtualMachines().Values.Select(Function(v) v.Name))
     End Sub
 
 End Class
