@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Management.Automation
 Imports prileno.vVE
 Imports prileno.vVE.vMSH
@@ -59,6 +60,29 @@ Public Class MSHEnvironmentTests
 
         Assert.Equal(MSHEnvironment.MSHResources.GetString("_SCVMMErrorCode_406"), ex.Message)
         Assert.IsType(Of RemoteException)(ex.InnerException)
+    End Sub
+
+    Private Shared Function SettingsTable() As DataTable
+        Dim table As New DataTable
+        For Each column In {"ID", "VEType", "ObjectID", "SettingID"}
+            table.Columns.Add(column, GetType(Integer))
+        Next
+        table.Columns.Add("SettingValue")
+        table.Columns.Add("ModifiedFrom")
+        Return table
+    End Function
+
+    <Fact>
+    Public Sub CreateOptionsWithTheirLibraryPathAreSavedAndReadBack()
+        Dim options As New CreatePropertiesToCommit(VirtualEnvironmentType.Microsoft) With {.SCVMMFilePath = "D:\VMs", _
+            .Cluster = New VEStructureItem("c1", "c1", VEStructureTypes.Cluster), .Datastore = New VEStructureItem("ds1", "ds1", VEStructureTypes.Datastore)}
+        Dim table As DataTable = SettingsTable()
+        options.PropertiesInDataTable(table, 1, VirtualEnvironmentType.Microsoft, "admin")
+
+        Dim loaded As New CreatePropertiesToCommit(VirtualEnvironmentType.Microsoft)
+        loaded.LoadProperties(table.Select())
+
+        Assert.Equal("D:\VMs", loaded.SCVMMFilePath)
     End Sub
 
 End Class
