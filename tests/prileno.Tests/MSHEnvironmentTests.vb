@@ -85,4 +85,23 @@ Public Class MSHEnvironmentTests
         Assert.Equal("D:\VMs", loaded.SCVMMFilePath)
     End Sub
 
+    <Fact>
+    Public Sub ATemplateWithFiveStoredAdaptersIsSavedAndReadBack()
+        Dim stored As DataTable = SettingsTable()
+        Dim adapter As String = New NetworkAdapterOptions With {.Network = New VEStructureItem("LAN", "net1", VEStructureTypes.Network)}.ToString()
+        stored.Rows.Add(1, VirtualEnvironmentType.Microsoft, 1, VESettings.TemplateNetworkName, "LAN", "admin")
+        For Each controller In {VESettings.CloneTemplateNetworkController1, VESettings.CloneTemplateNetworkController2, VESettings.CloneTemplateNetworkController3, VESettings.CloneTemplateNetworkController4}
+            stored.Rows.Add(1, VirtualEnvironmentType.Microsoft, 1, controller, adapter, "admin")
+        Next
+        Dim template As New PropertiesToCommit(VirtualEnvironmentType.Microsoft)
+        template.LoadProperties(stored.Select())
+
+        Dim saved As DataTable = SettingsTable()
+        template.PropertiesInDataTable(saved, 1, VirtualEnvironmentType.Microsoft, "admin")
+        Dim reloaded As New PropertiesToCommit(VirtualEnvironmentType.Microsoft)
+        reloaded.LoadProperties(saved.Select())
+
+        Assert.Equal(4, reloaded.Networks.Count)
+    End Sub
+
 End Class
