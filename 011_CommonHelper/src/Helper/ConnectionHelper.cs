@@ -60,7 +60,7 @@ namespace CommonHelper.Helper
                             {
                                 Values[1] = pwd;
                             }
-                            if (String.IsNullOrEmpty(pwd))
+                            if (String.IsNullOrEmpty(Values[1]))
                             {
                                 bEmptyPwd = true;
                             }
@@ -86,7 +86,7 @@ namespace CommonHelper.Helper
                 {
                     newConnString += szInsertChar + Values[0];
 
-                    if (Values.Length > 1 && Values[1].Length > 0)
+                    if (Values.Length > 1 && !String.IsNullOrEmpty(Values[1]))
                         newConnString += "=" + Values[1];
 
                     // Empty values are skipped just above, so for an emptied password the "=" is
