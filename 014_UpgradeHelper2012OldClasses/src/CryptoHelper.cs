@@ -301,8 +301,8 @@ namespace UpgradeHelper2012.OldClasses
             }
 
             //transform into a a managed type and return
-            byte[] Result2 = new byte[dwSize - 8];
-            Array.Copy(Result, 8, Result2, 0, dwSize - 8);
+            byte[] Result2 = new byte[dwSize - IntPtr.Size * 2];
+            Array.Copy(Result, IntPtr.Size * 2, Result2, 0, dwSize - IntPtr.Size * 2);
             return Result2;
         }
     }
