@@ -2878,6 +2878,10 @@ Namespace vVE.vMSH
             End If
 
             returnValue.SourceMachine = GetVirtualMachineOrTemplate(SourceIdentifier, True)
+            If returnValue.SourceMachine Is Nothing Then
+                returnValue.Result = CloneCreateResults.SourceVMMissing
+                Return returnValue
+            End If
 
             'Get SourceProperty list
             copyProperties = New PropertiesToCommit(VirtualEnvironmentType.Microsoft)
