@@ -28,12 +28,11 @@ namespace PlugInHttp.DataObjects
         }
 
         /// <summary>
-        /// Hash is reference-based while Equals compares values, so equal objects can hash
-        /// differently.
+        /// Hashes Url only, so equal objects share a hash.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Url == null ? 0 : Url.GetHashCode();
         }
 
         #region ICloneable Members

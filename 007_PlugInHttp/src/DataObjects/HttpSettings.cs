@@ -19,12 +19,11 @@ namespace PlugInHttp.DataObjects
         }
 
         /// <summary>
-        /// Hash is reference-based while Equals compares values, so two equal settings can hash
-        /// differently.
+        /// Hashes StandardBrowser, so two equal settings share a hash.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return StandardBrowser.GetHashCode();
         }
 
         public object Clone()
