@@ -62,7 +62,7 @@ namespace PlugInRDP.DataObjects
         }
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Port.GetHashCode();
         }
 
 

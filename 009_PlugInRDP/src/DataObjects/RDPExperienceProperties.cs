@@ -49,7 +49,7 @@ namespace PlugInRDP.DataObjects
 
         public override int GetHashCode() {
 
-            return base.GetHashCode();
+            return this.ColorDepth.GetHashCode();
         }
         
         public object Clone() 

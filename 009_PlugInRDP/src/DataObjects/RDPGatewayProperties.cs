@@ -52,7 +52,7 @@ namespace PlugInRDP.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Servername == null ? 0 : Servername.GetHashCode();
         }
 
         #endregion       

@@ -55,7 +55,7 @@ namespace PlugInRDP.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return KeyboardMode.GetHashCode();
         }
         public object Clone()
         {

@@ -30,7 +30,7 @@ namespace PlugInRDP.DataObjects
      
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return ExecutablePath == null ? 0 : ExecutablePath.GetHashCode();
         }
 
         #endregion       
