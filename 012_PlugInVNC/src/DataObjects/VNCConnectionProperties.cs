@@ -38,7 +38,7 @@ namespace PlugInVNC.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Port == null ? 0 : Port.GetHashCode();
         }
 
         public object Clone()

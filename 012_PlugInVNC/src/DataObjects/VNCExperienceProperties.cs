@@ -48,7 +48,7 @@ namespace PlugInVNC.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode ();
+            return ColorDepth.GetHashCode ();
         }
 
         #region ICloneable 成员

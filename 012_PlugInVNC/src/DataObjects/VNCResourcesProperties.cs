@@ -34,7 +34,7 @@ namespace PlugInVNC.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return this.CursorType.GetHashCode();
         }
 
         #region ICloneable 成员
