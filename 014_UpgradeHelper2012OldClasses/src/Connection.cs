@@ -394,7 +394,7 @@ namespace UpgradeHelper2012.OldClasses
         /// <returns>A hash code for the current System.Object.</returns>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return CredentialsId.GetHashCode();
         }
     }
 
@@ -492,7 +492,7 @@ namespace UpgradeHelper2012.OldClasses
         /// <returns>A hash code for the current System.Object.</returns>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Port == null ? 0 : Port.GetHashCode();
         }
     }
 

@@ -54,12 +54,11 @@ namespace UpgradeHelper2012.OldClasses
         }
 
         /// <summary>
-        /// Keeps the object-identity hash, so two instances that are Equals can still hash
-        /// differently in a dictionary or set.
+        /// Hashes ExternalAppId only, so two instances that are Equals hash the same.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return ExternalAppId.GetHashCode();
         }
     }
 }

@@ -59,7 +59,7 @@ namespace UpgradeHelper2012.OldClasses
         }
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return ConnectionName == null ? 0 : ConnectionName.GetHashCode();
         }
     }
 }

@@ -36,7 +36,7 @@ namespace UpgradeHelper2012.OldClasses
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return ParentConnId.GetHashCode();
         }
     }
 }

@@ -538,7 +538,7 @@ namespace UpgradeHelper2012.OldClasses
 		/// <returns>A hash code for the set</returns>
 		public override int GetHashCode()
 		{
-			return base.GetHashCode();
+			return Id.GetHashCode();
         }
 
         /// <summary>

@@ -48,9 +48,7 @@ namespace UpgradeHelper2012.OldClasses
 
         public override int GetHashCode()
         {
-            // Hash stays reference-based while Equals is value-based, so two equal instances can
-            // land in different hash buckets.
-            return base.GetHashCode();
+            return TSGCredentialsId.GetHashCode();
         }
     }
 }

@@ -66,11 +66,11 @@ namespace UpgradeHelper2012.OldClasses
         }
 
         /// <summary>
-        /// Reference hash, which does not follow Equals.
+        /// Hashes Port only, so it follows Equals.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Port == null ? 0 : Port.GetHashCode();
         }
     }
 }

@@ -82,9 +82,7 @@ namespace UpgradeHelper2012.OldClasses
         /// </summary>
         public override int GetHashCode()
         {
-            // Uses the reference hash, so two instances that Equals calls equal can still hash
-            // differently in a dictionary or set.
-            return base.GetHashCode();
+            return Port == null ? 0 : Port.GetHashCode();
         }
     }
 }

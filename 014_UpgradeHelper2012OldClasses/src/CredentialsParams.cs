@@ -107,7 +107,7 @@ namespace UpgradeHelper2012.OldClasses
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Id.GetHashCode();
         }
 
         public string DisplayName

@@ -114,8 +114,7 @@ namespace UpgradeHelper2012.OldClasses
         /// </summary>
 		public override int GetHashCode()
 		{
-			// Reference hash, which does not agree with the field-based Equals.
-			return base.GetHashCode ();
+			return Id.GetHashCode ();
 		}
 	}
 }

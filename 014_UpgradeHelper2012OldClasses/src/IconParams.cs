@@ -508,9 +508,7 @@ namespace UpgradeHelper2012.OldClasses
 
         public override int GetHashCode()
         {
-            // Reference hash does not follow the Id-based Equals, so equal copies may not match in
-            // hashed collections.
-            return base.GetHashCode();
+            return m_Id.GetHashCode();
         }
 
         #region IComparable Members

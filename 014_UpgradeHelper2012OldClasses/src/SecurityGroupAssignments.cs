@@ -167,12 +167,11 @@ namespace UpgradeHelper2012.OldClasses
         }
 
         /// <summary>
-        /// Falls back to reference identity, so two equal instances usually hash differently.
-        /// Hash-based collections will not treat them as the same key.
+        /// Hashes DataId only, so two equal instances hash the same.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return this.DataId.GetHashCode();
         }
     }
 }

@@ -26,7 +26,7 @@ namespace UpgradeHelper2012.OldClasses
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Username == null ? 0 : Username.GetHashCode();
         }
     }
 }

@@ -70,7 +70,7 @@ namespace UpgradeHelper2012.OldClasses
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return m_resX.GetHashCode();
         }
 
         /// <summary>

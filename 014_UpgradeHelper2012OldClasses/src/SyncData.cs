@@ -58,12 +58,11 @@ namespace UpgradeHelper2012.OldClasses
         }
 
         /// <summary>
-        /// Falls back to reference hashing, so equal instances can hash differently; avoid them as
-        /// dictionary keys.
+        /// Hashes CredId only, so equal instances hash the same.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return CredId.GetHashCode();
         }
     }
 }
