@@ -22,7 +22,7 @@ namespace PlugInSSHTelnet.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Port == null ? 0 : Port.GetHashCode();
         }
 
         public object Clone()
