@@ -94,12 +94,11 @@ namespace PlugInSync.DataObjects
         }
 
         /// <summary>
-        /// This hash is based on reference identity, while Equals compares values; objects that are
-        /// equal can still have different hashes, which matters for hash-based collections.
+        /// Hashes OU only, so objects that are equal share a hash.
         /// </summary>
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return OU == null ? 0 : OU.GetHashCode();
         }
 
         public object Clone()
