@@ -22,7 +22,7 @@ namespace PlugInVMware.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return this.EsxHostId.GetHashCode();
         }
 
         #endregion

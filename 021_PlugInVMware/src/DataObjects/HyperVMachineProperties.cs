@@ -32,7 +32,7 @@ namespace PlugInVMware.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return this.HyperVHostId.GetHashCode();
         }
 
         #region ICloneable Members

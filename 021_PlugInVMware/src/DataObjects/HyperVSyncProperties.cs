@@ -36,7 +36,7 @@ namespace PlugInVMware.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return this.HyperVHost == null ? 0 : this.HyperVHost.GetHashCode();
         }
 
         /// <summary>
@@ -83,7 +83,7 @@ namespace PlugInVMware.DataObjects
 
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return this.EsxHost == null ? 0 : this.EsxHost.GetHashCode();
         }
 
         public object Clone()
