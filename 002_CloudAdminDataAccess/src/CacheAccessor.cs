@@ -109,8 +109,8 @@ namespace CloudAdminDataAccess
                 m_Properties.Clear();
             if (m_PropertiesUsage != null)
                 m_PropertiesUsage.Clear();
-            if (m_SecurityGroups != null)
-                m_SecurityGroups.Clear();
+            // The file store hands out its own group list, so it is replaced here, not cleared.
+            m_SecurityGroups = new List<SecurityGroup>();
             if (m_SecurityGroupAssignments != null)
                 m_SecurityGroupAssignments.Clear();
             // ConsoleUserSetList can store a null list, so this one is re-created before it is
@@ -581,12 +581,12 @@ namespace CloudAdminDataAccess
         }
 
         /// <summary>
-        /// The old list is cleared before it is replaced. Anyone still holding the list returned by
+        /// The old list, unless it is the one passed in, is cleared before it is replaced. Anyone still holding the list returned by
         /// ConsoleUserGetAll will see it empty. Passing null leaves the cache with a null list.
         /// </summary>
         public void ConsoleUserSetList(List<ConsoleUser> users)
         {
-            if (m_ConsoleUsers != null)
+            if (m_ConsoleUsers != null && m_ConsoleUsers != users)
                 m_ConsoleUsers.Clear();
 
             m_ConsoleUsers = users;
@@ -616,7 +616,7 @@ namespace CloudAdminDataAccess
         /// </summary>
         public void SecurityGroupSetList(List<SecurityGroup> groups)
         {
-            if (m_SecurityGroups != null)
+            if (m_SecurityGroups != null && m_SecurityGroups != groups)
                 m_SecurityGroups.Clear();
             m_SecurityGroups = groups;
         }

@@ -1,3 +1,4 @@
+Imports System.Data
 Imports System.Management.Automation
 Imports prileno.vVE
 Imports prileno.vVE.vMSH
@@ -59,6 +60,48 @@ Public Class MSHEnvironmentTests
 
         Assert.Equal(MSHEnvironment.MSHResources.GetString("_SCVMMErrorCode_406"), ex.Message)
         Assert.IsType(Of RemoteException)(ex.InnerException)
+    End Sub
+
+    Private Shared Function SettingsTable() As DataTable
+        Dim table As New DataTable
+        For Each column In {"ID", "VEType", "ObjectID", "SettingID"}
+            table.Columns.Add(column, GetType(Integer))
+        Next
+        table.Columns.Add("SettingValue")
+        table.Columns.Add("ModifiedFrom")
+        Return table
+    End Function
+
+    <Fact>
+    Public Sub CreateOptionsWithTheirLibraryPathAreSavedAndReadBack()
+        Dim options As New CreatePropertiesToCommit(VirtualEnvironmentType.Microsoft) With {.SCVMMFilePath = "D:\VMs", _
+            .Cluster = New VEStructureItem("c1", "c1", VEStructureTypes.Cluster), .Datastore = New VEStructureItem("ds1", "ds1", VEStructureTypes.Datastore)}
+        Dim table As DataTable = SettingsTable()
+        options.PropertiesInDataTable(table, 1, VirtualEnvironmentType.Microsoft, "admin")
+
+        Dim loaded As New CreatePropertiesToCommit(VirtualEnvironmentType.Microsoft)
+        loaded.LoadProperties(table.Select())
+
+        Assert.Equal("D:\VMs", loaded.SCVMMFilePath)
+    End Sub
+
+    <Fact>
+    Public Sub ATemplateWithFiveStoredAdaptersIsSavedAndReadBack()
+        Dim stored As DataTable = SettingsTable()
+        Dim adapter As String = New NetworkAdapterOptions With {.Network = New VEStructureItem("LAN", "net1", VEStructureTypes.Network)}.ToString()
+        stored.Rows.Add(1, VirtualEnvironmentType.Microsoft, 1, VESettings.TemplateNetworkName, "LAN", "admin")
+        For Each controller In {VESettings.CloneTemplateNetworkController1, VESettings.CloneTemplateNetworkController2, VESettings.CloneTemplateNetworkController3, VESettings.CloneTemplateNetworkController4}
+            stored.Rows.Add(1, VirtualEnvironmentType.Microsoft, 1, controller, adapter, "admin")
+        Next
+        Dim template As New PropertiesToCommit(VirtualEnvironmentType.Microsoft)
+        template.LoadProperties(stored.Select())
+
+        Dim saved As DataTable = SettingsTable()
+        template.PropertiesInDataTable(saved, 1, VirtualEnvironmentType.Microsoft, "admin")
+        Dim reloaded As New PropertiesToCommit(VirtualEnvironmentType.Microsoft)
+        reloaded.LoadProperties(saved.Select())
+
+        Assert.Equal(4, reloaded.Networks.Count)
     End Sub
 
 End Class

@@ -296,6 +296,11 @@ namespace prileno.CommonLib.Provider.Directory
 
 				if (findAll)
 				{
+					if (this.m_objSearchResult != null)
+					{
+						this.m_objSearchResult.Dispose();
+						this.m_objSearchResult = null;
+					}
 					this.m_objSearchResult = obSearcher.FindAll();
 					this.m_objSearchResultOne = null;
 				}
@@ -488,7 +493,8 @@ namespace prileno.CommonLib.Provider.Directory
 
 		public override void GetSearchObjectAccountInfo(out bool pwdNeverExpires, out bool accountDisabled, out bool accountLockedOut)
 		{
-			int flags = (int)this.m_objSearchResult[this.m_currentSearchResultIndex - 1].Properties["userAccountControl"][0];
+			SearchResult result = this.m_objSearchResult != null ? this.m_objSearchResult[this.m_currentSearchResultIndex - 1] : this.m_objSearchResultOne;
+			int flags = (int)result.Properties["userAccountControl"][0];
 			pwdNeverExpires = ((ADS_UF_DONT_EXPIRE_PASSWD & flags) > 0);
 			accountDisabled = ((ADS_UF_ACCOUNTDISABLE & flags) > 0);
 			accountLockedOut = ((ADS_UF_LOCKOUT & flags) > 0);
@@ -887,9 +893,13 @@ namespace prileno.CommonLib.Provider.Directory
 
 		public override string GetSidStringForSearchObject(string propName)
 		{
-			if (this.m_objSearchResult[this.m_currentSearchResultIndex - 1].Properties.Contains(propName))
+			if (this.m_objSearchResult != null && this.m_objSearchResult[this.m_currentSearchResultIndex - 1].Properties.Contains(propName))
 			{
 				return Win32API.ConvertByteToStringSid((byte[])m_objSearchResult[this.m_currentSearchResultIndex - 1].Properties[propName][0]);
+			}
+			else if (this.m_objSearchResultOne != null && this.m_objSearchResultOne.Properties.Contains(propName))
+			{
+				return Win32API.ConvertByteToStringSid((byte[])this.m_objSearchResultOne.Properties[propName][0]);
 			}
 			else
 			{
@@ -899,7 +909,7 @@ namespace prileno.CommonLib.Provider.Directory
 
 		public override int GetPropertyCountForSearchObject(string propName)
 		{
-			SearchResult result = this.m_objSearchResult[this.m_currentSearchResultIndex - 1];
+			SearchResult result = this.m_objSearchResult != null ? this.m_objSearchResult[this.m_currentSearchResultIndex - 1] : this.m_objSearchResultOne;
 			if (result.Properties.Contains(propName))
 			{
 				DirectoryEntry obEntry = null;
@@ -1511,7 +1521,8 @@ namespace prileno.CommonLib.Provider.Directory
 
 		private static string GetPrimaryGroupForObjectHelper(string primGrpID, string userSid, string groupSid, GlobalDirEntry gd)
 		{			
-			object cachedValue = GlobalDirEntry.m_PrimaryGroupsTable[gd.DirRootPath];
+			string cacheKey = gd.DirRootPath + ";" + primGrpID;
+			object cachedValue = GlobalDirEntry.m_PrimaryGroupsTable[cacheKey];
 			if (cachedValue != null)
 			{
 				return (string)cachedValue;
@@ -1527,9 +1538,9 @@ namespace prileno.CommonLib.Provider.Directory
 
 					lock (GlobalDirEntry.m_PrimaryGroupsTable.SyncRoot)
 					{
-						if (!GlobalDirEntry.m_PrimaryGroupsTable.Contains(gd.DirRootPath))
+						if (!GlobalDirEntry.m_PrimaryGroupsTable.Contains(cacheKey))
 						{
-							GlobalDirEntry.m_PrimaryGroupsTable.Add(gd.DirRootPath, distingName);
+							GlobalDirEntry.m_PrimaryGroupsTable.Add(cacheKey, distingName);
 						}
 					}
 					return distingName;
