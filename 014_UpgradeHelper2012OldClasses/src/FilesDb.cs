@@ -95,7 +95,7 @@ namespace UpgradeHelper2012.OldClasses
         /// Returns null and writes an event log entry if the resource cannot be read, for example
         /// when the name is not found and the stream is null.
         /// </summary>
-        public static byte[] ReadEmbeddedResource(Assembly ass, string embeddedName)
+        public static byte[] ReadEmbeddedResource(Assembly assembly, string embeddedName)
         {
             Stream stream = null;
             BinaryReader resourceReader = null;
@@ -103,7 +103,7 @@ namespace UpgradeHelper2012.OldClasses
 
             try
             {
-                stream = ass.GetManifestResourceStream(embeddedName);
+                stream = assembly.GetManifestResourceStream(embeddedName);
                 resourceReader = new BinaryReader(stream);
                 // Convert.ToInt32 limits a single read to int.MaxValue bytes. A longer stream
                 // throws and is reported in the same catch block.
@@ -111,7 +111,7 @@ namespace UpgradeHelper2012.OldClasses
             }
             catch (Exception)
             {
-                EventLog.WriteEntry("prileno", String.Format("Error reading embedded resource '{0}' from assembly '{1}'", embeddedName, ass.FullName));
+                EventLog.WriteEntry("prileno", String.Format("Error reading embedded resource '{0}' from assembly '{1}'", embeddedName, assembly.FullName));
             }
             finally
             {

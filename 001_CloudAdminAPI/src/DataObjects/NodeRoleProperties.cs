@@ -125,19 +125,19 @@ namespace CloudAdminAPI.DataObjects {
 		   // The instance is cached, so the assembly is loaded once per page object as long as
 		   // creation succeeds.
 		   if (m_PropertyControl == null) {
-		    Assembly ass = null;
+		    Assembly controlAssembly = null;
 		    try {
 		     // Resolved relative to the application folder, not the current directory.
-		     ass = Assembly.LoadFrom(Path.Combine(Application.StartupPath, m_PropertyControlAssemblyName));
+		     controlAssembly = Assembly.LoadFrom(Path.Combine(Application.StartupPath, m_PropertyControlAssemblyName));
 		    } catch (Exception) {
 		     MessageBox.Show("Error loading dll: " + m_PropertyControlAssemblyName);
 		     return null;
 		    }
 
-		    object c = null;
+		    object control = null;
 
 		    try {
-		     c = ass.CreateInstance(m_PropertyControlFullname);
+		     control = controlAssembly.CreateInstance(m_PropertyControlFullname);
 		    } catch (Exception) {
 		     MessageBox.Show("Error loading property control: " + m_PropertyControlFullname);
 		     return null;
@@ -145,8 +145,8 @@ namespace CloudAdminAPI.DataObjects {
 
 		    // A type that is missing or does not implement IPropertiesControl leaves the cache
 		    // null, so the next read tries again.
-		    if (typeof(IPropertiesControl).IsInstanceOfType(c)) {
-		     m_PropertyControl = (IPropertiesControl)c;
+		    if (typeof(IPropertiesControl).IsInstanceOfType(control)) {
+		     m_PropertyControl = (IPropertiesControl)control;
 		    }
 		   }
 
