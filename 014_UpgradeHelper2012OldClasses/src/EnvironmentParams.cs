@@ -201,7 +201,7 @@ namespace UpgradeHelper2012.OldClasses
                             break;
                         case "INTEGRATED SECURITY":
                         case "TRUSTED_CONNECTION":
-                            Integrated = prop[1].Trim().ToUpper() != "FALSE" && prop[1].Trim().ToUpper() != "NO";
+                            Integrated = GetDbProvider.IsIntegratedSecurityEnabled(item);
                                 break;
                     }
                     

@@ -155,7 +155,7 @@ namespace UpgradeHelper2012.OldClasses
             {
                 foreach (string yesStrings in IntegratedYesStrings)
                 {
-                    string strTemp = passwordPair[1].ToUpper();
+                    string strTemp = passwordPair[1].Trim().ToUpper();
                     if (yesStrings.Equals(strTemp.ToUpper()))
                         return true;
                 }
@@ -335,8 +335,7 @@ namespace UpgradeHelper2012.OldClasses
                                 break;
                             case "INTEGRATED SECURITY":
                             case "TRUSTED_CONNECTION":
-                                // The key alone sets Integrated, whatever its value, even "false".
-                                envParam.Integrated = true;
+                                envParam.Integrated = IsIntegratedSecurityEnabled(str);
                                 break;
                         }
                     }
