@@ -1,4 +1,6 @@
 using System;
+using System.Collections.Generic;
+using System.Runtime.Serialization;
 using CommonHelper.Helper;
 using CommonHelper.License;
 using Xunit;
@@ -22,6 +24,20 @@ namespace CommonHelper.Tests
             Assert.Equal(plain, ConnectionHelper.DecryptConnectionString(stored));
             Assert.Equal("Data Source=db01;Initial Catalog=env;User ID=sa;;", ConnectionHelper.ConnectionStringWithoutPwd(plain));
             Assert.Equal("Server=db01;", ConnectionHelper.ConnectionStringWithoutPwd("Server=db01; Password=p@ss"));
+        }
+
+        [Fact]
+        public void PasswordTextIsReadBackOnlyAsTheTypeAskedFor()
+        {
+            List<Guid> ids = new List<Guid> { Guid.NewGuid() };
+            Exception ex = null;
+            string text = CryptoHelper.EncryptWithPassword(null, ids, typeof(List<Guid>), "secret");
+            Assert.Equal(ids, CryptoHelper.DecryptWithPassword(null, text, typeof(List<Guid>), ref ex, "secret"));
+            Assert.Null(ex);
+
+            text = CryptoHelper.EncryptWithPassword(null, new Version(1, 2), typeof(Version), "secret");
+            Assert.Null(CryptoHelper.DecryptWithPassword(null, text, typeof(List<Guid>), ref ex, "secret"));
+            Assert.IsType<SerializationException>(ex);
         }
 
         [Fact]

@@ -1,4 +1,6 @@
 using System;
+using System.Collections.Generic;
+using System.Reflection;
 using System.Text;
 using System.Security.Cryptography;
 using System.Windows.Forms;
@@ -16,6 +18,42 @@ namespace CommonHelper.Helper
 {
     public class CryptoHelper
     {
+        /// <summary>
+        /// Lets the binary formatter rebuild only the given type and the types its serialized fields hold
+        /// </summary>
+        private class SerializedTypesBinder : SerializationBinder
+        {
+            private readonly List<Type> m_Types = new List<Type>();
+
+            public SerializedTypesBinder(Type type)
+            {
+                AddType(type);
+            }
+
+            private void AddType(Type type)
+            {
+                if (type == null || m_Types.Contains(type))
+                    return;
+                m_Types.Add(type);
+                if (type.HasElementType)
+                    AddType(type.GetElementType());
+                foreach (Type argument in type.GetGenericArguments())
+                    AddType(argument);
+                for (Type t = type; t != null; t = t.BaseType)
+                    foreach (FieldInfo field in t.GetFields(BindingFlags.Instance | BindingFlags.Public | BindingFlags.NonPublic | BindingFlags.DeclaredOnly))
+                        if (!field.IsNotSerialized)
+                            AddType(field.FieldType);
+            }
+
+            public override Type BindToType(string assemblyName, string typeName)
+            {
+                Type type = Type.GetType(string.Format("{0}, {1}", typeName, assemblyName));
+                if (!m_Types.Contains(type))
+                    throw new SerializationException(typeName);
+                return type;
+            }
+        }
+
         public enum SPResult
         {
             Ok,
@@ -124,6 +162,7 @@ namespace CommonHelper.Helper
 
             CryptoStream decStream = null;
             IFormatter formatter = new BinaryFormatter();
+            formatter.Binder = new SerializedTypesBinder(type);
            
             MemoryStream msOut = new MemoryStream();
 
