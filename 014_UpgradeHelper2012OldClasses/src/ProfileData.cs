@@ -200,7 +200,7 @@ namespace UpgradeHelper2012.OldClasses
                     if (regKey != null)
                     {
                         // The value is read from the current user's installer key when present.
-                        lcid = Convert.ToString(regKey.GetValue("Installer Language", false));
+                        lcid = Convert.ToString(regKey.GetValue("Installer Language"));
                     }
                 }
                 catch (Exception)

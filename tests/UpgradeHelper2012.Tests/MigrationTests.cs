@@ -214,6 +214,29 @@ namespace UpgradeHelper2012.Tests
         }
 
         [Fact]
+        public void ProfileLanguageFallsBackToTheUiCultureWhenTheInstallerKeyHasNone()
+        {
+            FieldInfo cached = typeof(OldClasses.ProfileData).GetField("ProfileXmlData", BindingFlags.NonPublic | BindingFlags.Static);
+            cached.SetValue(null, null);
+            OldClasses.ProfileData.UserProfileData = null;
+            OldClasses.ProfileData.ProfileFilePath = Path.Combine(m_Dir, "profile.xml");
+            Microsoft.Win32.Registry.CurrentUser.CreateSubKey(@"Software\JALVOTRO\RemoteDesktop2015").Close();
+            try
+            {
+                Assert.Equal(Thread.CurrentThread.CurrentUICulture.LCID == 1031 ? "1031" : "1033",
+                    OldClasses.ProfileData.GetValueAsString(OldClasses.ProfileKeys.LCID));
+            }
+            finally
+            {
+                Microsoft.Win32.Registry.CurrentUser.DeleteSubKey(@"Software\JALVOTRO\RemoteDesktop2015");
+                Microsoft.Win32.Registry.CurrentUser.DeleteSubKey(@"Software\JALVOTRO");
+                cached.SetValue(null, null);
+                OldClasses.ProfileData.UserProfileData = null;
+                OldClasses.ProfileData.ProfileFilePath = string.Empty;
+            }
+        }
+
+        [Fact]
         public void OldSettingsFileFindsConnectionsOfCredentials()
         {
             string oldFile = Path.Combine(m_Dir, "settings.xml");
