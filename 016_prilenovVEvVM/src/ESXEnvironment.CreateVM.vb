@@ -317,10 +317,10 @@ Partial Public Class ESXEnvironment
                             ' the next unit after the disks. Example: with two IDE disks, idenum
                             ' is 2, so the drive goes on the second IDE controller at unit updunum
                             ' (0 if no disk is there yet).
-                            If CreateProperties.CDRomType = CDRomTypes.IDE Then
-                                ' With IDEconnection the drive is placed on the SCSI controller
-                                ' built above, at the next free SCSI unit. That controller must
-                                ' therefore have been requested.
+                            If CreateProperties.CDRomType = CDRomTypes.SCSI Then
+                                ' A SCSI drive is placed on the SCSI controller built above, at
+                                ' the next free SCSI unit. That controller must therefore have
+                                ' been requested.
                                 .controllerKey = scsicontroller.key
                                 .unitNumber = 0 + sciCSICOunt
                             Else

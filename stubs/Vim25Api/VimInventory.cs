@@ -182,6 +182,7 @@ namespace Vim25Api
             var pool = Create("ResourcePool", "resgroup", "Resources", cr.Ref);
             cr["host"] = new[] { host.Ref };
             cr["resourcePool"] = pool.Ref;
+            cr["environmentBrowser"] = new ManagedObjectReference { type = "EnvironmentBrowser", Value = "envbrowser-" + cr.Ref.Value };
             pool["owner"] = cr.Ref;
             pool["vm"] = new ManagedObjectReference[0];
             pool["resourcePool"] = new ManagedObjectReference[0];

@@ -77,6 +77,18 @@ Public Class ESXEnvironmentTests
     End Sub
 
     <Fact>
+    Public Sub VmWithIdeCdRomAndNoScsiControllerIsCreated()
+        Dim dc = m_env.GetEnvironmentInfrastructure().Values(0)
+        Dim props As New CreatePropertiesToCommit(VirtualEnvironmentType.VMware) With {
+            .VMName = "new01", .AddSCSIController = False, .Datastore = dc.Datastores.Values(0), .ResourcePool = New VEStructureItem(),
+            .Cluster = New VEStructureItem("esx1.test", dc.Childs.Values(0).Identifier, VEStructureTypes.ComputeResource),
+            .Host = New VEStructureItem("esx1.test", m_host.Value, VEStructureTypes.HostSystem),
+            .VMFolder = New VEStructureItem("Prod", m_prod.Value, VEStructureTypes.VMFolder)}
+        Assert.True(m_env.CreateVM(props))
+        Assert.Contains("new01", m_env.GetVirtualMachines().Values.Select(Function(v) v.Name))
+    End Sub
+
+    <Fact>
     Public Sub ConnectsToTheGivenPort()
         Dim server As String = "vc-" & Guid.NewGuid().ToString("N") & ".test"
         VimInventory.Register(server & ":8443", m_inv)
