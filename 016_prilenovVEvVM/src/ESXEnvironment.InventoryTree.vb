@@ -433,7 +433,7 @@ Partial Public Class ESXEnvironment
                             .MyType = VEStructureTypes.ResourcePool
                             .Identifier = CType(propfolder.val, VI.ManagedObjectReference).Value
                             Dim nameProp As VI.DynamicProperty = GetProperty(CType(propfolder.val, VI.ManagedObjectReference), "name")
-                            nameProp.name = nameProp.val.ToString & "rp"
+                            .Name = nameProp.val.ToString & "rp"
                             nameProp = Nothing
                             For Each rPobj As VI.ManagedObjectReference In CType(GetProperty(CType(propfolder.val, VI.ManagedObjectReference), "resourcePool").val, VI.ManagedObjectReference())
                                 Dim myChild = GetChildsEntities(rPobj)

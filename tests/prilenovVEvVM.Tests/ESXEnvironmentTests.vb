@@ -47,6 +47,12 @@ Public Class ESXEnvironmentTests
         Assert.Equal(2, prod.VMsAndTemplates.Count)
     End Sub
 
+    <Fact>
+    Public Sub RootResourcePoolOfAHostIsNamed()
+        Dim pool = m_env.GetEnvironmentInfrastructure().Values.SelectMany(AddressOf Flatten).Single(Function(i) i.MyType = VEStructureTypes.ResourcePool)
+        Assert.StartsWith("Resources", pool.Name)
+    End Sub
+
     Private Shared Iterator Function Flatten(item As VEStructureItem) As IEnumerable(Of VEStructureItem)
         Yield item
         If item.Childs Is Nothing Then Return
