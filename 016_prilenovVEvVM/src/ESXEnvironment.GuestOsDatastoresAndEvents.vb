@@ -702,6 +702,7 @@ Partial Public Class ESXEnvironment
                 slEvents.Add(iEventCounter, event1.Clone)
                 iEventCounter += 1
             Next
+            DestroyCollector(eventCollector)
             dicMethodInfo.Clear()
 
         Catch ex As Exception

@@ -81,6 +81,22 @@ Partial Public Class ESXEnvironment
     End Function
 
     ''' <summary>
+    ''' Removes a task or event collector from the server once it has been read, so the
+    ''' session's collectors are not used up.
+    ''' </summary>
+    Private Sub DestroyCollector(ByVal historyCollectorRef As Vim25Api.ManagedObjectReference)
+        Try
+            m_service.DestroyCollector(historyCollectorRef)
+        Catch ex As SoapException
+            If Me.IsServiceReconnected(ex) Then
+                m_service.DestroyCollector(historyCollectorRef)
+            Else
+                Throw
+            End If
+        End Try
+    End Sub
+
+    ''' <summary>
     ''' The returned collector reference is what ReadNextTasks reads from.
     ''' </summary>
     Private Function CreateCollectorForTasks(ByVal taskManagerRef As Vim25Api.ManagedObjectReference, _

@@ -304,6 +304,8 @@ namespace Vim25Api
         /// <summary>Moves the collector to just before its latest page (the newest ten items): ReadNext reads that page, ReadPrevious the older items.</summary>
         public void ResetCollector(ManagedObjectReference _this) { Call(() => { var c = inv.Get(_this); c["position"] = Math.Max(0, ((object[])c["items"]).Length - 10); }); }
 
+        public void DestroyCollector(ManagedObjectReference _this) { Call(() => inv.Remove(_this)); }
+
         public TaskInfo[] ReadNextTasks(ManagedObjectReference _this, int maxCount)
         {
             return Call(true, () =>
