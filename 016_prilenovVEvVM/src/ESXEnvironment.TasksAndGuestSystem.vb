@@ -155,6 +155,7 @@ Partial Public Class ESXEnvironment
                 rval.Add(i, CType(tia.Clone, TaskItemComplete))
                 i += 1
             Next
+            DestroyCollector(taskDescReader)
 
         Catch ex As Exception
             ' Exceptions are rethrown with their stack trace, unlike the lookup methods below,
@@ -257,10 +258,12 @@ Partial Public Class ESXEnvironment
             'search the task in the collected task infos
             For Each taskInfo As Vim25Api.TaskInfo In ReadNextTasks(taskDescReader, 1000)
                 If Task.Value = taskInfo.key Then
+                    DestroyCollector(taskDescReader)
                     Return taskInfo
                 End If
             Next
 
+            DestroyCollector(taskDescReader)
             Return Nothing
         Catch ex As Exception
             Throw
