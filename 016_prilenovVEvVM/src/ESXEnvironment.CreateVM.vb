@@ -22,8 +22,9 @@ Partial Public Class ESXEnvironment
                         ByVal CreateProperties As CreatePropertiesToCommit, _
                         ByRef CreateTaskIdentifier As String) As Boolean
 
-        ' The connection is made on first use. The method returns False only when that connection
-        ' fails; other failures surface as exceptions.
+        ' The connection is made on first use. The method returns False when that connection
+        ' fails or storage placement gives neither a recommendation nor a fault; other failures
+        ' surface as exceptions.
         If m_service Is Nothing Then
             If Not ConnectEnvironment() Then Return False
         End If
@@ -617,6 +618,7 @@ Partial Public Class ESXEnvironment
 
                         Throw New EsxStorageRecommendationFailedException(errorMessage)
                     End If
+                    Return False
                 End If
 
 
