@@ -509,6 +509,8 @@ Partial Public Class ESXEnvironment
 						End If
 					Next
 					Throw New EsxStorageRecommendationFailedException(sFullError)
+				Else
+					Return CloneCreateResults.ErrorOccurred
 				End If
 			Else
 				cloneTask = CloneVM_Task(vmsource, folder, Sources.VMName, cloneSpec)

@@ -316,7 +316,7 @@ Partial Public Class ESXEnvironment
             resultOfRecommendation = RecommendDatastores(placementSpec)
 
             ' Only the first recommendation is applied. When there are no recommendations and no
-            ' drsFault, nothing is started and the method still returns True.
+            ' drsFault, nothing is started and the method returns False.
             If (Not resultOfRecommendation.recommendations Is Nothing) AndAlso (resultOfRecommendation.recommendations.Length > 0) Then
                 ApplyStorageDrsRecommendation_TaskAsync(New String() {resultOfRecommendation.recommendations(0).key}, VMObject)
 
@@ -367,6 +367,8 @@ Partial Public Class ESXEnvironment
                 ' A failed recommendation is reported by exception rather than by a False return.
                 ' Callers must catch it to see the DRS message.
                 Throw New EsxStorageRecommendationFailedException(messageString)
+            Else
+                Return False
             End If
         Else
             RelocateVM_TaskAsync(vmmor, relocSpec, VirtualMachineMovePriority.defaultPriority, False, VMObject)
