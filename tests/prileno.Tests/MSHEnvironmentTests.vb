@@ -62,6 +62,13 @@ Public Class MSHEnvironmentTests
         Assert.IsType(Of RemoteException)(ex.InnerException)
     End Sub
 
+    <Fact>
+    Public Sub AMachineWithAQuoteInItsNameIsFoundByName()
+        m_Server.AddVM("hv01", "Bob's PC")
+
+        Assert.True(m_Environment.IsExistsVMOrTemplate("Bob's PC"))
+    End Sub
+
     Private Shared Function SettingsTable() As DataTable
         Dim table As New DataTable
         For Each column In {"ID", "VEType", "ObjectID", "SettingID"}

@@ -533,7 +533,7 @@ Namespace vVE.vMSH
             If vmToClone.IsTemplate Then
 
                 ' get template
-                PSC_NewVM.AppendFormat(My.Resources.PSSC_Get_Template_ByName_In_Variable, VMorTemplateObject.Properties(VMPropertiesAll.Name.ToString()).Value.ToString())
+                PSC_NewVM.AppendFormat(My.Resources.PSSC_Get_Template_ByName_In_Variable, EscapePSSingleQuoted(VMorTemplateObject.Properties(VMPropertiesAll.Name.ToString()).Value.ToString()))
                 PSC_NewVM.AppendLine()
 
                 ' create VM from template
@@ -1025,9 +1025,9 @@ Namespace vVE.vMSH
 
             Try
                 If AllProperties Then
-                    CommandString = String.Format(My.Resources.PSSC_Get_VM_ByName, VMName)
+                    CommandString = String.Format(My.Resources.PSSC_Get_VM_ByName, EscapePSSingleQuoted(VMName))
                 Else
-                    CommandString = String.Format(My.Resources.PSSC_Get_VM_ByName_Select, VMName, String.Join(",", [Enum].GetNames(GetType(VMProperties))))
+                    CommandString = String.Format(My.Resources.PSSC_Get_VM_ByName_Select, EscapePSSingleQuoted(VMName), String.Join(",", [Enum].GetNames(GetType(VMProperties))))
                 End If
                 VmSCVMM = GetFirstPSObject(CommandString, p_PowershellHelper)
                 If Not VmSCVMM Is Nothing Then
@@ -1035,9 +1035,9 @@ Namespace vVE.vMSH
                 End If
 
                 If AllProperties Then
-                    CommandString = String.Format(My.Resources.PSSC_Get_Template_ByName, VMName)
+                    CommandString = String.Format(My.Resources.PSSC_Get_Template_ByName, EscapePSSingleQuoted(VMName))
                 Else
-                    CommandString = String.Format(My.Resources.PSSC_Get_Template_ByName_Select, VMName, String.Join(",", [Enum].GetNames(GetType(VMProperties))))
+                    CommandString = String.Format(My.Resources.PSSC_Get_Template_ByName_Select, EscapePSSingleQuoted(VMName), String.Join(",", [Enum].GetNames(GetType(VMProperties))))
                 End If
                 VmSCVMM = GetFirstPSObject(CommandString, p_PowershellHelper)
                 If Not VmSCVMM Is Nothing Then
@@ -1067,9 +1067,9 @@ Namespace vVE.vMSH
             Dim strCommand As String
 
             If IsTemplate Then
-                strCommand = String.Format(My.Resources.PSSC_Get_SCSIAdaptersOfTemplate_ByName, VMorTemplateName)
+                strCommand = String.Format(My.Resources.PSSC_Get_SCSIAdaptersOfTemplate_ByName, EscapePSSingleQuoted(VMorTemplateName))
             Else
-                strCommand = String.Format(My.Resources.PSSC_Get_SCSIAdaptersOfVM_ByName, VMorTemplateName)
+                strCommand = String.Format(My.Resources.PSSC_Get_SCSIAdaptersOfVM_ByName, EscapePSSingleQuoted(VMorTemplateName))
             End If
 
             Return m_PowerShellHelper.ExecuteCommand(strCommand, False)
@@ -1079,9 +1079,9 @@ Namespace vVE.vMSH
             Dim strCommand As String
 
             If IsTemplate Then
-                strCommand = String.Format(My.Resources.PSSC_Get_DVDDrivesOfTemplate_ByName, VMorTemplateName)
+                strCommand = String.Format(My.Resources.PSSC_Get_DVDDrivesOfTemplate_ByName, EscapePSSingleQuoted(VMorTemplateName))
             Else
-                strCommand = String.Format(My.Resources.PSSC_Get_DVDDrivesOfVM_ByName, VMorTemplateName)
+                strCommand = String.Format(My.Resources.PSSC_Get_DVDDrivesOfVM_ByName, EscapePSSingleQuoted(VMorTemplateName))
             End If
 
             Return m_PowerShellHelper.ExecuteCommand(strCommand, False)
@@ -1091,9 +1091,9 @@ Namespace vVE.vMSH
             Dim strCommand As String
 
             If IsTemplate Then
-                strCommand = String.Format(My.Resources.PSSC_Get_COMPortsOfTemplate_ByName, VMorTemplateName)
+                strCommand = String.Format(My.Resources.PSSC_Get_COMPortsOfTemplate_ByName, EscapePSSingleQuoted(VMorTemplateName))
             Else
-                strCommand = String.Format(My.Resources.PSSC_Get_COMPortsOfVM_ByName, VMorTemplateName)
+                strCommand = String.Format(My.Resources.PSSC_Get_COMPortsOfVM_ByName, EscapePSSingleQuoted(VMorTemplateName))
             End If
 
             Return m_PowerShellHelper.ExecuteCommand(strCommand, False)
@@ -1219,7 +1219,7 @@ Namespace vVE.vMSH
                 CommandLine = String.Format(My.Resources.PSSC_Get_VM_ByID, VMObject.Identifier)
             ElseIf Not String.IsNullOrEmpty(VMObject.Name) Then
                 strVMIdentifier = VMObject.Name
-                CommandLine = String.Format(My.Resources.PSSC_Get_VM_ByName, VMObject.Name)
+                CommandLine = String.Format(My.Resources.PSSC_Get_VM_ByName, EscapePSSingleQuoted(VMObject.Name))
             Else
                 Return VEFunctionsResult.ErrorOccurred
             End If
@@ -1562,8 +1562,8 @@ Namespace vVE.vMSH
                 CommandLineAsync = My.Resources.PSSC_Reboot_VM_ByID_Asynchron.Replace("{0}", VMObject.Identifier)
             ElseIf Not String.IsNullOrEmpty(VMObject.Name) Then
                 strVMID = VMObject.Name
-                CommandLine = String.Format(My.Resources.PSSC_Get_VM_ByName, VMObject.Name)
-                CommandLineAsync = My.Resources.PSSC_Reboot_VM_ByName_Asynchron.Replace("{0}", VMObject.Name)
+                CommandLine = String.Format(My.Resources.PSSC_Get_VM_ByName, EscapePSSingleQuoted(VMObject.Name))
+                CommandLineAsync = My.Resources.PSSC_Reboot_VM_ByName_Asynchron.Replace("{0}", EscapePSSingleQuoted(VMObject.Name))
             Else
                 Return VEFunctionsResult.ErrorOccurred
             End If
