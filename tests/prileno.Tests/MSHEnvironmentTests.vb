@@ -1,5 +1,6 @@
 Imports System.Data
 Imports System.Management.Automation
+Imports System.Threading.Tasks
 Imports prileno.vVE
 Imports prileno.vVE.vMSH
 Imports ScvmmStandIn
@@ -67,6 +68,16 @@ Public Class MSHEnvironmentTests
         m_Server.AddVM("hv01", "Bob's PC")
 
         Assert.True(m_Environment.IsExistsVMOrTemplate("Bob's PC"))
+    End Sub
+
+    <Fact>
+    Public Sub ASynchronousTemplateCopyWhoseCloneFailsReturnsTheError()
+        Dim template As VirtualMachine = m_Environment.GetVirtualMachineOrTemplateByName("w2019", False)
+
+        Dim copy = Task.Run(Function() m_Environment.CopyVMTemplate("w2019-copy", String.Empty, template.Identifier, False))
+
+        Assert.True(copy.Wait(TimeSpan.FromSeconds(30)))
+        Assert.Equal(CloneCreateResults.ErrorOccurred, copy.Result.Result)
     End Sub
 
     Private Shared Function SettingsTable() As DataTable

@@ -2912,7 +2912,7 @@ Namespace vVE.vMSH
                 returnValue.Result = CloneCreateResults.ErrorOccurred
             End Try
 
-            If Asynchron Then
+            If Asynchron OrElse String.IsNullOrEmpty(strNewTaskIdentifier) Then
                 Return returnValue
             End If
 
@@ -2945,7 +2945,7 @@ Namespace vVE.vMSH
                 If Not tState Is Nothing Then
 
                     Select Case tState.State
-                        Case TaskStatus.ErrorOccurred
+                        Case TaskStatus.ErrorOccurred, TaskStatus.Cancelled
                             clsResult.ErrorDescription = tState.ErrorMessage
                             bJobFinished = True
                             clsResult.Result = CloneCreateResults.ErrorOccurred
