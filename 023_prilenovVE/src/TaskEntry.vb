@@ -52,7 +52,7 @@ Public Class TaskEntry
         Builder.Append(",SuccessEvent:")
         Builder.Append(SuccessEvent.ToString)
         Builder.Append(",VirtualEnvironment:")
-        Builder.Append(VirtualEnvironment.ToString)
+        Builder.Append(VirtualEnvironment)
         Builder.Append(",VMDBIndex:")
         Builder.Append(VMDBIndex.ToString)
         Builder.Append(",TimeStamp:")

@@ -80,6 +80,11 @@ Public Class MSHEnvironmentTests
         Assert.Equal(CloneCreateResults.ErrorOccurred, copy.Result.Result)
     End Sub
 
+    <Fact>
+    Public Sub ATaskEntryWithoutEnvironmentDescribesItself()
+        Assert.StartsWith("VMName:,TaskIdentifier:job1,", New TaskEntry("job1", "vm1", TaskSuccessEvent.PowerStateRefresh).ToString())
+    End Sub
+
     Private Shared Function SettingsTable() As DataTable
         Dim table As New DataTable
         For Each column In {"ID", "VEType", "ObjectID", "SettingID"}
