@@ -49,6 +49,16 @@ namespace PlugInRDP.Tests
             Assert.True(((RDPLocalResourcesProperties)merged).PlugAndPlayDevices);
         }
 
+        [Fact]
+        public void ClearedPortBoxGivesTheStandardPort()
+        {
+            PlugInRDP.Controls.ConnectionPropertiesControl page = new PlugInRDP.Controls.ConnectionPropertiesControl();
+            m_Host.Form.Controls.Add(page);
+            page.Properties = new RDPConnectionProperties { Port = 3390 };
+            page.Controls.Find("txtPort", true).Single().Text = string.Empty;
+            Assert.Equal(3389, ((RDPConnectionProperties)page.Properties).Port);
+        }
+
         private IClientControl Connect(int port, List<string> events, ConnectionProperties address = null, CredentialsParameter credentials = null,
             RDPLocalResourcesProperties resources = null)
         {

@@ -206,9 +206,10 @@ namespace PlugInRDP.Controls
             this.m_Properties.ConnectToConsole = checkBoxConsole.Checked;
             this.m_Properties.DisableCredSSP = checkBoxDisableCredSSP.Checked;
             // Reads whatever the masked box holds. The mask "09999" allows one to five digits, so
-            // values up to 99999 can pass. An empty box makes Convert.ToInt32 throw, because it
-            // parses a null or empty string as an error, not as zero. No range check happens here.
-            this.m_Properties.Port = Convert.ToInt32(txtPort.Text);
+            // values up to 99999 can pass. An empty box gives the standard RDP port 3389. No range
+            // check happens here.
+            int port;
+            this.m_Properties.Port = int.TryParse(txtPort.Text, out port) ? port : 3389;
             this.m_Properties.ReconnectIfConnectionDroped = checkBoxReconnect.Checked;
             this.m_Properties.PluginsEnabled = checkBoxUsePluginDlls.Checked;
             this.m_Properties.UseMultiMonitor = checkBoxUseMultimon.Checked;
