@@ -64,7 +64,15 @@ namespace PlugInSync.Helper
 
       Dictionary<Guid, string> updatedItems = null;
       DataAccessor.StartTransaction();
-      CommonSyncHelper.SyncSubObjects(owner, startObject, syncList, syncOptions, syncColumns, bgw, ref updatedItems);
+      try
+      {
+        CommonSyncHelper.SyncSubObjects(owner, startObject, syncList, syncOptions, syncColumns, bgw, ref updatedItems);
+      }
+      catch (Exception)
+      {
+        DataAccessor.EndTransaction(false);
+        throw;
+      }
       // Cancellation is checked only after SyncSubObjects has returned, not while it runs.
       if (bgw != null && bgw.CancellationPending)
       {

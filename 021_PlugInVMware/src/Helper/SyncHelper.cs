@@ -301,9 +301,9 @@ namespace PlugInVMware.Helper
             // branch reads it.
             Dictionary<Guid, string> consoleIdentifiers = new Dictionary<Guid, string>();
 
-            CommonSyncHelper.SyncSubObjects(owner, folderParams, sourceFolders, options, SyncColumns.GetVMSyncColumns(), ref consoleIdentifiers);
             try
             {
+                CommonSyncHelper.SyncSubObjects(owner, folderParams, sourceFolders, options, SyncColumns.GetVMSyncColumns(), ref consoleIdentifiers);
                 // Every item below folderParams, at any depth, gets folderParams as its source
                 // host, not only the items just synced.
                 if (props is EsxSyncProperties)
