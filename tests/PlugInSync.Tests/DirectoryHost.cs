@@ -9,7 +9,8 @@ namespace PlugInSync.Tests
 {
     /// <summary>
     /// Debian's slapd on 127.0.0.1 with a small directory shaped like Active Directory: OU Servers with the computers
-    /// APP1 and OLD1 (disabled) and the OU Web with WEB1, each with the attributes the sync reads. The domain's one DC
+    /// APP1 and OLD1 (disabled) and the OU Web with WEB1, and beside it OU Lab with LAB1 and LAB2, whose SIDs differ
+    /// only in the relative id (bytes 81 4 and 8 14); each with the attributes the sync reads. The domain's one DC
     /// component is the server's address, since the sync takes the server name from the DC= parts of the OU.
     /// </summary>
     public class DirectoryHost : IDisposable
@@ -46,7 +47,10 @@ namespace PlugInSync.Tests
                 Entry("ou=Web,ou=Servers," + dc, "organizationalUnit", "ou: Web", "name: Web", "objectGUID: G-WEB", "description: web tier"),
                 Computer("APP1", "ou=Servers," + dc, App1Sid, 4096, "application server"),
                 Computer("OLD1", "ou=Servers," + dc, new byte[] { 1, 2, 3 }, 4098, "retired"),
-                Computer("WEB1", "ou=Web,ou=Servers," + dc, new byte[] { 4, 5, 6 }, 4096, "web server")) + "\n");
+                Computer("WEB1", "ou=Web,ou=Servers," + dc, new byte[] { 4, 5, 6 }, 4096, "web server"),
+                Entry("ou=Lab," + dc, "organizationalUnit", "ou: Lab", "name: Lab", "objectGUID: G-LAB"),
+                Computer("LAB1", "ou=Lab," + dc, LabSid(81, 4), 4096, "lab"),
+                Computer("LAB2", "ou=Lab," + dc, LabSid(8, 14), 4096, "lab")) + "\n");
             Run("/usr/sbin/slapadd", "-f " + m_Dir + "/slapd.conf -l " + m_Dir + "/data.ldif");
             m_Slapd = Process.Start(new ProcessStartInfo("/usr/sbin/slapd", "-d 0 -f " + m_Dir + "/slapd.conf -h ldap://" + Domain + "/") { UseShellExecute = false });
             int port = int.Parse(Domain.Split(':')[1]);
@@ -63,6 +67,14 @@ namespace PlugInSync.Tests
         private static string Entry(string dn, string objectClass, params string[] attributes)
         {
             return "dn: " + dn + "\nobjectClass: " + objectClass + "\n" + string.Join("\n", attributes);
+        }
+
+        private static byte[] LabSid(byte rid0, byte rid1)
+        {
+            byte[] sid = (byte[])App1Sid.Clone();
+            sid[24] = rid0;
+            sid[25] = rid1;
+            return sid;
         }
 
         private static string Computer(string name, string parent, byte[] sid, int accountControl, string description)

@@ -117,8 +117,16 @@ namespace PlugInSync.Tests
             IBaseItem app1 = Child(m_Folder, "APP1");
             Assert.Equal("app1.corp.test", Destination(app1));
             Assert.Equal("application server", app1.Description);
-            Assert.Equal(string.Concat(DirectoryHost.App1Sid.Select(b => b.ToString())), app1.ExternalId);
+            Assert.Equal(string.Join("-", DirectoryHost.App1Sid), app1.ExternalId);
             Assert.Equal("web1.corp.test", Destination(Child(Child(m_Folder, "Web").ItemId, "WEB1")));
+        }
+
+        [Fact]
+        public void AdSyncGivesComputersOfOneDomainTheirOwnExternalIds()
+        {
+            SetProperties(NodeRolePropertyIds.Sync_Folder_ActiveDirectory, new ActiveDirectoryProperties { OU = "OU=Lab,DC=" + m_Directory.Domain });
+            Assert.Equal(1, PlugInAccessor.SyncSilent(m_Folder, "AD"));
+            Assert.NotEqual(Child(m_Folder, "LAB1").ExternalId, Child(m_Folder, "LAB2").ExternalId);
         }
 
         [Fact]

@@ -191,7 +191,7 @@ namespace CloudAdminUI.Dialogs
 					do
 					{
 						SyncParameter sp = new SyncParameter { NodeTypeId = NodeTypeIds.Connection, Description = directory.GetStringForSearchObject("Description") };
-						sp.ExternalIdentifier = string.Concat(Array.ConvertAll(directory.GetByteArrayForSearchObject("objectSid") ?? new byte[0], b => b.ToString()));
+						sp.ExternalIdentifier = string.Join("-", Array.ConvertAll(directory.GetByteArrayForSearchObject("objectSid") ?? new byte[0], b => b.ToString()));
 						string[] names = { directory.GetStringForSearchObject("Name"), directory.GetStringForSearchObject("dNSHostName") };
 						listViewComputers.Items.Add(new ListViewItem(names) { Checked = true, Tag = sp });
 					} while (directory.SetNextSearchObject());

@@ -528,7 +528,7 @@ namespace PlugInSync.Helper
               string sidString = string.Empty;
               foreach (byte bv in sidByte)
               {
-                sidString += bv.ToString();
+                sidString += (sidString.Length > 0 ? "-" : string.Empty) + bv.ToString();
               }
 
               SyncParameter sp = new SyncParameter();
@@ -614,7 +614,7 @@ namespace PlugInSync.Helper
               string sidString = string.Empty;
               foreach (byte bv in sidByte)
               {
-                sidString += bv.ToString();
+                sidString += (sidString.Length > 0 ? "-" : string.Empty) + bv.ToString();
               }
 
               SyncParameter sp = new SyncParameter();
