@@ -681,7 +681,7 @@ Partial Public Class ESXEnvironment
 
             ' Keys start at 1 and follow the order ReadPreviousEvents returns.
             Dim iEventCounter As Int32 = 1
-            For Each rawEvent In If(ReadPreviousEvents(eventCollector, nEventsToFetch), New Vim25Api.Event() {})
+            For Each rawEvent In ReadPreviousEvents(eventCollector, nEventsToFetch)
                 With event1
                     .Clear()
                     .Username = rawEvent.userName

@@ -62,8 +62,7 @@ Partial Public Class ESXEnvironment
     End Sub
 
     ''' <summary>
-    ''' The server's array is returned as received. A Nothing result is not turned into an empty
-    ''' array, so callers must handle Nothing.
+    ''' The server's array is returned as received; an empty reply (Nothing) gives an empty array.
     ''' </summary>
     Private Function ReadPreviousEvents(ByVal eventHistoryCollectorRef As Vim25Api.ManagedObjectReference, _
                                         ByVal maxCount As Integer) As Vim25Api.Event()
@@ -77,7 +76,7 @@ Partial Public Class ESXEnvironment
                 Throw
             End If
         End Try
-        Return results
+        Return If(results, New Vim25Api.Event() {})
     End Function
 
     ''' <summary>
@@ -114,7 +113,7 @@ Partial Public Class ESXEnvironment
     End Function
 
     ''' <summary>
-    ''' As with events, the array is passed back unchanged and may be Nothing.
+    ''' As with events, an empty reply (Nothing) gives an empty array.
     ''' </summary>
     Private Function ReadNextTasks(ByVal taskHistoryCollectorRef As Vim25Api.ManagedObjectReference, _
                                    ByVal maxCount As Integer) As Vim25Api.TaskInfo()
@@ -128,7 +127,7 @@ Partial Public Class ESXEnvironment
                 Throw
             End If
         End Try
-        Return results
+        Return If(results, New Vim25Api.TaskInfo() {})
     End Function
 
     Private Sub RebootGuest(ByVal vmRef As Vim25Api.ManagedObjectReference)

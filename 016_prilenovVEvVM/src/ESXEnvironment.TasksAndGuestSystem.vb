@@ -89,7 +89,7 @@ Partial Public Class ESXEnvironment
 
             Dim i As Integer = 1
 
-            For Each taskInfo As Vim25Api.TaskInfo In If(ReadNextTasks(taskDescReader, NextTasksCount), New Vim25Api.TaskInfo() {})
+            For Each taskInfo As Vim25Api.TaskInfo In ReadNextTasks(taskDescReader, NextTasksCount)
                 ' build the task status object
                 With tia
                     ' The same tia is reused for every task, so it must be cleared first.
@@ -256,7 +256,7 @@ Partial Public Class ESXEnvironment
             Dim taskDescReader As Vim25Api.ManagedObjectReference = CreateCollectorForTasks(m_sic.taskManager, tfs)
 
             'search the task in the collected task infos
-            For Each taskInfo As Vim25Api.TaskInfo In If(ReadNextTasks(taskDescReader, 1000), New Vim25Api.TaskInfo() {})
+            For Each taskInfo As Vim25Api.TaskInfo In ReadNextTasks(taskDescReader, 1000)
                 If Task.Value = taskInfo.key Then
                     DestroyCollector(taskDescReader)
                     Return taskInfo
