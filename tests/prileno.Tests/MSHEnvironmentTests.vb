@@ -127,4 +127,13 @@ Public Class MSHEnvironmentTests
         Assert.Equal(4, reloaded.Networks.Count)
     End Sub
 
+    <Fact>
+    Public Sub ARunningJobWithoutResultObjectIsPolledAsRunning()
+        Dim job = m_Server.Add("Job", New Dictionary(Of String, Object) From {{"Status", "Running"}, {"ResultName", Nothing}, {"ResultObjectID", Nothing}, {"ResultObjectTypeName", Nothing}})
+
+        Dim status = m_Environment.GetTaskStatus(job.Properties("ID").Value.ToString(), String.Empty, VEStructureTypes.VirtualMachine)
+
+        Assert.Equal(prileno.vVE.TaskStatus.Running, status.State)
+    End Sub
+
 End Class

@@ -1828,7 +1828,7 @@ Namespace vVE.vMSH
                                 Select Case CurrentTaskEntry.SuccessEvent
                                     Case TaskSuccessEvent.SendVMPropertiesAfterClone, TaskSuccessEvent.SendVMPropertiesAfterCreate, TaskSuccessEvent.StartFollowUp
                                         'Cloned VM boot event!
-                                        If Not TaskEndState.EntityIdentifier Is Nothing Then
+                                        If Not String.IsNullOrEmpty(TaskEndState.EntityIdentifier) Then
                                             Clone = GetVirtualMachineOrTemplateViaPSHelper(m_PowerShellHelper, TaskEndState.EntityIdentifier, True)
                                         Else
                                             'the task returned no object, so search by name
@@ -2114,13 +2114,13 @@ Namespace vVE.vMSH
                                     returnItem.TaskDescription = psProperty.Value.ToString()
 
                                 Case "ResultObjectTypeName"
-                                    returnItem.EntityObjectToString = psProperty.Value.ToString()
+                                    If Not psProperty.Value Is Nothing Then returnItem.EntityObjectToString = psProperty.Value.ToString()
 
                                 Case "ResultName"
-                                    returnItem.EntityName = psProperty.Value.ToString()
+                                    If Not psProperty.Value Is Nothing Then returnItem.EntityName = psProperty.Value.ToString()
 
                                 Case "ResultObjectID"
-                                    returnItem.EntityIdentifier = psProperty.Value.ToString()
+                                    If Not psProperty.Value Is Nothing Then returnItem.EntityIdentifier = psProperty.Value.ToString()
 
                                 Case "Owner"
                                     returnItem.ReasonUsername = psProperty.Value.ToString()
