@@ -1143,7 +1143,9 @@ Namespace vVE.vMSH
         Public Shared Sub StartMonitoringJob(ByVal TaskItem As TaskEntry)
             If Not TaskItem Is Nothing Then
                 If m_lstTasks Is Nothing Then m_lstTasks = New List(Of TaskEntry)
-                m_lstTasks.Add(TaskItem)
+                SyncLock m_lstTasks
+                    m_lstTasks.Add(TaskItem)
+                End SyncLock
             End If
 
             If Not (False = Thread.CurrentThread.IsBackground AndAlso m_lstTasks IsNot Nothing AndAlso m_lstTasks.Count <> 0) Then
@@ -1741,7 +1743,9 @@ Namespace vVE.vMSH
                     Dim ThreadSaveTaskListCopy(m_lstTasks.Count) As TaskEntry
                     ThreadSaveTaskListCopy = DirectCast(Array.CreateInstance(GetType(TaskEntry), ThreadSaveTaskListCopy.Length - 1), TaskEntry())
 
-                    m_lstTasks.CopyTo(0, ThreadSaveTaskListCopy, 0, ThreadSaveTaskListCopy.Length)
+                    SyncLock m_lstTasks
+                        m_lstTasks.CopyTo(0, ThreadSaveTaskListCopy, 0, ThreadSaveTaskListCopy.Length)
+                    End SyncLock
                     For Each CurrentTaskEntry As TaskEntry In ThreadSaveTaskListCopy
                         bgwm.ReportProgress(1)
 
@@ -1871,7 +1875,9 @@ Namespace vVE.vMSH
 
                     If bLoopFinished And (Not FinishedTaskEntry Is Nothing) Then
                         'End while and Return to main function
-                        m_lstTasks.Remove(FinishedTaskEntry)
+                        SyncLock m_lstTasks
+                            m_lstTasks.Remove(FinishedTaskEntry)
+                        End SyncLock
                         bgwm.ReportProgress(1)
                         bgwm.ReportProgress(50, e.Result)
                     End If
@@ -1928,7 +1934,9 @@ Namespace vVE.vMSH
                                             Else
                                                 taskEntryClone = New TaskEntry(strCreateTaskIdentifier, vmNewItem.DBIndex.ToString, vmNewItem.Name, vmNewItem.DBIndex, vmNewItem.VMVirtualEnvironment, TaskSuccessEvent.SendVMPropertiesAfterClone)
 
-                                                m_lstTasks.Add(taskEntryClone)
+                                                SyncLock m_lstTasks
+                                                    m_lstTasks.Add(taskEntryClone)
+                                                End SyncLock
                                             End If
                                         Else
                                             Try
@@ -1979,7 +1987,9 @@ Namespace vVE.vMSH
                                                         End If
 
                                                         taskEntryClone = New TaskEntry(strCreateTaskIdentifier, vmNewItem.DBIndex.ToString, vmNewItem.Name, vmNewItem.DBIndex, vmNewItem.VMVirtualEnvironment, TaskSuccessEvent.SendVMPropertiesAfterClone)
-                                                        m_lstTasks.Add(taskEntryClone)
+                                                        SyncLock m_lstTasks
+                                                            m_lstTasks.Add(taskEntryClone)
+                                                        End SyncLock
                                                     End If
                                                 Catch ex As Exception
                                                     VEConnector.EventTaskErrorOccurred(vmNewItem.Name, GetReadableSCVMMError(ex.Message), String.Empty, Nothing, vmNewItem.VMVirtualEnvironment.ServerAddress)
@@ -1989,7 +1999,9 @@ Namespace vVE.vMSH
                                     Else
                                         EventCloneVMTaskIdentifier(strSetVMTaskIdentifier)
                                         taskEntryClone = New TaskEntry(strSetVMTaskIdentifier, vmNewItem.DBIndex.ToString, vmNewItem.Name, vmNewItem.DBIndex, vmNewItem.VMVirtualEnvironment, TaskSuccessEvent.SendVMPropertiesAfterClone)
-                                        m_lstTasks.Add(taskEntryClone)
+                                        SyncLock m_lstTasks
+                                            m_lstTasks.Add(taskEntryClone)
+                                        End SyncLock
                                     End If
                                 Finally
                                     If Not vCentralDB Is Nothing Then
