@@ -136,4 +136,13 @@ Public Class MSHEnvironmentTests
         Assert.Equal(prileno.vVE.TaskStatus.Running, status.State)
     End Sub
 
+    <Fact>
+    Public Sub AMachineIsDeletedBeforeTheEnvironmentWasConnected()
+        Dim ve As New VirtualEnvironment With {.ServerAddress = m_Server.Name, .Username = "LAB\admin", .Password = "secret"}
+        Dim db01 As New VirtualMachine With {.Identifier = m_Server.Find("VM", "db01").Properties("ID").Value.ToString()}
+
+        ' on a background thread, where DeleteVM starts no job monitor to wait for
+        Assert.True(Task.Run(Function() New MSHEnvironment(ve).DeleteVM(db01)).Result)
+    End Sub
+
 End Class

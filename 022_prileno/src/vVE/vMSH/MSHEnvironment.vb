@@ -946,6 +946,12 @@ Namespace vVE.vMSH
         End Function
 
         Public Overrides Function GetVirtualMachineOrTemplate(ByVal p_VMIdentifier As String, ByVal p_AllProperties As Boolean) As VirtualMachine
+            If m_PowerShellHelper Is Nothing OrElse Not m_PowerShellHelper.IsPowerShellAvailable Then
+                If Not ConnectEnvironment() Then
+                    Return Nothing
+                End If
+            End If
+
             Return GetVirtualMachineOrTemplateViaPSHelper(m_PowerShellHelper, p_VMIdentifier, p_AllProperties)
         End Function
 
@@ -1016,6 +1022,12 @@ Namespace vVE.vMSH
         End Function
 
         Public Overrides Function GetVirtualMachineOrTemplateByName(ByVal p_VMName As String, ByVal p_AllProperties As Boolean) As VirtualMachine
+            If m_PowerShellHelper Is Nothing OrElse Not m_PowerShellHelper.IsPowerShellAvailable Then
+                If Not ConnectEnvironment() Then
+                    Return Nothing
+                End If
+            End If
+
             Return GetVirtualMachineOrTemplateByNameViaPSHelper(m_PowerShellHelper, p_VMName, p_AllProperties)
         End Function
 
