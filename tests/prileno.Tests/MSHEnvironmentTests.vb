@@ -145,4 +145,12 @@ Public Class MSHEnvironmentTests
         Assert.True(Task.Run(Function() New MSHEnvironment(ve).DeleteVM(db01)).Result)
     End Sub
 
+    <Fact>
+    Public Sub ConnectingWithAnEmptyUserNameUsesTheStoredCredentials()
+        Dim ve As New VirtualEnvironment With {.ServerAddress = m_Server.Name, .Username = "LAB\admin", .Password = "secret"}
+
+        Assert.True(New MSHEnvironment(ve).ConnectEnvironment(m_Server.Name, String.Empty, String.Empty, ve.Port))
+        Assert.Equal("LAB\admin", ve.Username)
+    End Sub
+
 End Class

@@ -723,14 +723,14 @@ Namespace vVE.vMSH
                     bConnectionHasChanged = True
                 End If
 
-                .Password = Password
-                .Username = Username
-                .ServerAddress = EnvironmentAddress
-                .Port = Port
                 If String.IsNullOrEmpty(Username) Then
                     Username = m_clsEnvironment.Username
                     Password = m_clsEnvironment.Password
                 End If
+                .Password = Password
+                .Username = Username
+                .ServerAddress = EnvironmentAddress
+                .Port = Port
 
             End With
 
