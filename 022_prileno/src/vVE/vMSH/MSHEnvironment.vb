@@ -1142,12 +1142,14 @@ Namespace vVE.vMSH
 
             Dim sbTaskListReadable As New System.Text.StringBuilder
 
-            For Each task As TaskEntry In m_lstTasks
-                Select Case task.SuccessEvent
-                    Case TaskSuccessEvent.StartFollowUp
-                        sbTaskListReadable.AppendLine(task.VMName & ": " & MSHResources.GetString("TaskDescriptionStartFollowUp"))
-                End Select
-            Next
+            SyncLock m_lstTasks
+                For Each task As TaskEntry In m_lstTasks
+                    Select Case task.SuccessEvent
+                        Case TaskSuccessEvent.StartFollowUp
+                            sbTaskListReadable.AppendLine(task.VMName & ": " & MSHResources.GetString("TaskDescriptionStartFollowUp"))
+                    End Select
+                Next
+            End SyncLock
 
             Return sbTaskListReadable
         End Function
